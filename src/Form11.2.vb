@@ -23,9 +23,9 @@ Partial Public Class Form11
         For I = 1 To st.Length
             ' A plain string range test. These letters use fntcc drawn 6 px higher, with m and w
             ' given 22 px instead of 15.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then '表示文字が英語（小文字）か判定
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + leng, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then '表示文字が英語（小文字）か判定
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + leng, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     leng = leng + 22
                 Else
                     leng = leng + 15
@@ -34,20 +34,20 @@ Partial Public Class Form11
             Else
                 ' "~" and "^" are markers, not text. They print a 3 or a 2 in fntt after the
                 ' previous character, advancing 12 px.
-                If Left(st, 1) = "~" Then  '天
+                If Strings.Left(st, 1) = "~" Then  '天
                     g.DrawString("3", fntt, Brushes.Black, xx + leng + 3, yy)
                     leng = leng + 12
                     bangou = bangou + 1
 
                 Else
-                    If Left(st, 1) = "&" Then '根号
+                    If Strings.Left(st, 1) = "&" Then '根号
                         ' Token form is &body&. The opening & is dropped and the body runs up to
                         ' the next &. The closing & stays at the front for the Remove at the end
                         ' of the pass. Without a closing & IndexOf returns -1 and Left raises an
                         ' ArgumentException.
                         st = st.Remove(0, 1) + "   "
                         i1 = st.IndexOf("&")
-                        bubun1 = Left(st, i1)
+                        bubun1 = Strings.Left(st, i1)
                         bubun2 = ""
                         For i2 = 1 To bubun1.Length + 2
                             bubun2 = bubun2 + " "
@@ -64,10 +64,10 @@ Partial Public Class Form11
                         g.DrawLine(pen1b, xx + leng - bubun1.Length * 16, yy + 1, xx + leng, yy + 1)
 
                     Else
-                        If Left(st, 1) = "@" Then  '括弧
+                        If Strings.Left(st, 1) = "@" Then  '括弧
                             st = st.Remove(0, 1) + "   "
                             i1 = st.IndexOf("@")
-                            bubun1 = Left(st, i1)
+                            bubun1 = Strings.Left(st, i1)
                             bubun2 = ""
                             For i2 = 1 To bubun1.Length + 2
                                 bubun2 = bubun2 + " "
@@ -77,10 +77,10 @@ Partial Public Class Form11
                             leng = leng + bubun1.Length * 16
                             bangou = bangou + bubun1.Length
                         Else
-                            If Left(st, 1) = "¢" Then  '小括弧
+                            If Strings.Left(st, 1) = "¢" Then  '小括弧
                                 st = st.Remove(0, 1) + "   "
                                 i1 = st.IndexOf("¢")
-                                bubun1 = Left(st, i1)
+                                bubun1 = Strings.Left(st, i1)
                                 bubun2 = ""
                                 For i2 = 1 To bubun1.Length + 2
                                     bubun2 = bubun2 + " "
@@ -99,10 +99,10 @@ Partial Public Class Form11
                                     g.DrawArc(pen1b, xx + leng - bubun1.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                                 End If
                             Else
-                                If Left(st, 1) = "£" Then  '［］）
+                                If Strings.Left(st, 1) = "£" Then  '［］）
                                     st = st.Remove(0, 1) + "   "
                                     i1 = st.IndexOf("£")
-                                    bubun1 = Left(st, i1)
+                                    bubun1 = Strings.Left(st, i1)
                                     bubun2 = ""
                                     For i2 = 1 To bubun1.Length + 2
                                         bubun2 = bubun2 + " "
@@ -125,13 +125,13 @@ Partial Public Class Form11
 
                                 Else
                                     ' ± is built from a + and a - drawn 10 px apart.
-                                    If Left(st, 1) = "Æ" Then ' ±
+                                    If Strings.Left(st, 1) = "Æ" Then ' ±
                                         g.DrawString("+", fnt, Brushes.Black, xx + leng + 3, yy - 2)
                                         g.DrawString("-", fnt, Brushes.Black, xx + leng + 3, yy + 8)
                                         leng = leng + 17
                                         bangou = bangou + 1
                                     Else
-                                        If Left(st, 1) = "^" Then  '二乗
+                                        If Strings.Left(st, 1) = "^" Then  '二乗
                                             g.DrawString("2", fntt, Brushes.Black, xx + leng + 3, yy)
                                             leng = leng + 12
                                             bangou = bangou + 1
@@ -142,13 +142,13 @@ Partial Public Class Form11
                                             ' -1 and Left raises an ArgumentException. The closing
                                             ' # stays at the front of st and is dropped by the
                                             ' Remove at the end of the pass.
-                                            If Left(st, 1) = "#" Then    '分数　例  #√56/1.5＃
+                                            If Strings.Left(st, 1) = "#" Then    '分数　例  #√56/1.5＃
                                                 st = st.Remove(0, 1) + " "
                                                 i1 = st.IndexOf("/")
-                                                bubun1 = Left(st, i1) '分子を抜き取る
+                                                bubun1 = Strings.Left(st, i1) '分子を抜き取る
                                                 st = st.Remove(0, i1 + 1) + "   　  " '分子を除く
                                                 i1 = st.IndexOf("#")
-                                                bubun2 = Left(st, i1) '分母を抜き取る
+                                                bubun2 = Strings.Left(st, i1) '分母を抜き取る
                                                 st = st.Remove(0, i1) + "    　 " '分母を除く
                                                 ' These are plain string comparisons. Exactly "0"
                                                 ' prints a single 0 and ignores the denominator. A
@@ -240,12 +240,12 @@ Partial Public Class Form11
                                                 ' equals its length it takes 14 px and one unit,
                                                 ' otherwise 28 px and two units. "°" takes two units
                                                 ' but only 12 px.
-                                                g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + leng, yy)  '表示文字がその他の記号や漢字や数字の場合
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + leng, yy)  '表示文字がその他の記号や漢字や数字の場合
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                     leng = leng + 14
                                                     bangou = bangou + 1
                                                 Else
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         leng = leng + 12
                                                     Else
                                                         leng = leng + 14 * 2
@@ -306,25 +306,25 @@ Partial Public Class Form11
         ' As in gyou2, the pass count is fixed here, and grouped tokens pad st to keep the Remove
         ' at the end of each pass supplied.
         For I = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then '表示文字が英語（小文字）か判定
-                pg.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + leng, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then '表示文字が英語（小文字）か判定
+                pg.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + leng, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     leng = leng + 22
                 Else
                     leng = leng + 15
                 End If
                 bangou = bangou + 1
             Else
-                If Left(st, 1) = "~" Then  '天
+                If Strings.Left(st, 1) = "~" Then  '天
                     pg.DrawString("3", fntt, Brushes.Black, xx + leng + 3, yy)
                     leng = leng + 12
                     bangou = bangou + 1
 
                 Else
-                    If Left(st, 1) = "&" Then '根号
+                    If Strings.Left(st, 1) = "&" Then '根号
                         st = st.Remove(0, 1) + "   "
                         i1 = st.IndexOf("&")
-                        bubun1 = Left(st, i1)
+                        bubun1 = Strings.Left(st, i1)
                         bubun2 = ""
                         For i2 = 1 To bubun1.Length + 2
                             bubun2 = bubun2 + " "
@@ -338,10 +338,10 @@ Partial Public Class Form11
                         pg.DrawLine(pen1b, xx + leng - bubun1.Length * 16, yy + 1, xx + leng, yy + 1)
 
                     Else
-                        If Left(st, 1) = "@" Then  '括弧
+                        If Strings.Left(st, 1) = "@" Then  '括弧
                             st = st.Remove(0, 1) + "   "
                             i1 = st.IndexOf("@")
-                            bubun1 = Left(st, i1)
+                            bubun1 = Strings.Left(st, i1)
                             bubun2 = ""
                             For i2 = 1 To bubun1.Length + 2
                                 bubun2 = bubun2 + " "
@@ -351,10 +351,10 @@ Partial Public Class Form11
                             leng = leng + bubun1.Length * 16
                             bangou = bangou + bubun1.Length
                         Else
-                            If Left(st, 1) = "¢" Then  '小括弧
+                            If Strings.Left(st, 1) = "¢" Then  '小括弧
                                 st = st.Remove(0, 1) + "   "
                                 i1 = st.IndexOf("¢")
-                                bubun1 = Left(st, i1)
+                                bubun1 = Strings.Left(st, i1)
                                 bubun2 = ""
                                 For i2 = 1 To bubun1.Length + 2
                                     bubun2 = bubun2 + " "
@@ -369,10 +369,10 @@ Partial Public Class Form11
                                     pg.DrawArc(pen1b, xx + leng - bubun1.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                                 End If
                             Else
-                                If Left(st, 1) = "£" Then  '［］）
+                                If Strings.Left(st, 1) = "£" Then  '［］）
                                     st = st.Remove(0, 1) + "   "
                                     i1 = st.IndexOf("£")
-                                    bubun1 = Left(st, i1)
+                                    bubun1 = Strings.Left(st, i1)
                                     bubun2 = ""
                                     For i2 = 1 To bubun1.Length + 2
                                         bubun2 = bubun2 + " "
@@ -389,25 +389,25 @@ Partial Public Class Form11
                                     End If
 
                                 Else
-                                    If Left(st, 1) = "Æ" Then ' ±
+                                    If Strings.Left(st, 1) = "Æ" Then ' ±
                                         pg.DrawString("+", fnt, Brushes.Black, xx + leng + 3, yy - 2)
                                         pg.DrawString("-", fnt, Brushes.Black, xx + leng + 3, yy + 8)
                                         leng = leng + 17
                                         bangou = bangou + 1
                                     Else
-                                        If Left(st, 1) = "^" Then  '二乗
+                                        If Strings.Left(st, 1) = "^" Then  '二乗
                                             pg.DrawString("2", fntt, Brushes.Black, xx + leng + 3, yy)
                                             leng = leng + 12
                                             bangou = bangou + 1
                                         Else
 
-                                            If Left(st, 1) = "#" Then    '分数　例  #√56/1.5＃
+                                            If Strings.Left(st, 1) = "#" Then    '分数　例  #√56/1.5＃
                                                 st = st.Remove(0, 1) + " "
                                                 i1 = st.IndexOf("/")
-                                                bubun1 = Left(st, i1) '分子を抜き取る
+                                                bubun1 = Strings.Left(st, i1) '分子を抜き取る
                                                 st = st.Remove(0, i1 + 1) + "   　  " '分子を除く
                                                 i1 = st.IndexOf("#")
-                                                bubun2 = Left(st, i1) '分母を抜き取る
+                                                bubun2 = Strings.Left(st, i1) '分母を抜き取る
                                                 st = st.Remove(0, i1) + "    　 " '分母を除く
                                                 If bubun1 = "0" Then
                                                     pg.DrawString("0", fnt, Brushes.Black, xx + leng, yy)
@@ -472,12 +472,12 @@ Partial Public Class Form11
                                                 End If
 
                                             Else
-                                                pg.DrawString(Left(st, 1), fnt, Brushes.Black, xx + leng, yy)  '表示文字がその他の記号や漢字や数字の場合
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                pg.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + leng, yy)  '表示文字がその他の記号や漢字や数字の場合
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                     leng = leng + 14
                                                     bangou = bangou + 1
                                                 Else
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         leng = leng + 12
                                                     Else
                                                         leng = leng + 14 * 2

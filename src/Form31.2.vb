@@ -33,22 +33,22 @@ Partial Public Class Form31
         ' end are laid out as blanks.
         Dim Len1 As Integer = st.Length
         For i = 1 To Len1
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                gc.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + i1, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                gc.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + i1, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i1 = i1 + 22
                 Else
                     i1 = i1 + 15
                 End If
                 i2 = i2 + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 gc.DrawString("3", fntt, Brushes.Black, xx + i1 + 3, yy)
                 i1 = i1 + 12
                 i2 = i2 + 1
-            ElseIf Left(st, 1) = "&" Then   'ルート
+            ElseIf Strings.Left(st, 1) = "&" Then   'ルート
                 st = st.Remove(0, 1) & "   "
                 i11 = st.IndexOf("&")
-                sc1 = Left(st, i11)
+                sc1 = Strings.Left(st, i11)
                 b1 = ""
                 For j = 1 To sc1.Length + 2
                     b1 = b1 + " "
@@ -63,10 +63,10 @@ Partial Public Class Form31
                 i1 = i1 + (sc1.Length * 16) + 24
                 i2 = i2 + sc1.Length + 1
                 gc.DrawLine(pen1b, xx + i1 - (sc1.Length * 16), yy + 1, xx + i1, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 i11 = st.IndexOf("@")
-                sc1 = Left(st, i11)
+                sc1 = Strings.Left(st, i11)
                 b1 = ""
                 For j = 1 To sc1.Length + 2
                     b1 = b1 + " "
@@ -76,10 +76,10 @@ Partial Public Class Form31
                 gc.DrawString(sc1, fnt, Brushes.Black, xx + i1 + 3, yy)
                 i1 = i1 + (sc1.Length * 16)
                 i2 = i2 + sc1.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 i11 = st.IndexOf("¢")
-                sc1 = Left(st, i11)
+                sc1 = Strings.Left(st, i11)
                 b1 = ""
                 For j = 1 To sc1.Length + 2
                     b1 = b1 + " "
@@ -94,10 +94,10 @@ Partial Public Class Form31
                 Else
                     gc.DrawArc(pen1b, xx + i1 - (sc1.Length * 8) - 17, yy - 2, 40, 10, 185, 170)
                 End If
-            ElseIf Left(st, 1) = "£" Then
+            ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) & "   "
                 i11 = st.IndexOf("£")
-                sc1 = Left(st, i11)
+                sc1 = Strings.Left(st, i11)
                 b1 = ""
                 For j = 1 To sc1.Length + 2
                     b1 = b1 + " "
@@ -114,16 +114,16 @@ Partial Public Class Form31
                     ' 3 leftover characters add 2, and 5 also add 2.
                     i2 = i2 + (LenB(sc1) - sc1.Length) + ((sc1.Length - (LenB(sc1) - sc1.Length)) / 2)
                 End If
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 gc.DrawString("+", fnt, Brushes.Black, xx + i1 + 3, yy - 2)
                 gc.DrawString("-", fnt, Brushes.Black, xx + i1 + 3, yy + 8)
                 i1 = i1 + 17
                 i2 = i2 + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 gc.DrawString("2", fntt, Brushes.Black, xx + i1 + 3, yy)
                 i1 = i1 + 12
                 i2 = i2 + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 'ここから通分のコード
                 st = st.Remove(0, 1) + " "
                 ' "#num/den#" draws a fraction, and both "/" and the closing "#" must be present.
@@ -131,10 +131,10 @@ Partial Public Class Form31
                 ' 2 saved passes while numerator and denominator together stay within 11
                 ' characters.
                 kk1 = st.IndexOf("/")
-                sc1 = Left(st, kk1)
+                sc1 = Strings.Left(st, kk1)
                 st = st.Remove(0, kk1 + 1) & "   　  "
                 kk2 = st.IndexOf("#")
-                sc2 = Left(st, kk2)
+                sc2 = Strings.Left(st, kk2)
                 st = st.Remove(0, kk2) & "    　 "
                 ' A numerator of "0" draws a lone 0, and a denominator of "1" draws the numerator
                 ' as a whole number. Neither case gets a bar.
@@ -225,12 +225,12 @@ Partial Public Class Form31
             Else
                 ' When LenB matches the length the character advances 14 and one unit. Otherwise
                 ' it advances 28 and two units, except "°", which advances 12.
-                gc.DrawString(Left(st, 1), fnt, Brushes.Black, xx + i1, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                gc.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + i1, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     i1 = i1 + 14
                     i2 = i2 + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         i1 = i1 + 12
                     Else
                         i1 = i1 + 28
@@ -280,22 +280,22 @@ Partial Public Class Form31
 
         Dim Len1 As Integer = st.Length
         For i = 1 To Len1
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g44.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + i1, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g44.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + i1, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i1 = i1 + 22
                 Else
                     i1 = i1 + 15
                 End If
                 i2 = i2 + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g44.DrawString("3", fntt, Brushes.Black, xx + i1 + 3, yy)
                 i1 = i1 + 12
                 i2 = i2 + 1
-            ElseIf Left(st, 1) = "&" Then   'ルート
+            ElseIf Strings.Left(st, 1) = "&" Then   'ルート
                 st = st.Remove(0, 1) & "   "
                 i11 = st.IndexOf("&")
-                sc1 = Left(st, i11)
+                sc1 = Strings.Left(st, i11)
                 b1 = ""
                 For j = 1 To sc1.Length + 2
                     b1 = b1 + " "
@@ -307,10 +307,10 @@ Partial Public Class Form31
                 i1 = i1 + (sc1.Length * 16) + 24
                 i2 = i2 + sc1.Length + 1
                 g44.DrawLine(pen1b, xx + i1 - (sc1.Length * 16), yy + 1, xx + i1, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 i11 = st.IndexOf("@")
-                sc1 = Left(st, i11)
+                sc1 = Strings.Left(st, i11)
                 b1 = ""
                 For j = 1 To sc1.Length + 2
                     b1 = b1 + " "
@@ -320,10 +320,10 @@ Partial Public Class Form31
                 g44.DrawString(sc1, fnt, Brushes.Black, xx + i1 + 3, yy)
                 i1 = i1 + (sc1.Length * 16)
                 i2 = i2 + sc1.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 i11 = st.IndexOf("¢")
-                sc1 = Left(st, i11)
+                sc1 = Strings.Left(st, i11)
                 b1 = ""
                 For j = 1 To sc1.Length + 2
                     b1 = b1 + " "
@@ -338,10 +338,10 @@ Partial Public Class Form31
                 Else
                     g44.DrawArc(pen1b, xx + i1 - (sc1.Length * 8) - 17, yy - 2, 40, 10, 185, 170)
                 End If
-            ElseIf Left(st, 1) = "£" Then
+            ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) & "   "
                 i11 = st.IndexOf("£")
-                sc1 = Left(st, i11)
+                sc1 = Strings.Left(st, i11)
                 b1 = ""
                 For j = 1 To sc1.Length + 2
                     b1 = b1 + " "
@@ -356,23 +356,23 @@ Partial Public Class Form31
                     i1 = i1 + ((LenB(sc1) - sc1.Length) * 32) + ((sc1.Length - (LenB(sc1) - sc1.Length)) * 14)
                     i2 = i2 + (LenB(sc1) - sc1.Length) + ((sc1.Length - (LenB(sc1) - sc1.Length)) / 2)
                 End If
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g44.DrawString("+", fnt, Brushes.Black, xx + i1 + 3, yy - 2)
                 g44.DrawString("-", fnt, Brushes.Black, xx + i1 + 3, yy + 8)
                 i1 = i1 + 17
                 i2 = i2 + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g44.DrawString("2", fntt, Brushes.Black, xx + i1 + 3, yy)
                 i1 = i1 + 12
                 i2 = i2 + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 'ここから通分のコード
                 st = st.Remove(0, 1) + " "
                 kk1 = st.IndexOf("/")
-                sc1 = Left(st, kk1)
+                sc1 = Strings.Left(st, kk1)
                 st = st.Remove(0, kk1 + 1) & "   　  "
                 kk2 = st.IndexOf("#")
-                sc2 = Left(st, kk2)
+                sc2 = Strings.Left(st, kk2)
                 st = st.Remove(0, kk2) & "    　 "
                 If sc1 = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, xx + i1, yy)
@@ -446,12 +446,12 @@ Partial Public Class Form31
                     End If
                 End If
             Else
-                g44.DrawString(Left(st, 1), fnt, Brushes.Black, xx + i1, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g44.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + i1, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     i1 = i1 + 14
                     i2 = i2 + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         i1 = i1 + 12
                     Else
                         i1 = i1 + 28

@@ -36,25 +36,25 @@ Partial Public Class Form31
         For s As Integer = 1 To st.Length
             ' Lowercase letters are drawn in fntcc, 6 px higher. m and w take 22 px, the others
             ' 15, and each adds one unit to d.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g4.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + a4, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g4.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + a4, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     a4 = a4 + 22
                 Else
                     a4 = a4 + 15
                 End If
                 d = d + 1
             Else
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     g4.DrawString("3", fntt, Brushes.Black, xx + a4 + 3, yy)
                     a4 = a4 + 12
                     d = d + 1
                 Else
-                    If Left(st, 1) = "&" Then '&の時
+                    If Strings.Left(st, 1) = "&" Then '&の時
                         st = (st.Remove(0, 1)) + "   " '最初の符号を消し、最後に文字を追加
                         ss1 = st.IndexOf("&")
 
-                        sbu = Left(st, ss1)
+                        sbu = Strings.Left(st, ss1)
                         yy2 = ""
                         For y4 = 1 To sbu.Length + 2
                             yy2 = yy2 + " "
@@ -69,10 +69,10 @@ Partial Public Class Form31
                         g4.DrawLine(pen1b, xx + a4 - sbu.Length * 16,
                                     yy + 1, xx + a4, yy + 1)
                     Else
-                        If Left(st, 1) = "@" Then '@の時
+                        If Strings.Left(st, 1) = "@" Then '@の時
                             st = (st.Remove(0, 1)) + "   " '最初の符号を消し、最後に文字を追加
                             ss1 = st.IndexOf("@")
-                            sbu = Left(st, ss1)
+                            sbu = Strings.Left(st, ss1)
                             yy2 = ""
                             For y4 = 1 To sbu.Length + 2
                                 yy2 = yy2 + " "
@@ -84,10 +84,10 @@ Partial Public Class Form31
                             a4 = a4 + sbu.Length * 16
                             d = d + sbu.Length
                         Else
-                            If Left(st, 1) = "¢" Then '¢の時
+                            If Strings.Left(st, 1) = "¢" Then '¢の時
                                 st = (st.Remove(0, 1)) + "   " '最初の符号を消し、最後に文字を追加
                                 ss1 = st.IndexOf("¢")
-                                sbu = Left(st, ss1)
+                                sbu = Strings.Left(st, ss1)
                                 yy2 = ""
                                 For y4 = 1 To sbu.Length + 2
                                     yy2 = yy2 + " "
@@ -111,10 +111,10 @@ Partial Public Class Form31
                                                  yy - 2, 40, 10, 185, 170)
                                 End If
                             Else
-                                If Left(st, 1) = "£" Then
+                                If Strings.Left(st, 1) = "£" Then
                                     st = (st.Remove(0, 1)) + "   " '最初の符号を消し、最後に文字を追加
                                     ss1 = st.IndexOf("£")
-                                    sbu = Left(st, ss1)
+                                    sbu = Strings.Left(st, ss1)
                                     yy2 = ""
                                     For y4 = 1 To sbu.Length + 2
                                         yy2 = yy2 + " "
@@ -137,7 +137,7 @@ Partial Public Class Form31
                                         d = d + (LenB(sbu) - sbu.Length) + (sbu.Length - (LenB(sbu) - sbu.Length)) / 2
                                     End If
                                 Else
-                                    If Left(st, 1) = "Æ" Then
+                                    If Strings.Left(st, 1) = "Æ" Then
                                         ' "+" is drawn 2 px up and "-" 8 px down so they stack
                                         ' into a plus-minus sign. It takes 17 px and one unit.
                                         g4.DrawString("+", fnt, Brushes.Black, xx + a4 + 3,
@@ -148,15 +148,15 @@ Partial Public Class Form31
                                         a4 = a4 + 17
                                         d = d + 1
                                     Else
-                                        If Left(st, 1) = "^" Then '^の時
+                                        If Strings.Left(st, 1) = "^" Then '^の時
                                             g4.DrawString("2", fntt, Brushes.Black, xx + a4 + 3, yy)
                                             a4 = a4 + 12
                                             d = d + 1
                                         Else
-                                            If Left(st, 1) = "#" Then '#の時
+                                            If Strings.Left(st, 1) = "#" Then '#の時
                                                 st = st.Remove(0, 1) + " "
                                                 ss1 = st.IndexOf("/")
-                                                ss4 = Left(st, ss1)
+                                                ss4 = Strings.Left(st, ss1)
                                                 ' Each cut pads with six characters, one of them a
                                                 ' full-width space. With numerator length n and
                                                 ' denominator length m, this pass ends with the
@@ -165,7 +165,7 @@ Partial Public Class Form31
                                                 ' keeps pace only while n + m is at most 11.
                                                 st = st.Remove(0, ss1 + 1) + "   　  "
                                                 ss1 = st.IndexOf("#")
-                                                ss5 = Left(st, ss1)
+                                                ss5 = Strings.Left(st, ss1)
                                                 st = st.Remove(0, ss1) + "    　 "
 
                                                 ' A numerator of "0" draws only "0", whatever the
@@ -292,16 +292,16 @@ Partial Public Class Form31
                                                 End If
 
                                             Else
-                                                g4.DrawString(Left(st, 1), fnt, Brushes.Black, xx + a4, yy)
+                                                g4.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + a4, yy)
                                                 ' A plain character counts as one unit and 14 px
                                                 ' when LenB equals its length. Otherwise it counts
                                                 ' as two units and 28 px, except "°", which takes 12
                                                 ' px but still two units.
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                     a4 = a4 + 14
                                                     d = d + 1
                                                 Else
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         a4 = a4 + 12
                                                     Else
                                                         a4 = a4 + 28
@@ -373,25 +373,25 @@ Partial Public Class Form31
         ' As in gyou4, the limit is fixed at the starting length, and the group padding below
         ' keeps st from running out.
         For s As Integer = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + a2, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + a2, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     a2 = a2 + 22
                 Else
                     a2 = a2 + 15
                 End If
                 d = d + 1
             Else
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     g.DrawString("3", fntt, Brushes.Black, xx + a2 + 3, yy)
                     a2 = a2 + 12
                     d = d + 1
                 Else
-                    If Left(st, 1) = "&" Then '&の時
+                    If Strings.Left(st, 1) = "&" Then '&の時
                         st = (st.Remove(0, 1)) + "   " '最初の符号を消し、最後に文字を追加
                         ss1 = st.IndexOf("&")
 
-                        sbu = Left(st, ss1)
+                        sbu = Strings.Left(st, ss1)
                         yy2 = ""
                         For y2 = 1 To sbu.Length + 2
                             yy2 = yy2 + " "
@@ -404,10 +404,10 @@ Partial Public Class Form31
                         g.DrawLine(pen1b, xx + a2 - sbu.Length * 16,
                                     yy + 1, xx + a2, yy + 1)
                     Else
-                        If Left(st, 1) = "@" Then '@の時
+                        If Strings.Left(st, 1) = "@" Then '@の時
                             st = (st.Remove(0, 1)) + "   " '最初の符号を消し、最後に文字を追加
                             ss1 = st.IndexOf("@")
-                            sbu = Left(st, ss1)
+                            sbu = Strings.Left(st, ss1)
                             yy2 = ""
                             For y2 = 1 To sbu.Length + 2
                                 yy2 = yy2 + " "
@@ -417,10 +417,10 @@ Partial Public Class Form31
                             a2 = a2 + sbu.Length * 16
                             d = d + sbu.Length
                         Else
-                            If Left(st, 1) = "¢" Then '¢の時
+                            If Strings.Left(st, 1) = "¢" Then '¢の時
                                 st = (st.Remove(0, 1)) + "   " '最初の符号を消し、最後に文字を追加
                                 ss1 = st.IndexOf("¢")
-                                sbu = Left(st, ss1)
+                                sbu = Strings.Left(st, ss1)
                                 yy2 = ""
                                 For y2 = 1 To sbu.Length + 2
                                     yy2 = yy2 + " "
@@ -438,10 +438,10 @@ Partial Public Class Form31
                                                  yy - 2, 40, 10, 185, 170)
                                 End If
                             Else
-                                If Left(st, 1) = "£" Then
+                                If Strings.Left(st, 1) = "£" Then
                                     st = (st.Remove(0, 1)) + "   " '最初の符号を消し、最後に文字を追加
                                     ss1 = st.IndexOf("£")
-                                    sbu = Left(st, ss1)
+                                    sbu = Strings.Left(st, ss1)
                                     yy2 = ""
                                     For y2 = 1 To sbu.Length + 2
                                         yy2 = yy2 + " "
@@ -456,7 +456,7 @@ Partial Public Class Form31
                                         d = d + (LenB(sbu) - sbu.Length) + (sbu.Length - (LenB(sbu) - sbu.Length)) / 2
                                     End If
                                 Else
-                                    If Left(st, 1) = "Æ" Then
+                                    If Strings.Left(st, 1) = "Æ" Then
                                         g.DrawString("+", fnt, Brushes.Black, xx + a2 + 3,
                                             yy - 2)
                                         g.DrawString("-", fnt, Brushes.Black, xx + a2 + 3,
@@ -465,21 +465,21 @@ Partial Public Class Form31
                                         a2 = a2 + 17
                                         d = d + 1
                                     Else
-                                        If Left(st, 1) = "^" Then '^の時
+                                        If Strings.Left(st, 1) = "^" Then '^の時
                                             g.DrawString("2", fntt, Brushes.Black, xx + a2 + 3, yy)
                                             a2 = a2 + 12
                                             d = d + 1
                                         Else
-                                            If Left(st, 1) = "#" Then '#の時
+                                            If Strings.Left(st, 1) = "#" Then '#の時
                                                 st = st.Remove(0, 1) + " "
                                                 ss1 = st.IndexOf("/")
-                                                ss4 = Left(st, ss1)
+                                                ss4 = Strings.Left(st, ss1)
                                                 ' Same fraction padding as in gyou4: it keeps pace
                                                 ' only while the numerator and denominator together
                                                 ' are at most 11 characters.
                                                 st = st.Remove(0, ss1 + 1) + "   　  "
                                                 ss1 = st.IndexOf("#")
-                                                ss5 = Left(st, ss1)
+                                                ss5 = Strings.Left(st, ss1)
                                                 st = st.Remove(0, ss1) + "    　 "
 
                                                 If ss4 = "0" Then '約分しなくてもよいとき
@@ -578,12 +578,12 @@ Partial Public Class Form31
                                                 End If
 
                                             Else
-                                                g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + a2, yy)
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + a2, yy)
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                     a2 = a2 + 14
                                                     d = d + 1
                                                 Else
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         a2 = a2 + 12
                                                     Else
                                                         a2 = a2 + 28

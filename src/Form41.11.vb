@@ -470,8 +470,8 @@ Partial Public Class Form41
 
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click   'プレビューボタンを押した時の手順
         ' This uses the same close-then-show pattern for the preview windows, and the image is
-        ' assigned to Form42's PictureBox1 on the instance that is shown afterwards.
-        Form42.Close()
+        ' assigned to Form32's PictureBox1 on the instance that is shown afterwards.
+        Form32.Close()
         Form43.Close()
         ' The sheet is 1300 × 1935 px: two columns of three 600 px graphs with 25 px between rows.
         ' The lowest graph ends at 1330 + 600 = 1930.
@@ -515,9 +515,9 @@ Partial Public Class Form41
 
         gc.DrawLine(pen1b, 1300 \ 2, 50, 1300 \ 2, 1935)  'シートの中央に線を引く
 
-        Form42.PictureBox1.Image = canvas
+        Form32.PictureBox1.Image = canvas
 
-        Form42.Show()
+        Form32.Show()
         Form43.Show()
     End Sub
 

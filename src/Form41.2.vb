@@ -29,25 +29,25 @@ Partial Public Class Form41
         ' pass draws one token and ends by dropping st's first character. Spans that use up more
         ' characters append spaces so later passes still have a character to remove.
         For i As Integer = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then   '小文字の場合
-                gc.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + Leftm, yy - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then   '小文字の場合
+                gc.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + Leftm, yy - 6)
                 ' Lowercase letters use fntcc raised 6 px. m and w take 22 px and other letters 15
                 ' px, each counting one unit.
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     Leftm = Leftm + 22
                 Else
                     Leftm = Leftm + 15
                 End If
                 PRlenb = PRlenb + 1
-            ElseIf Left(st, 1) = "~" Then        '~の処理
+            ElseIf Strings.Left(st, 1) = "~" Then        '~の処理
                 gc.DrawString("3", fntt, Brushes.Black, xx + Leftm + 3, yy)
                 Leftm = Leftm + 12
                 PRlenb = PRlenb + 1
-            ElseIf Left(st, 1) = "&" Then        'ルートの処理
+            ElseIf Strings.Left(st, 1) = "&" Then        'ルートの処理
                 st = st.Remove(0, 1) & "   "
                 ' The closing & must be present; with none, IndexOf gives -1 and Left throws.
                 n = st.IndexOf("&")
-                st4 = Left(st, n) : st5 = ""
+                st4 = Strings.Left(st, n) : st5 = ""
                 For s As Integer = 1 To st4.Length + 2 : st5 += " " : Next
                 ' This leaves the closing & at the front for the Remove at the loop end. The 3
                 ' spaces added above plus length+2 more outnumber the length+1 extra characters
@@ -60,19 +60,19 @@ Partial Public Class Form41
                 ' The overline runs from 24 px past the token start to the new Leftm. For "12" it
                 ' spans +24..+56, matching the radicand drawn from +22.
                 gc.DrawLine(pen1b, xx + Leftm - (st4.Length * 16), yy + 1, xx + Leftm, yy + 1)
-            ElseIf Left(st, 1) = "@" Then        'アンダーバーの処理
+            ElseIf Strings.Left(st, 1) = "@" Then        'アンダーバーの処理
                 st = st.Remove(0, 1) & "   "
                 n = st.IndexOf("@")
-                st4 = Left(st, n) : st5 = ""
+                st4 = Strings.Left(st, n) : st5 = ""
                 For s As Integer = 1 To st4.Length + 2 : st5 += " " : Next
                 st = st.Remove(0, n) & st5
                 gc.DrawString(st4, fnt, Brushes.Black, xx + Leftm + 3, yy)
                 Leftm = Leftm + (st4.Length * 16)
                 PRlenb = PRlenb + st4.Length
-            ElseIf Left(st, 1) = "¢" Then        '弧の処理
+            ElseIf Strings.Left(st, 1) = "¢" Then        '弧の処理
                 st = st.Remove(0, 1) & "   "
                 n = st.IndexOf("¢")
-                st4 = Left(st, n) : st5 = ""
+                st4 = Strings.Left(st, n) : st5 = ""
                 For s As Integer = 1 To st4.Length + 2 : st5 += " " : Next
                 st = st.Remove(0, n) & st5
                 gc.DrawString(st4, fnt, Brushes.Black, xx + Leftm + 3, yy)
@@ -89,10 +89,10 @@ Partial Public Class Form41
                     gc.DrawArc(pen1b, xx + Leftm - (st4.Length * 8) - 17, yy - 2, 40, 10, 185, 170)
                 End If
                 '↑
-            ElseIf Left(st, 1) = "£" Then
+            ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) & "   "
                 n = st.IndexOf("£")
-                st4 = Left(st, n) : st5 = ""
+                st4 = Strings.Left(st, n) : st5 = ""
                 For s As Integer = 1 To st4.Length + 2 : st5 += " " : Next
                 st = st.Remove(0, n) & st5
                 gc.DrawString(st4, fnti, Brushes.Black, xx + Leftm + 3, yy)
@@ -114,24 +114,24 @@ Partial Public Class Form41
 
                     '↑
                 End If
-            ElseIf Left(st, 1) = "Æ" Then        '+-の処理
+            ElseIf Strings.Left(st, 1) = "Æ" Then        '+-の処理
                 ' ± is built from a + raised 2 px and a - lowered 8 px in one 17 px cell.
                 gc.DrawString("+", fnt, Brushes.Black, xx + Leftm + 3, yy - 2)
                 gc.DrawString("-", fnt, Brushes.Black, xx + Leftm + 3, yy + 8)
                 Leftm = Leftm + 17
                 PRlenb = PRlenb + 1
-            ElseIf Left(st, 1) = "^" Then        '2乗の処理
+            ElseIf Strings.Left(st, 1) = "^" Then        '2乗の処理
                 gc.DrawString("2", fntt, Brushes.Black, xx + Leftm + 3, yy)
                 Leftm = Leftm + 12
                 PRlenb = PRlenb + 1
-            ElseIf Left(st, 1) = "#" Then        '分数の処理
+            ElseIf Strings.Left(st, 1) = "#" Then        '分数の処理
                 st = st.Remove(0, 1) & " "
-                n = st.IndexOf("/") : moji4 = Left(st, n)
+                n = st.IndexOf("/") : moji4 = Strings.Left(st, n)
                 ' In #num/den#, the numerator ends at the first "/" and the denominator at the
                 ' next "#". Both must exist, or Left gets -1 and throws. The padding added here
                 ' and below is 13 characters, one of them an ideographic space.
                 st = st.Remove(0, n + 1) & "   　  "
-                n1 = st.IndexOf("#") : st4 = Left(st, n1)
+                n1 = st.IndexOf("#") : st4 = Strings.Left(st, n1)
                 st = st.Remove(0, n1) & "    　 "
                 ' A 0 numerator is drawn as a plain 0 and a denominator of 1 as the bare
                 ' numerator, with no bar. The 0 test wins when both hold.
@@ -229,15 +229,15 @@ Partial Public Class Form41
                     End If
                 End If
             Else
-                gc.DrawString(Left(st, 1), fnt, Brushes.Black, xx + Leftm, yy)
+                gc.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + Leftm, yy)
                 ' A character whose LenB equals its Length advances 14 px and counts 1 unit.
                 ' Others advance 28 px (12 for °) and count 2, so PRlenb is measured in
                 ' narrow-character units.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     Leftm = Leftm + 14
                     PRlenb = PRlenb + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         Leftm = Leftm + 12
                     Else
                         Leftm = Leftm + 28
@@ -288,22 +288,22 @@ Partial Public Class Form41
         Dim st4 As String
         Dim st5 As String
         For i As Integer = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g44.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + Leftm, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g44.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + Leftm, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     Leftm = Leftm + 22
                 Else
                     Leftm = Leftm + 15
                 End If
                 PRlenb = PRlenb + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g44.DrawString("3", fntt, Brushes.Black, xx + Leftm + 3, yy)
                 Leftm = Leftm + 12
                 PRlenb = PRlenb + 1
-            ElseIf Left(st, 1) = "&" Then 'ルートの処理
+            ElseIf Strings.Left(st, 1) = "&" Then 'ルートの処理
                 st = st.Remove(0, 1) & "   "
                 n = st.IndexOf("&")
-                st4 = Left(st, n) : st5 = ""
+                st4 = Strings.Left(st, n) : st5 = ""
                 For s As Integer = 1 To st4.Length + 2 : st5 += " " : Next
                 st = st.Remove(0, n) & st5
                 g44.DrawString("√", fnt, Brushes.Black, xx + Leftm + 3, yy)
@@ -311,20 +311,20 @@ Partial Public Class Form41
                 Leftm = Leftm + (st4.Length * 16) + 24
                 PRlenb = PRlenb + st4.Length + 1
                 g44.DrawLine(pen1b, xx + Leftm - (st4.Length * 16), yy + 1, xx + Leftm, yy + 1)
-            ElseIf Left(st, 1) = "@" Then 'アンダーバーの処理
+            ElseIf Strings.Left(st, 1) = "@" Then 'アンダーバーの処理
                 st = st.Remove(0, 1) & "   "
                 n = st.IndexOf("@")
-                st4 = Left(st, n) : st5 = ""
+                st4 = Strings.Left(st, n) : st5 = ""
                 For s As Integer = 1 To st4.Length + 2 : st5 += " " : Next
                 st = st.Remove(0, n) & st5
                 g44.DrawString(st4, fnt, Brushes.Black, xx + Leftm + 3, yy)
                 Leftm = Leftm + (st4.Length * 16)
                 PRlenb = PRlenb + st4.Length
 
-            ElseIf Left(st, 1) = "¢" Then '弧の処理
+            ElseIf Strings.Left(st, 1) = "¢" Then '弧の処理
                 st = st.Remove(0, 1) & "   "
                 n = st.IndexOf("¢")
-                st4 = Left(st, n) : st5 = ""
+                st4 = Strings.Left(st, n) : st5 = ""
                 For s As Integer = 1 To st4.Length + 2 : st5 += " " : Next
                 st = st.Remove(0, n) & st5
                 g44.DrawString(st4, fnt, Brushes.Black, xx + Leftm + 3, yy)
@@ -338,10 +338,10 @@ Partial Public Class Form41
                 End If
                 '↑
 
-            ElseIf Left(st, 1) = "£" Then
+            ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) & "   "
                 n = st.IndexOf("£")
-                st4 = Left(st, n) : st5 = ""
+                st4 = Strings.Left(st, n) : st5 = ""
                 For s As Integer = 1 To st4.Length + 2 : st5 += " " : Next
                 st = st.Remove(0, n) & st5
                 g44.DrawString(st4, fnti, Brushes.Black, xx + Leftm + 3, yy)
@@ -358,20 +358,20 @@ Partial Public Class Form41
 
                     '↑
                 End If
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g44.DrawString("+", fnt, Brushes.Black, xx + Leftm + 3, yy - 2)
                 g44.DrawString("-", fnt, Brushes.Black, xx + Leftm + 3, yy + 8)
                 Leftm = Leftm + 17
                 PRlenb = PRlenb + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g44.DrawString("2", fntt, Brushes.Black, xx + Leftm + 3, yy)
                 Leftm = Leftm + 12
                 PRlenb = PRlenb + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) & " "
-                n = st.IndexOf("/") : moji4 = Left(st, n)
+                n = st.IndexOf("/") : moji4 = Strings.Left(st, n)
                 st = st.Remove(0, n + 1) & "   　  "
-                n1 = st.IndexOf("#") : st4 = Left(st, n1)
+                n1 = st.IndexOf("#") : st4 = Strings.Left(st, n1)
                 st = st.Remove(0, n1) & "    　 "
                 If moji4 = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, xx + Leftm, yy)
@@ -453,12 +453,12 @@ Partial Public Class Form41
                     End If
                 End If
             Else
-                g44.DrawString(Left(st, 1), fnt, Brushes.Black, xx + Leftm, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g44.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + Leftm, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     Leftm = Leftm + 14
                     PRlenb = PRlenb + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         Leftm = Leftm + 12
                     Else
                         Leftm = Leftm + 28

@@ -32,9 +32,9 @@ Partial Public Class Form41
         For i = 1 To st.Length()
             ' Lowercase letters are drawn in fntcc, 6 px higher than other text. m and w advance
             ' 22 px, other letters 15, and each counts one unit.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g4.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + lsl, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g4.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + lsl, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     lsl = lsl + 22
                 Else
                     lsl = lsl + 15
@@ -43,19 +43,19 @@ Partial Public Class Form41
             Else
                 ' ~ draws a superscript 3 and ^ further down a superscript 2, both in fntt. Each
                 ' advances 12 px and counts one unit.
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     g4.DrawString("3", fntt, Brushes.Black, xx + lsl + 3, yy)
                     lsl = lsl + 12
                     lrr = lrr + 1
                 Else
-                    If Left(st, 1) = "&" Then
+                    If Strings.Left(st, 1) = "&" Then
                         ' A closing & is required. Without one, IndexOf returns -1 and Left throws
                         ' ArgumentException. The three spaces added here plus the st1.Length + 2
                         ' added below cover the st1.Length + 1 extra characters this pass
                         ' consumes.
                         st = st.Remove(0, 1) + "   "
                         k1 = st.IndexOf("&")
-                        st1 = Left(st, k1)
+                        st1 = Strings.Left(st, k1)
                         st2 = ""
                         For k2 = 1 To st1.Length + 2
                             st2 = st2 + " "
@@ -72,10 +72,10 @@ Partial Public Class Form41
                     Else
                         ' The content is drawn as one string at 16 px per character, one unit per
                         ' character.
-                        If Left(st, 1) = "@" Then
+                        If Strings.Left(st, 1) = "@" Then
                             st = st.Remove(0, 1) + "   "
                             k1 = st.IndexOf("@")
-                            st1 = Left(st, k1)
+                            st1 = Strings.Left(st, k1)
                             st2 = ""
                             For k2 = 1 To st1.Length + 2
                                 st2 = st2 + " "
@@ -85,10 +85,10 @@ Partial Public Class Form41
                             lsl = lsl + st1.Length * 16
                             lrr = lrr + st1.Length
                         Else
-                            If Left(st, 1) = "¢" Then
+                            If Strings.Left(st, 1) = "¢" Then
                                 st = st.Remove(0, 1) + "   "
                                 k1 = st.IndexOf("¢")
-                                st1 = Left(st, k1)
+                                st1 = Strings.Left(st, k1)
                                 st2 = ""
                                 For k2 = 1 To st1.Length + 2
                                     st2 = st2 + " "
@@ -108,10 +108,10 @@ Partial Public Class Form41
                                     g4.DrawArc(pen1b, xx + lsl - st1.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                                 End If
                             Else
-                                If Left(st, 1) = "£" Then
+                                If Strings.Left(st, 1) = "£" Then
                                     st = st.Remove(0, 1) + "   "
                                     k1 = st.IndexOf("£")
-                                    st1 = Left(st, k1)
+                                    st1 = Strings.Left(st, k1)
                                     st2 = ""
                                     For k2 = 1 To st1.Length + 2
                                         st2 = st2 + " "
@@ -136,18 +136,18 @@ Partial Public Class Form41
                                     End If
                                 Else
                                     ' Drawn as a + over a -, advancing 17 px as one unit.
-                                    If Left(st, 1) = "Æ" Then
+                                    If Strings.Left(st, 1) = "Æ" Then
                                         g4.DrawString("+", fnt, Brushes.Black, xx + lsl + 3, yy - 2)
                                         g4.DrawString("-", fnt, Brushes.Black, xx + lsl + 3, yy + 8)
                                         lsl = lsl + 17
                                         lrr = lrr + 1
                                     Else
-                                        If Left(st, 1) = "^" Then
+                                        If Strings.Left(st, 1) = "^" Then
                                             g4.DrawString("2", fntt, Brushes.Black, xx + lsl + 3, yy)
                                             lsl = lsl + 12
                                             lrr = lrr + 1
                                         Else
-                                            If Left(st, 1) = "#" Then
+                                            If Strings.Left(st, 1) = "#" Then
                                                 ' This expects #numerator/denominator#, with the
                                                 ' slash before the closing #. If either is missing,
                                                 ' IndexOf returns -1 and Left throws. The padding
@@ -155,10 +155,10 @@ Partial Public Class Form41
                                                 ' fraction's length.
                                                 st = st.Remove(0, 1) + " "
                                                 k1 = st.IndexOf("/")
-                                                st1 = Left(st, k1)
+                                                st1 = Strings.Left(st, k1)
                                                 st = st.Remove(0, k1 + 1) + "   　  "
                                                 k1 = st.IndexOf("#")
-                                                st2 = Left(st, k1)
+                                                st2 = Strings.Left(st, k1)
                                                 st = st.Remove(0, k1) + "    　 "
                                                 ' A zero numerator is drawn as a single 0, and the
                                                 ' denominator is not drawn.
@@ -268,14 +268,14 @@ Partial Public Class Form41
                                                 ' Any other character counts one unit and 14 px when
                                                 ' its length equals LenB. Otherwise it counts two
                                                 ' units and 28 px, except ° which advances 12 px.
-                                                g4.DrawString(Left(st, 1), fnt, Brushes.Black, xx + lsl, yy)
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                g4.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + lsl, yy)
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
 
                                                     lsl = lsl + 14
                                                     lrr = lrr + 1
                                                 Else
                                                     'グラムで文字幅を調節するとマシになる
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         lsl = lsl + 12
                                                     Else
                                                         lsl = lsl + 28
@@ -346,24 +346,24 @@ Partial Public Class Form41
         lsl = 0
         lrr = 0
         For i = 1 To st.Length()
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + lsl, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + lsl, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     lsl = lsl + 22
                 Else
                     lsl = lsl + 15
                 End If
                 lrr = lrr + 1
             Else
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     g.DrawString("3", fntt, Brushes.Black, xx + lsl + 3, yy)
                     lsl = lsl + 12
                     lrr = lrr + 1
                 Else
-                    If Left(st, 1) = "&" Then
+                    If Strings.Left(st, 1) = "&" Then
                         st = st.Remove(0, 1) + "   "
                         k1 = st.IndexOf("&")
-                        st1 = Left(st, k1)
+                        st1 = Strings.Left(st, k1)
                         st2 = ""
                         For k2 = 1 To st1.Length + 2
                             st2 = st2 + " "
@@ -375,10 +375,10 @@ Partial Public Class Form41
                         lrr = lrr + st1.Length + 1
                         g.DrawLine(pen1b, xx + lsl - st1.Length * 16, yy + 1, xx + lsl, yy + 1)
                     Else
-                        If Left(st, 1) = "@" Then
+                        If Strings.Left(st, 1) = "@" Then
                             st = st.Remove(0, 1) + "   "
                             k1 = st.IndexOf("@")
-                            st1 = Left(st, k1)
+                            st1 = Strings.Left(st, k1)
                             st2 = ""
                             For k2 = 1 To st1.Length + 2
                                 st2 = st2 + " "
@@ -388,10 +388,10 @@ Partial Public Class Form41
                             lsl = lsl + st1.Length * 16
                             lrr = lrr + st1.Length
                         Else
-                            If Left(st, 1) = "¢" Then
+                            If Strings.Left(st, 1) = "¢" Then
                                 st = st.Remove(0, 1) + "   "
                                 k1 = st.IndexOf("¢")
-                                st1 = Left(st, k1)
+                                st1 = Strings.Left(st, k1)
                                 st2 = ""
                                 For k2 = 1 To st1.Length + 2
                                     st2 = st2 + " "
@@ -406,10 +406,10 @@ Partial Public Class Form41
                                     g.DrawArc(pen1b, xx + lsl - st1.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                                 End If
                             Else
-                                If Left(st, 1) = "£" Then
+                                If Strings.Left(st, 1) = "£" Then
                                     st = st.Remove(0, 1) + "   "
                                     k1 = st.IndexOf("£")
-                                    st1 = Left(st, k1)
+                                    st1 = Strings.Left(st, k1)
                                     st2 = ""
                                     For k2 = 1 To st1.Length + 2
                                         st2 = st2 + " "
@@ -424,24 +424,24 @@ Partial Public Class Form41
                                         lrr = lrr + (LenB(st1) - st1.Length) + (st1.Length - (LenB(st1) - st1.Length)) / 2
                                     End If
                                 Else
-                                    If Left(st, 1) = "Æ" Then
+                                    If Strings.Left(st, 1) = "Æ" Then
                                         g.DrawString("+", fnt, Brushes.Black, xx + lsl + 3, yy - 2)
                                         g.DrawString("-", fnt, Brushes.Black, xx + lsl + 3, yy + 8)
                                         lsl = lsl + 17
                                         lrr = lrr + 1
                                     Else
-                                        If Left(st, 1) = "^" Then
+                                        If Strings.Left(st, 1) = "^" Then
                                             g.DrawString("2", fntt, Brushes.Black, xx + lsl + 3, yy)
                                             lsl = lsl + 12
                                             lrr = lrr + 1
                                         Else
-                                            If Left(st, 1) = "#" Then
+                                            If Strings.Left(st, 1) = "#" Then
                                                 st = st.Remove(0, 1) + " "
                                                 k1 = st.IndexOf("/")
-                                                st1 = Left(st, k1)
+                                                st1 = Strings.Left(st, k1)
                                                 st = st.Remove(0, k1 + 1) + "   　  "
                                                 k1 = st.IndexOf("#")
-                                                st2 = Left(st, k1)
+                                                st2 = Strings.Left(st, k1)
                                                 st = st.Remove(0, k1) + "    　 "
                                                 If st1 = "0" Then
                                                     g.DrawString("0", fnt, Brushes.Black, xx + lsl, yy)
@@ -520,14 +520,14 @@ Partial Public Class Form41
                                                     End If
                                                 End If
                                             Else
-                                                g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + lsl, yy)
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + lsl, yy)
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
 
                                                     lsl = lsl + 14
                                                     lrr = lrr + 1
                                                 Else
                                                     'グラムで文字幅を調節するとマシになる
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         lsl = lsl + 12
                                                     Else
                                                         lsl = lsl + 28

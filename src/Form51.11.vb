@@ -627,7 +627,7 @@ Partial Public Class Form51
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
 
 
-        比例反比例.Form52.Close()
+        比例反比例.Form32.Close()
         比例反比例.Form53.Close()
 
         gc.FillRectangle(Brushes.White, 0, 0, 1300, 1935)
@@ -653,8 +653,8 @@ Partial Public Class Form51
         gc.DrawImage(img, 675, d1, 600, 600)
         gc.DrawLine(pen1b, 650, 0, 650, 1935)
 
-        比例反比例.Form52.PictureBox1.Image = canvas
-        比例反比例.Form52.Show()
+        比例反比例.Form32.PictureBox1.Image = canvas
+        比例反比例.Form32.Show()
         比例反比例.Form53.Show()
 
 
@@ -664,7 +664,7 @@ Partial Public Class Form51
     ''' Closes the related forms so they do not outlive this one.
     ''' </summary>
     Private Sub Form41_Closed(sender As Object, e As EventArgs) Handles MyBase.Closed
-        比例反比例.Form52.Close()
+        比例反比例.Form32.Close()
         比例反比例.Form53.Close()
         比例反比例.Form54.Close()
         比例反比例.Form55.Close()

@@ -27,26 +27,26 @@ Partial Public Class Form51
         For i = 1 To st.Length
 
             ' Lower-case letters use fntcc, raised 6 px. "m" and "w" get 22 px instead of 15.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                gc.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + ix, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                gc.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + ix, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ix = ix + 22
                 Else
                     ix = ix + 15
                 End If
                 iy = iy + 1
 
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 gc.DrawString("3", fntt, Brushes.Black, xx + ix + 3, yy)
                 ix = ix + 12
                 iy = iy + 1
 
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 ' The segment is written "&text&". co is the text between the markers, found after
                 ' the opening marker is dropped.
                 st = st.Remove(0, 1) & "   "
                 il = st.IndexOf("&")
-                co = Left(st, il)
+                co = Strings.Left(st, il)
                 ato = ""
 
                 For j = 1 To co.Length + 2
@@ -65,10 +65,10 @@ Partial Public Class Form51
                 gc.DrawLine(pen1b, xx + ix - co.Length * 16, yy + 1, xx + ix, yy + 1)
 
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 il = st.IndexOf("@")
-                co = Left(st, il)
+                co = Strings.Left(st, il)
                 ato = ""
 
                 For j = 1 To co.Length + 2
@@ -81,11 +81,11 @@ Partial Public Class Form51
                 iy = iy + co.Length
 
 
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
 
                 st = st.Remove(0, 1) & "   "
                 il = st.IndexOf("¢")
-                co = Left(st, il)
+                co = Strings.Left(st, il)
                 ato = ""
 
                 For j = 1 To co.Length + 2
@@ -106,12 +106,12 @@ Partial Public Class Form51
                     gc.DrawArc(pen1b, xx + ix - co.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                 End If
 
-            ElseIf Left(st, 1) = "£" Then
+            ElseIf Strings.Left(st, 1) = "£" Then
 
                 st = st.Remove(0, 1) & "   "
                 il = st.IndexOf("£")
 
-                co = Left(st, il)
+                co = Strings.Left(st, il)
                 ato = ""
 
                 For j = 1 To co.Length + 2
@@ -132,31 +132,31 @@ Partial Public Class Form51
                     iy = iy + (LenB(co) - co.Length) + (co.Length - (LenB(co) - co.Length)) / 2
                 End If
 
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' The "+" and "-" are stacked 10 px apart in one 17 px cell.
                 gc.DrawString("+", fnt, Brushes.Black, xx + ix + 3, yy - 2)
                 gc.DrawString("-", fnt, Brushes.Black, xx + ix + 3, yy + 8)
                 ix = ix + 17
                 iy = iy + 1
 
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 ' The "^" and "~" markers draw a raised 2 or 3 in the small font fntt.
                 gc.DrawString("2", fntt, Brushes.Black, xx + ix + 3, yy)
                 ix = ix + 12
                 iy = iy + 1
 
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
 
                 ' A fraction is written "#oh/co#": oh goes above the bar and co below it. Both
                 ' halves are padded after they are removed so the loop still has characters to
                 ' read.
                 st = st.Remove(0, 1) & " "
                 il = st.IndexOf("/")
-                oh = Left(st, il)
+                oh = Strings.Left(st, il)
 
                 st = st.Remove(0, il + 1) & "   　  "
                 il = st.IndexOf("#")
-                co = Left(st, il)
+                co = Strings.Left(st, il)
                 st = st.Remove(0, il) & "    　 "
 
                 ' A zero value or a bottom of "1" is drawn inline as plain text, with no bar.
@@ -266,16 +266,16 @@ Partial Public Class Form51
                 End If
 
             Else
-                gc.DrawString(Left(st, 1), fnt, Brushes.Black, xx + ix, yy)
+                gc.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + ix, yy)
 
                 ' Glyphs whose LenB equals their length take 14 px and one unit. Others take 28 px
                 ' and two units, except "°" at 12 px.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     ix = ix + 14
                     iy = iy + 1
 
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         ix = ix + 12
                     Else
                         ix = ix + 28
@@ -330,24 +330,24 @@ Partial Public Class Form51
 
         For i = 1 To st.Length
 
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g44.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + ix, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g44.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + ix, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ix = ix + 22
                 Else
                     ix = ix + 15
                 End If
                 iy = iy + 1
 
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g44.DrawString("3", fntt, Brushes.Black, xx + ix + 3, yy)
                 ix = ix + 12
                 iy = iy + 1
 
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) & "   "
                 il = st.IndexOf("&")
-                co = Left(st, il)
+                co = Strings.Left(st, il)
                 ato = ""
 
                 For j = 1 To co.Length + 2
@@ -362,10 +362,10 @@ Partial Public Class Form51
                 g44.DrawLine(pen1b, xx + ix - co.Length * 16, yy + 1, xx + ix, yy + 1)
 
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 il = st.IndexOf("@")
-                co = Left(st, il)
+                co = Strings.Left(st, il)
                 ato = ""
 
                 For j = 1 To co.Length + 2
@@ -378,11 +378,11 @@ Partial Public Class Form51
                 iy = iy + co.Length
 
 
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
 
                 st = st.Remove(0, 1) & "   "
                 il = st.IndexOf("¢")
-                co = Left(st, il)
+                co = Strings.Left(st, il)
                 ato = ""
 
                 For j = 1 To co.Length + 2
@@ -400,12 +400,12 @@ Partial Public Class Form51
                     g44.DrawArc(pen1b, xx + ix - co.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                 End If
 
-            ElseIf Left(st, 1) = "£" Then
+            ElseIf Strings.Left(st, 1) = "£" Then
 
                 st = st.Remove(0, 1) & "   "
                 il = st.IndexOf("£")
 
-                co = Left(st, il)
+                co = Strings.Left(st, il)
                 ato = ""
 
                 For j = 1 To co.Length + 2
@@ -422,26 +422,26 @@ Partial Public Class Form51
                     iy = iy + (LenB(co) - co.Length) + (co.Length - (LenB(co) - co.Length)) / 2
                 End If
 
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g44.DrawString("+", fnt, Brushes.Black, xx + ix + 3, yy - 2)
                 g44.DrawString("-", fnt, Brushes.Black, xx + ix + 3, yy + 8)
                 ix = ix + 17
                 iy = iy + 1
 
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g44.DrawString("2", fntt, Brushes.Black, xx + ix + 3, yy)
                 ix = ix + 12
                 iy = iy + 1
 
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
 
                 st = st.Remove(0, 1) & " "
                 il = st.IndexOf("/")
-                oh = Left(st, il)
+                oh = Strings.Left(st, il)
 
                 st = st.Remove(0, il + 1) & "   　  "
                 il = st.IndexOf("#")
-                co = Left(st, il)
+                co = Strings.Left(st, il)
                 st = st.Remove(0, il) & "    　 "
 
                 If oh = "0" Then        '大分子が0の時
@@ -537,14 +537,14 @@ Partial Public Class Form51
                 End If
 
             Else
-                g44.DrawString(Left(st, 1), fnt, Brushes.Black, xx + ix, yy)
+                g44.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + ix, yy)
 
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     ix = ix + 14
                     iy = iy + 1
 
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         ix = ix + 12
                     Else
                         ix = ix + 28

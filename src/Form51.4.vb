@@ -40,29 +40,29 @@ Partial Public Class Form51
         ' long as the passes left. On an empty st, Remove(0, 1) would throw. The extra spaces are
         ' drawn after the real text as ordinary characters, and they still count toward wrapping.
         For jj = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then '''アルファベット大小
-                pg.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + littou, yy - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then '''アルファベット大小
+                pg.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + littou, yy - 6)
 
                 ' m and w get 22 px and other letters 15 px. Letters are drawn in fntcc, 6 px
                 ' higher.
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     littou += 22
                 Else
                     littou += 15
                 End If
                 kotsuu += 1
             Else
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     pg.DrawString("3", fntt, Brushes.Black, xx + littou + 3, yy)
                     littou += 12
                     kotsuu += 1
                 Else
-                    If Left(st, 1) = "&" Then
+                    If Strings.Left(st, 1) = "&" Then
                         ' Removes the opening marker. After this, rue holds the run's text and st
                         ' starts with the closing marker, which the end-of-loop removal drops.
                         st = st.Remove(0, 1) & "   "
                         i2 = st.IndexOf("&")
-                        rue = Left(st, i2)
+                        rue = Strings.Left(st, i2)
                         Sien = ""
                         For i4 = 1 To rue.Length + 2
                             Sien += " "
@@ -78,10 +78,10 @@ Partial Public Class Form51
                         kotsuu += rue.Length + 1
                         pg.DrawLine(pen1b, xx + littou - rue.Length * 16, yy + 1, xx + littou, yy + 1)
                     Else
-                        If Left(st, 1) = "@" Then
+                        If Strings.Left(st, 1) = "@" Then
                             st = st.Remove(0, 1) & "   "
                             i2 = st.IndexOf("@")
-                            rue = Left(st, i2)
+                            rue = Strings.Left(st, i2)
                             Sien = ""
                             For i4 = 1 To rue.Length + 2
                                 Sien += " "
@@ -91,10 +91,10 @@ Partial Public Class Form51
                             littou += rue.Length * 16
                             kotsuu += rue.Length
                         Else
-                            If Left(st, 1) = "¢" Then
+                            If Strings.Left(st, 1) = "¢" Then
                                 st = st.Remove(0, 1) & "   "
                                 i2 = st.IndexOf("¢")
-                                rue = Left(st, i2)
+                                rue = Strings.Left(st, i2)
                                 Sien = ""
                                 For i4 = 1 To rue.Length + 2
                                     Sien += " "
@@ -114,10 +114,10 @@ Partial Public Class Form51
                                     pg.DrawArc(pen1b, xx + littou - rue.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                                 End If
                             Else
-                                If Left(st, 1) = "£" Then
+                                If Strings.Left(st, 1) = "£" Then
                                     st = st.Remove(0, 1) & "   "
                                     i2 = st.IndexOf("£")
-                                    rue = Left(st, i2)
+                                    rue = Strings.Left(st, i2)
                                     Sien = ""
                                     For i4 = 1 To rue.Length + 2
                                         Sien += " "
@@ -138,7 +138,7 @@ Partial Public Class Form51
                                         kotsuu = kotsuu + (LenB(rue) - rue.Length) + (rue.Length - (LenB(rue) - rue.Length)) / 2
                                     End If
                                 Else
-                                    If Left(st, 1) = "Æ" Then
+                                    If Strings.Left(st, 1) = "Æ" Then
                                         ' "+" above and "-" 10 px lower at the same x stack into
                                         ' one plus-minus sign.
                                         pg.DrawString("+", fnt, Brushes.Black, xx + littou + 3, yy - 2)
@@ -146,12 +146,12 @@ Partial Public Class Form51
                                         littou += 17
                                         kotsuu += 1
                                     Else
-                                        If Left(st, 1) = "^" Then
+                                        If Strings.Left(st, 1) = "^" Then
                                             pg.DrawString("2", fntt, Brushes.Black, xx + littou + 3, yy)
                                             littou += 12
                                             kotsuu += 1
                                         Else
-                                            If Left(st, 1) = "#" Then ''''分数
+                                            If Strings.Left(st, 1) = "#" Then ''''分数
                                                 ' The padding here and after the numerator and
                                                 ' denominator keeps st longer than the passes left.
                                                 ' kengo is the numerator text and Sien the
@@ -159,11 +159,11 @@ Partial Public Class Form51
                                                 ' closing "#", which the end-of-loop removal drops.
                                                 st = st.Remove(0, 1) & " "
                                                 i2 = st.IndexOf("/")
-                                                kengo = Left(st, i2)
-                                                st = st.Remove(0, i2 + 1) & "   " & Chr(12288) & "  "
+                                                kengo = Strings.Left(st, i2)
+                                                st = st.Remove(0, i2 + 1) & "   " & ChrW(12288) & "  "
                                                 i2 = st.IndexOf("#")
-                                                Sien = Left(st, i2)
-                                                st = st.Remove(0, i2) & "    " & Chr(12288) & " "
+                                                Sien = Strings.Left(st, i2)
+                                                st = st.Remove(0, i2) & "    " & ChrW(12288) & " "
                                                 ' A zero numerator is drawn as a plain 0. A
                                                 ' denominator of 1 is drawn as the numerator alone,
                                                 ' with no bar.
@@ -260,16 +260,16 @@ Partial Public Class Form51
                                                     End If
                                                 End If
                                             Else
-                                                pg.DrawString(Left(st, 1), fnt, Brushes.Black, xx + littou, yy)
+                                                pg.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + littou, yy)
                                                 ' A character whose Length equals LenB is treated as
                                                 ' narrow: 14 px and one unit. Any other character
                                                 ' takes 28 px and two units. The exception is °,
                                                 ' which advances 12 px but still counts two units.
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                     littou += 14
                                                     kotsuu += 1
                                                 Else
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         littou += 12
                                                     Else
                                                         littou += 28
@@ -334,24 +334,24 @@ Partial Public Class Form51
         kotsuu = 0 ' 行数
         Dim jj As Integer
         For jj = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then '''アルファベット大小
-                g3.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + littou, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then '''アルファベット大小
+                g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + littou, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     littou += 22
                 Else
                     littou += 15
                 End If
                 kotsuu += 1
             Else
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     g3.DrawString("3", fntt, Brushes.Black, xx + littou + 3, yy)
                     littou += 12
                     kotsuu += 1
                 Else
-                    If Left(st, 1) = "&" Then
+                    If Strings.Left(st, 1) = "&" Then
                         st = st.Remove(0, 1) & "   "
                         i2 = st.IndexOf("&")
-                        rue = Left(st, i2)
+                        rue = Strings.Left(st, i2)
                         Sien = ""
                         For i4 = 1 To rue.Length + 2
                             Sien += " "
@@ -363,10 +363,10 @@ Partial Public Class Form51
                         kotsuu += rue.Length + 1
                         g3.DrawLine(pen1b, xx + littou - rue.Length * 16, yy + 1, xx + littou, yy + 1)
                     Else
-                        If Left(st, 1) = "@" Then
+                        If Strings.Left(st, 1) = "@" Then
                             st = st.Remove(0, 1) & "   "
                             i2 = st.IndexOf("@")
-                            rue = Left(st, i2)
+                            rue = Strings.Left(st, i2)
                             Sien = ""
                             For i4 = 1 To rue.Length + 2
                                 Sien += " "
@@ -376,10 +376,10 @@ Partial Public Class Form51
                             littou += rue.Length * 16
                             kotsuu += rue.Length
                         Else
-                            If Left(st, 1) = "¢" Then
+                            If Strings.Left(st, 1) = "¢" Then
                                 st = st.Remove(0, 1) & "   "
                                 i2 = st.IndexOf("¢")
-                                rue = Left(st, i2)
+                                rue = Strings.Left(st, i2)
                                 Sien = ""
                                 For i4 = 1 To rue.Length + 2
                                     Sien += " "
@@ -392,25 +392,25 @@ Partial Public Class Form51
                                 ' Always the 24 px arc, whatever the label's length.
                                 g3.DrawArc(pen1b, xx + littou - rue.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                             Else
-                                If Left(st, 1) = "Æ" Then
+                                If Strings.Left(st, 1) = "Æ" Then
                                     g3.DrawString("+", fnt, Brushes.Black, xx + littou + 3, yy - 2)
                                     g3.DrawString("-", fnt, Brushes.Black, xx + littou + 3, yy + 8)
                                     littou += 17
                                     kotsuu += 1
                                 Else
-                                    If Left(st, 1) = "^" Then
+                                    If Strings.Left(st, 1) = "^" Then
                                         g3.DrawString("2", fntt, Brushes.Black, xx + littou + 3, yy)
                                         littou += 12
                                         kotsuu += 1
                                     Else
-                                        If Left(st, 1) = "#" Then ''''分数
+                                        If Strings.Left(st, 1) = "#" Then ''''分数
                                             st = st.Remove(0, 1) & " "
                                             i2 = st.IndexOf("/")
-                                            kengo = Left(st, i2)
-                                            st = st.Remove(0, i2 + 1) & "   " & Chr(12288) & "  "
+                                            kengo = Strings.Left(st, i2)
+                                            st = st.Remove(0, i2 + 1) & "   " & ChrW(12288) & "  "
                                             i2 = st.IndexOf("#")
-                                            Sien = Left(st, i2)
-                                            st = st.Remove(0, i2) & "    " & Chr(12288) & " "
+                                            Sien = Strings.Left(st, i2)
+                                            st = st.Remove(0, i2) & "    " & ChrW(12288) & " "
                                             If kengo = "0" Then
                                                 g3.DrawString("0", fnt, Brushes.Black, xx + littou, yy)
                                                 littou += 15
@@ -500,12 +500,12 @@ Partial Public Class Form51
                                                 End If
                                             End If
                                         Else
-                                            g3.DrawString(Left(st, 1), fnt, Brushes.Black, xx + littou, yy)
-                                            If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                            g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + littou, yy)
+                                            If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                 littou += 14
                                                 kotsuu += 1
                                             Else
-                                                If Left(st, 1) = "°" Then
+                                                If Strings.Left(st, 1) = "°" Then
                                                     littou += 12
                                                 Else
                                                     littou += 28

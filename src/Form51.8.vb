@@ -354,7 +354,7 @@ Partial Public Class Form51
         Dim ttx, tty As Integer
         Dim cx, cy As Integer
         Dim kyori, lspace, mspace, sspace As Integer
-        Senlonghyouji = New Integer(2) {}
+        Dim ireturn(2) As Integer
 
         cx = (ax + bx) / 2
         cy = (ay + by) / 2
@@ -387,8 +387,9 @@ Partial Public Class Form51
 
         ttx = (o3x + o2x) / 2
         tty = (o3y + o2y) / 2
-        Senlonghyouji(1) = ttx
-        Senlonghyouji(2) = tty
+        ireturn(1) = ttx
+        ireturn(2) = tty
+        Return ireturn
 
 
     End Function
@@ -401,7 +402,7 @@ Partial Public Class Form51
         Dim ttx, tty As Integer
         Dim cx, cy As Integer
         Dim kyori, lspace, mspace, sspace As Integer
-        Senhyouji = New Integer(2) {}
+        Dim ireturn(2) As Integer
 
         cx = (ax + bx) / 2
         cy = (ay + by) / 2
@@ -435,8 +436,9 @@ Partial Public Class Form51
 
         ttx = (o3x + o2x) / 2
         tty = (o3y + o2y) / 2
-        Senhyouji(1) = ttx
-        Senhyouji(2) = tty
+        ireturn(1) = ttx
+        ireturn(2) = tty
+        Return ireturn
 
     End Function
     ''' <summary>
@@ -447,7 +449,7 @@ Partial Public Class Form51
         Dim rad As Single
         Dim x As Integer, y As Integer
         Dim a1 As Integer, b1 As Integer
-        Tenkaiten = New Integer(2) {}
+        Dim ireturn(2) As Integer
 
         rad = (an / 180) * PI
 
@@ -455,15 +457,16 @@ Partial Public Class Form51
         b1 = yy - cy
         x = CInt(cx + a1 * Cos(rad) - b1 * Sin(rad))
         y = CInt(cy + a1 * Sin(rad) + b1 * Cos(rad))
-        Tenkaiten(1) = x
-        Tenkaiten(2) = y
+        ireturn(1) = x
+        ireturn(2) = y
+        Return ireturn
 
     End Function
     Function Kouten(x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer, x3 As Integer, y3 As Integer, x4 As Integer, y4 As Integer) As Integer()
         Dim px, py As Integer
         Dim bunsi, bunbo As Integer
         Dim flag As Boolean
-        Kouten = New Integer(2) {}
+        Dim ireturn(2) As Integer
         flag = False
         If flag = True Then
             bunbo = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
@@ -492,7 +495,8 @@ Partial Public Class Form51
             py = CInt(bunsi / bunbo)
 
         End If
-        Kouten(1) = px : Kouten(2) = py
+        ireturn(1) = px : ireturn(2) = py
+        Return ireturn
     End Function
     ''' <summary>
     ''' Draws two 16 px bars 6 px apart at the middle of the segment, turned by an + 90 so they

@@ -496,7 +496,7 @@ Partial Public Class Form61
         ' Fill in the blanks of the table where y is inversely proportional to x, express y in
         ' terms of x, and draw the graph.
         Dim sss As String = "　yはxに反比例している表の空欄を埋め，yをxの式で表しグラフを書きなさい。"
-        gyou2(0, 0, "６．", 5)
+        gyou2(0, 0, "５．", 5)
         gyou2(20, 0, sss, 20)
     End Sub
 

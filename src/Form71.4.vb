@@ -27,26 +27,26 @@ Partial Public Class Form71
         ' spaces so st never runs empty before the last pass. Those spaces are drawn as blanks and
         ' still count toward wrapping.
         For j = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, j) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, j) <= "z" Then
                 ' Lowercase letters use fntcc raised 6 px. "m" and "w" take 22 px instead of 15.
-                pg.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + tx, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                pg.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + tx, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     tx += 22 '見た目変数   
                 Else
                     tx += 15 '見た目変数   
                 End If
                 i += 1 '字数を数える 
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 pg.DrawString("3", fntt, Brushes.Black, xx + tx + 3, yy)
                 tx += 12 '見た目変数   
                 i += 1 '字数を数える
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) + "   "
                 ' The closing marker is required, or IndexOf gives -1 and Left throws. Removing ix
                 ' characters leaves the closing marker at the front, where the final Remove drops
                 ' it.
                 ix = st.IndexOf("&")
-                m2 = Left(st, ix)
+                m2 = Strings.Left(st, ix)
                 m3 = ""
                 For k As Integer = 1 To m2.Length + 2
                     m3 = m3 + " "
@@ -59,10 +59,10 @@ Partial Public Class Form71
                 ' The overbar covers only the radicand. For "12", tx grows by 2*16+24 = 56 and the
                 ' bar spans the last 32 px.
                 pg.DrawLine(pen1b, xx + tx - m2.Length * 16, yy + 1, xx + tx, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) + "   "
                 ix = st.IndexOf("@")
-                m2 = Left(st, ix)
+                m2 = Strings.Left(st, ix)
                 m3 = ""
                 For k As Integer = 1 To m2.Length + 2
                     m3 = m3 + " "
@@ -71,10 +71,10 @@ Partial Public Class Form71
                 pg.DrawString(m2, fnt, Brushes.Black, xx + tx + 3, yy)
                 tx += m2.Length * 16 '見た目変数     
                 i += m2.Length '字数を数える 
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) + "   "
                 ix = st.IndexOf("¢")
-                m2 = Left(st, ix)
+                m2 = Strings.Left(st, ix)
                 m3 = ""
                 For k As Integer = 1 To m2.Length + 2
                     m3 = m3 + " "
@@ -91,10 +91,10 @@ Partial Public Class Form71
                 Else
                     pg.DrawArc(pen1b, xx + tx - m2.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                 End If
-            ElseIf Left(st, 1) = "£" Then
+            ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) + "   "
                 ix = st.IndexOf("£")
-                m2 = Left(st, ix)
+                m2 = Strings.Left(st, ix)
                 m3 = ""
                 For k As Integer = 1 To m2.Length + 2
                     m3 = m3 + " "
@@ -112,26 +112,26 @@ Partial Public Class Form71
                     ' when stored back into the Integer i.
                     i += (LenB(m2) - m2.Length) + (m2.Length - (LenB(m2) - m2.Length)) / 2 '字数を数える 
                 End If
-            ElseIf Left(st, 1) = "Æ" Then   '整理
+            ElseIf Strings.Left(st, 1) = "Æ" Then   '整理
                 ' The ± is built by drawing a "-" 10 px below a "+".
                 pg.DrawString("+", fnt, Brushes.Black, xx + tx + 3, yy - 2)
                 pg.DrawString("-", fnt, Brushes.Black, xx + tx + 3, yy + 8)
                 tx += 17
                 i += 1
-            ElseIf Left(st, 1) = "^" Then   '整理
+            ElseIf Strings.Left(st, 1) = "^" Then   '整理
                 pg.DrawString("2", fntt, Brushes.Black, xx + tx + 3, yy)
                 tx += 12
                 i += 1
 
-            ElseIf Left(st, 1) = "#" Then   '分数
+            ElseIf Strings.Left(st, 1) = "#" Then   '分数
                 ' The expected form is "#numerator/denominator#". Both the "/" and the closing "#"
                 ' must be present, or Left throws on -1.
                 st = st.Remove(0, 1) + " "
                 ix = st.IndexOf("/")
-                m1 = Left(st, ix)
+                m1 = Strings.Left(st, ix)
                 st = st.Remove(0, ix + 1) + "   　  "
                 ix = st.IndexOf("#")
-                m2 = Left(st, ix)
+                m2 = Strings.Left(st, ix)
                 st = st.Remove(0, ix) + "    　 "
                 ' This test comes first, so "#0/5#" prints a bare 0 even though the denominator is
                 ' not 1.
@@ -221,14 +221,14 @@ Partial Public Class Form71
                     i += m1.ToString.Length + 1
                 End If
             Else
-                pg.DrawString(Left(st, 1), fnt, Brushes.Black, xx + tx, yy)
+                pg.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + tx, yy)
                 ' Characters whose Length equals LenB advance 14 px and count 1. The rest advance
                 ' 28 px and count 2, except "°", which advances only 12 px but still counts 2.
-                If (Left(st, 1)).Length = LenB(Left(st, 1)) Then
+                If (Strings.Left(st, 1)).Length = LenB(Strings.Left(st, 1)) Then
                     tx += 14 '見た目変数   
                     i += 1 '字数を数える 
                 Else '  種類記号の加算
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         tx += 12 '見た目変数   
                     Else
                         tx += 28 '見た目変数    
@@ -278,22 +278,22 @@ Partial Public Class Form71
         i = 0 '字数  
 
         For j = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, j) <= "z" Then
-                g3.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + tx, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, j) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + tx, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     tx += 22 '見た目変数   
                 Else
                     tx += 15 '見た目変数   
                 End If
                 i += 1 '字数を数える 
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fntt, Brushes.Black, xx + tx + 3, yy)
                 tx += 12 '見た目変数   
                 i += 1 '字数を数える 
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) + "   "
                 ix = st.IndexOf("&")
-                m2 = Left(st, ix)
+                m2 = Strings.Left(st, ix)
                 m3 = ""
                 For k As Integer = 1 To m2.Length + 2
                     m3 = m3 + " "
@@ -304,10 +304,10 @@ Partial Public Class Form71
                 tx += m2.Length * 16 + 24 '見た目変数     
                 i += m2.Length + 1 '字数を数える   
                 g3.DrawLine(pen1b, xx + tx - m2.Length * 16, yy + 1, xx + tx, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) + "   "
                 ix = st.IndexOf("@")
-                m2 = Left(st, ix)
+                m2 = Strings.Left(st, ix)
                 m3 = ""
                 For k As Integer = 1 To m2.Length + 2
                     m3 = m3 + " "
@@ -316,10 +316,10 @@ Partial Public Class Form71
                 g3.DrawString(m2, fnt, Brushes.Black, xx + tx + 3, yy)
                 tx += m2.Length * 16 '見た目変数     
                 i += m2.Length '字数を数える 
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) + "   "
                 ix = st.IndexOf("¢")
-                m2 = Left(st, ix)
+                m2 = Strings.Left(st, ix)
                 m3 = ""
                 For k As Integer = 1 To m2.Length + 2
                     m3 = m3 + " "
@@ -329,23 +329,23 @@ Partial Public Class Form71
                 tx += m2.Length * 16 '見た目変数     
                 i += m2.Length '字数を数える     
                 g3.DrawArc(pen1b, xx + tx - m2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
-            ElseIf Left(st, 1) = "Æ" Then   '整理
+            ElseIf Strings.Left(st, 1) = "Æ" Then   '整理
                 g3.DrawString("+", fnt, Brushes.Black, xx + tx + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + tx + 3, yy + 8)
                 tx += 17
                 i += 1
-            ElseIf Left(st, 1) = "^" Then   '整理
+            ElseIf Strings.Left(st, 1) = "^" Then   '整理
                 g3.DrawString("2", fntt, Brushes.Black, xx + tx + 3, yy)
                 tx += 12
                 i += 1
 
-            ElseIf Left(st, 1) = "#" Then   '分数
+            ElseIf Strings.Left(st, 1) = "#" Then   '分数
                 st = st.Remove(0, 1) + " "
                 ix = st.IndexOf("/")
-                m1 = Left(st, ix)
+                m1 = Strings.Left(st, ix)
                 st = st.Remove(0, ix + 1) + "   　  "
                 ix = st.IndexOf("#")
-                m2 = Left(st, ix)
+                m2 = Strings.Left(st, ix)
                 st = st.Remove(0, ix) + "    　 "
                 If m1 = "0" Then   '0
                     g3.DrawString("0", fnt, Brushes.Black, xx + tx, yy)
@@ -424,12 +424,12 @@ Partial Public Class Form71
                     i += m1.ToString.Length + 1
                 End If
             Else
-                g3.DrawString(Left(st, 1), fnt, Brushes.Black, xx + tx, yy)
-                If (Left(st, 1)).Length = LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + tx, yy)
+                If (Strings.Left(st, 1)).Length = LenB(Strings.Left(st, 1)) Then
                     tx += 14 '見た目変数   
                     i += 1 '字数を数える 
                 Else '  種類記号の加算
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         tx += 12 '見た目変数   
                     Else
                         tx += 28 '見た目変数    

@@ -2,8 +2,6 @@ Imports System.Drawing.Drawing2D
 Partial Public Class Form81
     Inherits System.Windows.Forms.Form
 
-    Dim gc2 As Graphics
-    Dim g2 As Graphics
 
     ''' <summary>
     ''' Same drawing as rkaku3, but on g4.

@@ -1,8 +1,6 @@
 Partial Public Class Form81
     Inherits System.Windows.Forms.Form
 
-    Dim gc3 As Graphics
-    Dim gc4 As Graphics
 
     ''' <summary>
     ''' Builds question 3: a blank grid and value table, a random y=(a/b)x limited to an x interval,

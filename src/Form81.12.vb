@@ -3,8 +3,6 @@ Imports System.Drawing.Drawing2D
 Partial Public Class Form81
     Inherits System.Windows.Forms.Form
 
-    Private gc5 As Graphics
-    Private gc6 As Graphics
 
     ''' <summary>
     ''' Builds problem 5: a blank grid and x/y table for pupils, an answer graph, the problem text

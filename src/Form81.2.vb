@@ -1,7 +1,6 @@
 Partial Public Class Form81
     Inherits System.Windows.Forms.Form
 
-    Dim g44 As Graphics
 
     Sub gyouc(xx As Integer, yy As Integer, st As String, su As Integer)
         Dim tb As Integer = 40 '行の間隔

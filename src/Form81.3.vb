@@ -6,8 +6,6 @@ Partial Public Class Form81
     ''' g is the surface for gyou2 and g4 the surface for gyou4. Both, and the fonts and pen below,
     ''' must be set before either routine runs.
     ''' </summary>
-    Dim g As Graphics
-    Dim g4 As Graphics
 
     ''' <summary>
     ''' gyou4 lays out st on g4 starting at (xx, yy), wrapping after su units per line. Lowercase
@@ -34,25 +32,25 @@ Partial Public Class Form81
         ' nothing.
         For i = 1 To renzoku
             '　文字数分
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 ' Lowercase letters use fntcc, raised 6 px. "m" and "w" take 22 px and the others
                 ' 15.
-                g4.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + yy2, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                g4.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + yy2, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     yy2 = yy2 + 22
                 Else
                     yy2 += 15
                 End If
                 su2 += 1
             Else
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     ' "~" draws a small 3 (cube) and "^" a small 2 (square) in fntt, each taking
                     ' 12 px and one unit.
                     g4.DrawString("3", fntt, Brushes.Black, xx + yy2 + 3, yy)
                     yy2 = yy2 + 12
                     su2 += 1
                 Else
-                    If Left(st, 1) = "&" Then '開平
+                    If Strings.Left(st, 1) = "&" Then '開平
                         ' The closing marker must follow. Without it IndexOf gives -1 and Left
                         ' raises an exception. The three spaces appended before the search, plus
                         ' rr below, keep st long enough for the fixed loop count. The segment "&"
@@ -61,7 +59,7 @@ Partial Public Class Form81
                         ' pass.
                         st = st.Remove(0, 1) + "   "
                         kuisaki = st.IndexOf("&")
-                        sisiki = Left(st, kuisaki)
+                        sisiki = Strings.Left(st, kuisaki)
                         rr = ""
                         For ii = 1 To sisiki.Length + 2
                             rr += " "
@@ -77,10 +75,10 @@ Partial Public Class Form81
                         su2 = su2 + sisiki.Length + 1
                         g4.DrawLine(pen1b, xx + yy2 - sisiki.Length * 16, yy + 1, xx + yy2, yy + 1)
                     Else
-                        If Left(st, 1) = "@" Then 'オーバーライン
+                        If Strings.Left(st, 1) = "@" Then 'オーバーライン
                             st = st.Remove(0, 1) + "   "
                             kuisaki = st.IndexOf("@")
-                            sisiki = Left(st, kuisaki)
+                            sisiki = Strings.Left(st, kuisaki)
                             rr = ""
                             For ii = 1 To sisiki.Length + 2
                                 rr += " "
@@ -90,10 +88,10 @@ Partial Public Class Form81
                             yy2 = yy2 + sisiki.Length * 16
                             su2 = su2 + sisiki.Length
                         Else
-                            If Left(st, 1) = "¢" Then 'アンダーライン
+                            If Strings.Left(st, 1) = "¢" Then 'アンダーライン
                                 st = st.Remove(0, 1) + "   "
                                 kuisaki = st.IndexOf("¢")
-                                sisiki = Left(st, kuisaki)
+                                sisiki = Strings.Left(st, kuisaki)
                                 rr = ""
                                 For ii = 1 To sisiki.Length + 2
                                     rr += " "
@@ -113,10 +111,10 @@ Partial Public Class Form81
                                 End If
                             Else
 
-                                If Left(st, 1) = "£" Then '2段式　
+                                If Strings.Left(st, 1) = "£" Then '2段式　
                                     st = st.Remove(0, 1) + "   "
                                     kuisaki = st.IndexOf("£")
-                                    sisiki = Left(st, kuisaki)
+                                    sisiki = Strings.Left(st, kuisaki)
                                     rr = ""
                                     For ii = 1 To sisiki.Length + 2
                                         rr += " "
@@ -139,7 +137,7 @@ Partial Public Class Form81
                                         su2 = su2 + (LenB(sisiki) - sisiki.Length) + (sisiki.Length - (LenB(sisiki) - sisiki.Length)) / 2
                                     End If
                                 Else
-                                    If Left(st, 1) = "Æ" Then '±
+                                    If Strings.Left(st, 1) = "Æ" Then '±
                                         ' Æ draws "+" above "-", 10 px apart, as one 17 px wide
                                         ' plus-minus sign counting one unit.
                                         g4.DrawString("+", fnt, Brushes.Black, xx + yy2 + 3, yy - 2) '12-2
@@ -147,15 +145,15 @@ Partial Public Class Form81
                                         yy2 = yy2 + 17
                                         su2 = su2 + 1
                                     Else
-                                        If Left(st, 1) = "^" Then 'べき乗
+                                        If Strings.Left(st, 1) = "^" Then 'べき乗
                                             g4.DrawString("2", fntt, Brushes.Black, xx + yy2 + 3, yy)
                                             yy2 = yy2 + 12
                                             su2 = su2 + 1
                                         Else
-                                            If Left(st, 1) = "#" Then
+                                            If Strings.Left(st, 1) = "#" Then
                                                 st = st.Remove(0, 1) + " "
                                                 kuisaki = st.IndexOf("/")
-                                                fraction = Left(st, kuisaki)
+                                                fraction = Strings.Left(st, kuisaki)
                                                 ' The numerator and "/" are removed here. The six
                                                 ' added characters, including the ideographic space
                                                 ' U+3000, stand in for the characters this pass uses
@@ -163,7 +161,7 @@ Partial Public Class Form81
                                                 st = st.Remove(0, kuisaki + 1) & "   " & ChrW(&H3000) & "  "
 
                                                 kuisaki = st.IndexOf("#")
-                                                sisiki = Left(st, kuisaki)
+                                                sisiki = Strings.Left(st, kuisaki)
                                                 st = st.Remove(0, kuisaki) & "    " & ChrW(&H3000) & " "
                                                 ' A zero numerator is drawn as a plain "0" with no
                                                 ' bar, and a denominator of "1" shows only the
@@ -272,16 +270,16 @@ Partial Public Class Form81
                                                     End If
                                                 End If
                                             Else
-                                                g4.DrawString(Left(st, 1), fnt, Brushes.Black, xx + yy2, yy)
+                                                g4.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + yy2, yy)
                                                 ' When LenB equals Length, the character takes 14 px
                                                 ' and counts 1 unit. Otherwise "°" takes 12 px and
                                                 ' any other character 28 px, both counting 2 units
                                                 ' toward the line break.
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                     yy2 = yy2 + 14
                                                     su2 = su2 + 1
                                                 Else
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         yy2 = yy2 + 12
                                                     Else '全角
                                                         yy2 = yy2 + 28 ' 28
@@ -342,24 +340,24 @@ Partial Public Class Form81
         renzoku = st.Length
         For i = 1 To renzoku
             '　文字数分
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + yy2, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + yy2, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     yy2 = yy2 + 22
                 Else
                     yy2 += 15
                 End If
                 su2 += 1
             Else
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     g.DrawString("3", fntt, Brushes.Black, xx + yy2 + 3, yy)
                     yy2 = yy2 + 12
                     su2 += 1
                 Else
-                    If Left(st, 1) = "&" Then '開平
+                    If Strings.Left(st, 1) = "&" Then '開平
                         st = st.Remove(0, 1) + "   "
                         kuisaki = st.IndexOf("&")
-                        sisiki = Left(st, kuisaki)
+                        sisiki = Strings.Left(st, kuisaki)
                         rr = ""
                         For ii = 1 To sisiki.Length + 2
                             rr += " "
@@ -371,10 +369,10 @@ Partial Public Class Form81
                         su2 = su2 + sisiki.Length + 1
                         g.DrawLine(pen1b, xx + yy2 - sisiki.Length * 16, yy + 1, xx + yy2, yy + 1)
                     Else
-                        If Left(st, 1) = "@" Then 'オーバーライン
+                        If Strings.Left(st, 1) = "@" Then 'オーバーライン
                             st = st.Remove(0, 1) + "   "
                             kuisaki = st.IndexOf("@")
-                            sisiki = Left(st, kuisaki)
+                            sisiki = Strings.Left(st, kuisaki)
                             rr = ""
                             For ii = 1 To sisiki.Length + 2
                                 rr += " "
@@ -384,10 +382,10 @@ Partial Public Class Form81
                             yy2 = yy2 + sisiki.Length * 16
                             su2 = su2 + sisiki.Length
                         Else
-                            If Left(st, 1) = "¢" Then 'アンダーライン
+                            If Strings.Left(st, 1) = "¢" Then 'アンダーライン
                                 st = st.Remove(0, 1) + "   "
                                 kuisaki = st.IndexOf("¢")
-                                sisiki = Left(st, kuisaki)
+                                sisiki = Strings.Left(st, kuisaki)
                                 rr = ""
                                 For ii = 1 To sisiki.Length + 2
                                     rr += " "
@@ -403,10 +401,10 @@ Partial Public Class Form81
                                 End If
                             Else
 
-                                If Left(st, 1) = "£" Then '2段式　
+                                If Strings.Left(st, 1) = "£" Then '2段式　
                                     st = st.Remove(0, 1) + "   "
                                     kuisaki = st.IndexOf("£")
-                                    sisiki = Left(st, kuisaki)
+                                    sisiki = Strings.Left(st, kuisaki)
                                     rr = ""
                                     For ii = 1 To sisiki.Length + 2
                                         rr += " "
@@ -421,25 +419,25 @@ Partial Public Class Form81
                                         su2 = su2 + (LenB(sisiki) - sisiki.Length) + (sisiki.Length - (LenB(sisiki) - sisiki.Length)) / 2
                                     End If
                                 Else
-                                    If Left(st, 1) = "Æ" Then '±
+                                    If Strings.Left(st, 1) = "Æ" Then '±
                                         g.DrawString("+", fnt, Brushes.Black, xx + yy2 + 3, yy - 2) '12-2
                                         g.DrawString("-", fnt, Brushes.Black, xx + yy2 + 3, yy + 8) '12+8
                                         yy2 = yy2 + 17
                                         su2 = su2 + 1
                                     Else
-                                        If Left(st, 1) = "^" Then 'べき乗
+                                        If Strings.Left(st, 1) = "^" Then 'べき乗
                                             g.DrawString("2", fntt, Brushes.Black, xx + yy2 + 3, yy)
                                             yy2 = yy2 + 12
                                             su2 = su2 + 1
                                         Else
-                                            If Left(st, 1) = "#" Then
+                                            If Strings.Left(st, 1) = "#" Then
                                                 st = st.Remove(0, 1) + " "
                                                 kuisaki = st.IndexOf("/")
-                                                fraction = Left(st, kuisaki)
+                                                fraction = Strings.Left(st, kuisaki)
                                                 st = st.Remove(0, kuisaki + 1) & "   " & ChrW(&H3000) & "  "
 
                                                 kuisaki = st.IndexOf("#")
-                                                sisiki = Left(st, kuisaki)
+                                                sisiki = Strings.Left(st, kuisaki)
                                                 st = st.Remove(0, kuisaki) & "    " & ChrW(&H3000) & " "
                                                 If fraction = "0" Then
                                                     g.DrawString("0", fnt, Brushes.Black, xx + yy2, yy)
@@ -519,12 +517,12 @@ Partial Public Class Form81
                                                     End If
                                                 End If
                                             Else
-                                                g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + yy2, yy)
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + yy2, yy)
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                     yy2 = yy2 + 14
                                                     su2 = su2 + 1
                                                 Else
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         yy2 = yy2 + 12
                                                     Else '全角
                                                         yy2 = yy2 + 28 ' 28

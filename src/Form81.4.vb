@@ -1,8 +1,6 @@
 Partial Public Class Form81
     Inherits Form
 
-    Dim g3 As Graphics
-    Dim pg As Graphics
 
     Public Sub gyou2pg(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         Dim lst, rst As String

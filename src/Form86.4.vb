@@ -18,19 +18,19 @@ Partial Public Class Form86
         lenn = 0   '' 長さ
         For al As Integer = 1 To st.Length
             ' Lowercase letters use fntcc, raised 6 px. m and w take 22 px and the rest 15.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                Call pg.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + retu, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                Call pg.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + retu, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     retu = retu + 22
                 Else
                     retu = retu + 15
                 End If
                 lenn += 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 Call pg.DrawString("3", fntt, Brushes.Black, xx + retu + 3, yy)
                 retu = retu + 12
                 lenn += 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 ' Delimited tokens (&…&, @…@, ¢…¢, £…£) are used up in one pass, but the For count
                 ' was fixed from the starting length. The spaces added here and below keep st long
                 ' enough for the later Remove(0, 1) calls, which throw on an empty string. The
@@ -38,7 +38,7 @@ Partial Public Class Form86
                 ' throws.
                 st = st.Remove(0, 1) & "   "
                 mozi = st.IndexOf("&")
-                nx = Left(st, mozi)
+                nx = Strings.Left(st, mozi)
                 bx = ""
                 For i = 1 To nx.Length + 2
                     bx = bx & " "
@@ -51,10 +51,10 @@ Partial Public Class Form86
                 retu = retu + nx.Length * 16 + 24
                 lenn = lenn + nx.Length + 1
                 Call pg.DrawLine(pen1b, xx + retu - nx.Length * 16, yy + 1, xx + retu, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 mozi = st.IndexOf("@")
-                nx = Left(st, mozi)
+                nx = Strings.Left(st, mozi)
                 bx = ""
                 For i = 1 To nx.Length + 2
                     bx = bx & " "
@@ -63,10 +63,10 @@ Partial Public Class Form86
                 Call pg.DrawString(nx, fnt, Brushes.Black, xx + retu + 3, yy)
                 retu = retu + nx.Length * 16
                 lenn = lenn + nx.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 mozi = st.IndexOf("¢")
-                nx = Left(st, mozi)
+                nx = Strings.Left(st, mozi)
                 bx = ""
                 For i = 1 To nx.Length + 2
                     bx = bx & " "
@@ -82,10 +82,10 @@ Partial Public Class Form86
                 Else
                     Call pg.DrawArc(pen1b, xx + retu - nx.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                 End If
-            ElseIf Left(st, 1) = "£" Then
+            ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) & "   "
                 mozi = st.IndexOf("£")
-                nx = Left(st, mozi)
+                nx = Strings.Left(st, mozi)
                 bx = ""
                 For i = 1 To nx.Length + 2
                     bx = bx & " "
@@ -102,25 +102,25 @@ Partial Public Class Form86
                     retu = retu + (LenB(nx) - nx.Length) * 32 + (nx.Length - (LenB(nx) - nx.Length)) * 14
                     lenn = lenn + (LenB(nx) - nx.Length) + (nx.Length - (LenB(nx) - nx.Length)) / 2
                 End If
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 Call pg.DrawString("+", fnt, Brushes.Black, xx + retu + 3, yy - 2)
                 Call pg.DrawString("-", fnt, Brushes.Black, xx + retu + 3, yy + 8)
                 retu = retu + 17
                 lenn = lenn + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 Call pg.DrawString("2", fntt, Brushes.Black, xx + retu + 3, yy)
                 retu = retu + 12
                 lenn = lenn + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 ' Fraction token "#num/den#" needs a "/" and then a closing "#", or Left gets -1
                 ' and throws. The first "/" in the rest of st is used, even one past the closing
                 ' "#".
                 st = st.Remove(0, 1) & " "
                 mozi = st.IndexOf("/")
-                nx = Left(st, mozi)
+                nx = Strings.Left(st, mozi)
                 st = st.Remove(0, mozi + 1) & "   　  "
                 mozi = st.IndexOf("#")
-                ny = Left(st, mozi)
+                ny = Strings.Left(st, mozi)
                 st = st.Remove(0, mozi) & "    　 "
                 ' A "0" numerator prints a bare 0. A "1" denominator prints the numerator alone,
                 ' with no bar.
@@ -201,15 +201,15 @@ Partial Public Class Form86
                     lenn = lenn + nx.ToString.Length + 1
                 End If
             Else
-                Call pg.DrawString(Left(st, 1), fnt, Brushes.Black, xx + retu, yy)
+                Call pg.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + retu, yy)
                 ' lenn counts half-width units, 1 for a narrow character and 2 for a wide one,
                 ' which is why the wrap test uses su * 2. Among wide characters, ° advances only
                 ' 12 px.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then  '' 半角かどうかの判定
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then  '' 半角かどうかの判定
                     retu = retu + 14
                     lenn = lenn + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         retu = retu + 12
                     Else
                         retu = retu + 28
@@ -250,22 +250,22 @@ Partial Public Class Form86
         retu = 0  '' 横(列)の大きさ
         lenn = 0   '' 長さ
         For al As Integer = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                Call g3.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + retu, yy - 6)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                Call g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + retu, yy - 6)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     retu = retu + 22
                 Else
                     retu = retu + 15
                 End If
                 lenn += 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 Call g3.DrawString("3", fntt, Brushes.Black, xx + retu + 3, yy)
                 retu = retu + 12
                 lenn += 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) & "   "
                 mozi = st.IndexOf("&")
-                nx = Left(st, mozi)
+                nx = Strings.Left(st, mozi)
                 bx = ""
                 For i = 1 To nx.Length + 2
                     bx = bx & " "
@@ -276,10 +276,10 @@ Partial Public Class Form86
                 retu = retu + nx.Length * 16 + 24
                 lenn = lenn + nx.Length + 1
                 Call g3.DrawLine(pen1b, xx + retu - nx.Length * 16, yy + 1, xx + retu, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 mozi = st.IndexOf("@")
-                nx = Left(st, mozi)
+                nx = Strings.Left(st, mozi)
                 bx = ""
                 For i = 1 To nx.Length + 2
                     bx = bx & " "
@@ -288,10 +288,10 @@ Partial Public Class Form86
                 Call g3.DrawString(nx, fnt, Brushes.Black, xx + retu + 3, yy)
                 retu = retu + nx.Length * 16
                 lenn = lenn + nx.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 mozi = st.IndexOf("¢")
-                nx = Left(st, mozi)
+                nx = Strings.Left(st, mozi)
                 bx = ""
                 For i = 1 To nx.Length + 2
                     bx = bx & " "
@@ -301,22 +301,22 @@ Partial Public Class Form86
                 retu = retu + nx.Length * 16
                 lenn = lenn + nx.Length
                 Call g3.DrawArc(pen1b, xx + retu - nx.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 Call g3.DrawString("+", fnt, Brushes.Black, xx + retu + 3, yy - 2)
                 Call g3.DrawString("-", fnt, Brushes.Black, xx + retu + 3, yy + 8)
                 retu = retu + 17
                 lenn = lenn + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 Call g3.DrawString("2", fntt, Brushes.Black, xx + retu + 3, yy)
                 retu = retu + 12
                 lenn = lenn + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) & " "
                 mozi = st.IndexOf("/")
-                nx = Left(st, mozi)
+                nx = Strings.Left(st, mozi)
                 st = st.Remove(0, mozi + 1) & "   　  "
                 mozi = st.IndexOf("#")
-                ny = Left(st, mozi)
+                ny = Strings.Left(st, mozi)
                 st = st.Remove(0, mozi) & "    　 "
                 If nx = "0" Then
                     Call g3.DrawString("0", fnt, Brushes.Black, xx + retu, yy)
@@ -390,12 +390,12 @@ Partial Public Class Form86
                     lenn = lenn + nx.ToString.Length + 1
                 End If
             Else
-                Call g3.DrawString(Left(st, 1), fnt, Brushes.Black, xx + retu, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then  '' 半角かどうかの判定
+                Call g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + retu, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then  '' 半角かどうかの判定
                     retu = retu + 14
                     lenn = lenn + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         retu = retu + 12
                     Else
                         retu = retu + 28

@@ -172,20 +172,20 @@ Public Class Form88
         moji = 0
 
         For i = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, x, number - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, x, number - 6)
                 x = x + 15
                 moji = moji + 1
             Else
-                If Left(st, 1) = "^" Then
+                If Strings.Left(st, 1) = "^" Then
                     g.DrawString("2", fntt, Brushes.Black, x + 3, number)
                     x = x + 12
                     moji = moji + 1
                 Else
-                    g.DrawString(Left(st, 1), fnt, Brushes.Black, x, number)
+                    g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, x, number)
                     ' A character that is one byte in Shift_JIS is taken as half width (15 px, 1
                     ' unit). Any other character is taken as full width (28 px, 2 units).
-                    If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                    If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                         x = x + 15
                         moji = moji + 1
                     Else
@@ -228,24 +228,24 @@ Public Class Form88
         ' as many spaces. Without that padding, the Remove at the end of a pass would run past the
         ' end of the string. The padding spaces are drawn as blanks.
         For i = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + number, yy - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + number, yy - 6)
                 number = number + 15
                 moji = moji + 1
             Else
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     g.DrawString("3", fntt, Brushes.Black, xx + number + 3, yy)
                     number = number + 12
                     moji = moji + 1
                 Else
-                    If Left(st, 1) = "@" Then
+                    If Strings.Left(st, 1) = "@" Then
                         ' Markup @text@ draws text as it is. Example: "@ab@rest" becomes "@rest"
                         ' plus padding here, and the Remove at the end of this pass drops that
                         ' closing @. A missing closing @ makes IndexOf return -1, and Left then
                         ' fails.
                         st = st.Remove(0, 1) + "   "
                         hon = st.IndexOf("@")
-                        jou = Left(st, hon)
+                        jou = Strings.Left(st, hon)
                         shita = ""
                         For j = 1 To jou.Length + 2
                             shita += " "
@@ -255,27 +255,27 @@ Public Class Form88
                         number = number + jou.Length * 16
                         moji = moji + jou.Length
                     Else
-                        If Left(st, 1) = "&" Then
+                        If Strings.Left(st, 1) = "&" Then
                             g.DrawString("+", fnt, Brushes.Black, xx + number + 3, yy - 2)
                             g.DrawString("-", fnt, Brushes.Black, xx + number + 3, yy + 8)
                             number = number + 17
                             moji = moji + 1
                         Else
-                            If Left(st, 1) = "^" Then
+                            If Strings.Left(st, 1) = "^" Then
                                 g.DrawString("2", fntt, Brushes.Black, xx + number + 3, yy)
                                 number = number + 12
                                 moji = moji + 1
                             Else
-                                If Left(st, 1) = "#" Then
+                                If Strings.Left(st, 1) = "#" Then
                                     ' Markup #numerator/denominator#. The numerator is drawn 12 px
                                     ' above the line, the denominator 11 px below and the bar 13
                                     ' px below. Both the / and the closing # must be present.
                                     st = st.Remove(0, 1) + " "
                                     hon = st.IndexOf("/")
-                                    syo = Left(st, hon)
+                                    syo = Strings.Left(st, hon)
                                     st = st.Remove(0, hon + 1) + "   　  "
                                     hon = st.IndexOf("#")
-                                    bu = Left(st, hon)
+                                    bu = Strings.Left(st, hon)
                                     st = st.Remove(0, hon) + "    　 "
                                     ' A numerator of "0" prints a single 0 with no bar, whatever
                                     ' the denominator. A denominator of exactly "1" prints the
@@ -315,8 +315,8 @@ Public Class Form88
                                         End If
                                     End If
                                 Else
-                                    g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + number, yy)
-                                    If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                    g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + number, yy)
+                                    If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                         number = number + 15
                                         moji = moji + 1
                                     Else
@@ -365,20 +365,20 @@ Public Class Form88
         moji = 0
 
         For i = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g3.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + number, yy - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + number, yy - 6)
                 number = number + 15
                 moji = moji + 1
             Else
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     g3.DrawString("3", fntt, Brushes.Black, xx + number + 3, yy)
                     number = number + 12
                     moji = moji + 1
                 Else
-                    If Left(st, 1) = "@" Then
+                    If Strings.Left(st, 1) = "@" Then
                         st = st.Remove(0, 1) + "   "
                         hon = st.IndexOf("@")
-                        jou = Left(st, hon)
+                        jou = Strings.Left(st, hon)
                         shita = ""
                         For j = 1 To jou.Length + 2
                             shita += " "
@@ -388,24 +388,24 @@ Public Class Form88
                         number = number + jou.Length * 16
                         moji = moji + jou.Length
                     Else
-                        If Left(st, 1) = "&" Then
+                        If Strings.Left(st, 1) = "&" Then
                             g3.DrawString("+", fnt, Brushes.Black, xx + number + 3, yy - 2)
                             g3.DrawString("-", fnt, Brushes.Black, xx + number + 3, yy + 8)
                             number = number + 17
                             moji = moji + 1
                         Else
-                            If Left(st, 1) = "^" Then
+                            If Strings.Left(st, 1) = "^" Then
                                 g3.DrawString("2", fntt, Brushes.Black, xx + number + 3, yy)
                                 number = number + 12
                                 moji = moji + 1
                             Else
-                                If Left(st, 1) = "#" Then
+                                If Strings.Left(st, 1) = "#" Then
                                     st = st.Remove(0, 1) + " "
                                     hon = st.IndexOf("/")
-                                    syo = Left(st, hon)
+                                    syo = Strings.Left(st, hon)
                                     st = st.Remove(0, hon + 1) + "   　  "
                                     hon = st.IndexOf("#")
-                                    bu = Left(st, hon)
+                                    bu = Strings.Left(st, hon)
                                     st = st.Remove(0, hon) + "    　 "
                                     If syo = "0" Then
                                         g3.DrawString("0", fnt, Brushes.Black, xx + number, yy)
@@ -437,8 +437,8 @@ Public Class Form88
                                         End If
                                     End If
                                 Else
-                                    g3.DrawString(Left(st, 1), fnt, Brushes.Black, xx + number, yy)
-                                    If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                    g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + number, yy)
+                                    If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                         number = number + 15
                                         moji = moji + 1
                                     Else
@@ -483,17 +483,17 @@ Public Class Form88
         Dim ben, ben2, ben3, ben4, ben5 As Integer
 
         For i = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g2.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + number, yy - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g2.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + number, yy - 6)
                 ' m and w are wide in the italic font, so they advance 22 px instead of 15.
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     number = number + 22
                 Else
                     number = number + 15
                 End If
                 moji = moji + 1
             Else
-                If Left(st, 1) = "~" Then
+                If Strings.Left(st, 1) = "~" Then
                     g2.DrawString("3", fntt, Brushes.Black, xx + number + 3, yy)
                     number = number + 12
                     moji = moji + 1
@@ -501,10 +501,10 @@ Public Class Form88
                     ' &text& is a square root. The radicand is drawn 19 px right of the √ and
                     ' overlined across 16 px per character. The whole root advances 24 px more
                     ' than the radicand alone.
-                    If Left(st, 1) = "&" Then
+                    If Strings.Left(st, 1) = "&" Then
                         st = st.Remove(0, 1) + "   "
                         hon = st.IndexOf("&")
-                        jou = Left(st, hon)
+                        jou = Strings.Left(st, hon)
                         shita = ""
                         For j = 1 To jou.Length + 2
                             shita += " "
@@ -516,10 +516,10 @@ Public Class Form88
                         moji = moji + jou.Length + 1
                         g2.DrawLine(pen1b, xx + number - jou.Length * 16, yy + 1, xx + number, yy + 1)
                     Else
-                        If Left(st, 1) = "@" Then
+                        If Strings.Left(st, 1) = "@" Then
                             st = st.Remove(0, 1) + "   "
                             hon = st.IndexOf("@")
-                            jou = Left(st, hon)
+                            jou = Strings.Left(st, hon)
                             shita = ""
                             For j = 1 To jou.Length + 2
                                 shita += " "
@@ -532,10 +532,10 @@ Public Class Form88
                             ' ¢text¢ draws text under an arc that spans the top of a small ellipse
                             ' from 185 to 355 degrees. The arc is 24 px wide for two characters
                             ' and 40 px otherwise.
-                            If Left(st, 1) = "¢" Then
+                            If Strings.Left(st, 1) = "¢" Then
                                 st = st.Remove(0, 1) + "   "
                                 hon = st.IndexOf("¢")
-                                jou = Left(st, hon)
+                                jou = Strings.Left(st, hon)
                                 shita = ""
                                 For j = 1 To jou.Length + 2
                                     shita += " "
@@ -550,10 +550,10 @@ Public Class Form88
                                     g2.DrawArc(pen1b, xx + number - jou.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
                                 End If
                             Else
-                                If Left(st, 1) = "£" Then
+                                If Strings.Left(st, 1) = "£" Then
                                     st = st.Remove(0, 1) + "   "
                                     hon = st.IndexOf("£")
-                                    jou = Left(st, hon)
+                                    jou = Strings.Left(st, hon)
                                     shita = ""
                                     For j = 1 To jou.Length + 2
                                         shita += " "
@@ -575,24 +575,24 @@ Public Class Form88
                                         moji = moji + (LenB(jou) - jou.Length) + (jou.Length - (LenB(jou) - jou.Length)) / 2
                                     End If
                                 Else
-                                    If Left(st, 1) = "Æ" Then
+                                    If Strings.Left(st, 1) = "Æ" Then
                                         g2.DrawString("+", fnt, Brushes.Black, xx + number + 3, yy - 2)
                                         g2.DrawString("-", fnt, Brushes.Black, xx + number + 3, yy + 8)
                                         number = number + 17
                                         moji = moji + 1
                                     Else
-                                        If Left(st, 1) = "^" Then
+                                        If Strings.Left(st, 1) = "^" Then
                                             g2.DrawString("2", fntt, Brushes.Black, xx + number + 3, yy)
                                             number = number + 12
                                             moji = moji + 1
                                         Else
-                                            If Left(st, 1) = "#" Then
+                                            If Strings.Left(st, 1) = "#" Then
                                                 st = st.Remove(0, 1) + " "
                                                 hon = st.IndexOf("/")
-                                                syo = Left(st, hon)
+                                                syo = Strings.Left(st, hon)
                                                 st = st.Remove(0, hon + 1) + "   　  "
                                                 hon = st.IndexOf("#")
-                                                bu = Left(st, hon)
+                                                bu = Strings.Left(st, hon)
                                                 st = st.Remove(0, hon) + "    　 "
                                                 If syo = "0" Then
                                                     g2.DrawString("0", fnt, Brushes.Black, xx + number, yy)
@@ -687,15 +687,15 @@ Public Class Form88
                                                     End If
                                                 End If
                                             Else
-                                                g2.DrawString(Left(st, 1), fnt, Brushes.Black, xx + number, yy)
-                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                g2.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + number, yy)
+                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                     number = number + 14
                                                     moji = moji + 1
                                                 Else
                                                     ' ° falls in the full-width branch but is narrow, so
                                                     ' it advances only 12 px while still counting as 2
                                                     ' units.
-                                                    If Left(st, 1) = "°" Then
+                                                    If Strings.Left(st, 1) = "°" Then
                                                         number = number + 12
                                                     Else
                                                         number = number + 28

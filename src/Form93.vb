@@ -181,17 +181,17 @@ Public Class Form93
         For j = 1 To st.Length
             ' In this routine i is the vertical offset and yy the width counter. A line breaks
             ' once yy exceeds su*2, one unit later than the >= test in the other routines.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, x, i - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, x, i - 6)
                 x = x + 15
                 yy = yy + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g.DrawString("2", fntt, Brushes.Black, x + 3, i)
                 x = x + 12
                 yy = yy + 1
             Else
-                g.DrawString(Left(st, 1), fnt, Brushes.Black, x, i)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, x, i)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     x = x + 15
                     yy = yy + 1
                 Else
@@ -220,15 +220,15 @@ Public Class Form93
         x = 0
         i = 0
         For n = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + x, yy - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + x, yy - 6)
                 x = x + 15
                 i = i + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + x + 3, yy)
                 x = x + 12
                 i = i + 1
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 Dim co As Integer
                 Dim uuu As Integer
                 Dim vvv As String
@@ -237,7 +237,7 @@ Public Class Form93
                 ' the string outlasts the fixed loop count.
                 st = st.Remove(0, 1) & "   "
                 co = st.IndexOf("@")
-                vvv = Left(st, co)
+                vvv = Strings.Left(st, co)
                 kokka = ""
                 For uuu = 1 To vvv.Length + 2
                     kokka += " "
@@ -247,25 +247,25 @@ Public Class Form93
                 g.DrawString(vvv, fnt, Brushes.Black, xx + x + 3, yy)
                 x = x + vvv.Length * 16
                 i = i + vvv.Length
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 g.DrawString("+", fnt, Brushes.Black, xx + x + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + x + 3, yy + 8)
                 x = x + 17
                 i = i + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g.DrawString("2", fntt, Brushes.Black, xx + x + 3, yy)
                 x = x + 12
                 i = i + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 Dim co As Integer
                 Dim hi1, hi2 As String
                 Dim s1, j As Integer
                 st = st.Remove(0, 1) & " "
                 co = st.IndexOf("/")
-                hi1 = Left(st, co)
+                hi1 = Strings.Left(st, co)
                 st = st.Remove(0, co + 1) & "   　  "
                 co = st.IndexOf("#")
-                hi2 = Left(st, co)
+                hi2 = Strings.Left(st, co)
                 st = st.Remove(0, co) & "    　 "
                 If hi1 = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + x, yy)
@@ -296,8 +296,8 @@ Public Class Form93
                     End If
                 End If
             Else
-                g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + x, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + x, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     x = x + 15
                     i = i + 1
                 Else
@@ -330,15 +330,15 @@ Public Class Form93
         For n = 1 To st.Length
             ' Lowercase ASCII letters are drawn in italic Times New Roman, 6 px higher, so they
             ' line up with the Mincho text. Uppercase letters are not matched here.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g3.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + x, yy - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + x, yy - 6)
                 x = x + 15
                 i = i + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fntt, Brushes.Black, xx + x + 3, yy)
                 x = x + 12
                 i = i + 1
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 Dim co As Integer
                 Dim uuu As Integer
                 Dim vvv As String
@@ -349,7 +349,7 @@ Public Class Form93
                 ' the front for that final Remove to drop.
                 st = st.Remove(0, 1) & "   "
                 co = st.IndexOf("@")
-                vvv = Left(st, co)
+                vvv = Strings.Left(st, co)
                 kokka = ""
                 For uuu = 1 To vvv.Length + 2
                     kokka += " "
@@ -359,16 +359,16 @@ Public Class Form93
                 g3.DrawString(vvv, fnt, Brushes.Black, xx + x + 3, yy)
                 x = x + vvv.Length * 16
                 i = i + vvv.Length
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + x + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + x + 3, yy + 8)
                 x = x + 17
                 i = i + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g3.DrawString("2", fntt, Brushes.Black, xx + x + 3, yy)
                 x = x + 12
                 i = i + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 Dim co As Integer
                 Dim hi1, hi2 As String
                 Dim s1, j As Integer
@@ -376,10 +376,10 @@ Public Class Form93
                 ' closing "#" is missing, IndexOf returns -1 and Left throws.
                 st = st.Remove(0, 1) & " "
                 co = st.IndexOf("/")
-                hi1 = Left(st, co)
+                hi1 = Strings.Left(st, co)
                 st = st.Remove(0, co + 1) & "   　  "
                 co = st.IndexOf("#")
-                hi2 = Left(st, co)
+                hi2 = Strings.Left(st, co)
                 st = st.Remove(0, co) & "    　 "
                 ' A zero numerator prints just "0", and a denominator of 1 prints just the
                 ' numerator. So "#0/5#" shows 0 and "#7/1#" shows 7.
@@ -418,10 +418,10 @@ Public Class Form93
                     End If
                 End If
             Else
-                g3.DrawString(Left(st, 1), fnt, Brushes.Black, xx + x, yy)
+                g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + x, yy)
                 ' LenB equals Length only for characters that are single-byte in Shift_JIS, and
                 ' these advance 15 px. Double-byte (full-width) characters advance 28 px.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     x = x + 15
                     i = i + 1
                 Else
@@ -458,21 +458,21 @@ Public Class Form93
         x = 0
         i = 0
         For n = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g2.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + x, yy - 6)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g2.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + x, yy - 6)
 
                 ' "m" and "w" are wider in the italic font and get 22 px instead of 15.
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     x = x + 22
                 Else
                     x = x + 15
                 End If
                 i = i + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g2.DrawString("3", fntt, Brushes.Black, xx + x + 3, yy)
                 x = x + 12
                 i = i + 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 Dim co As Integer
                 Dim uuu As Integer
                 Dim vvv As String
@@ -481,7 +481,7 @@ Public Class Form93
                 ' over it. The padding keeps the string longer than the remaining loop passes.
                 st = st.Remove(0, 1) & "   "
                 co = st.IndexOf("&")
-                vvv = Left(st, co)
+                vvv = Strings.Left(st, co)
                 kokka = ""
                 For uuu = 1 To vvv.Length + 2
                     kokka += " "
@@ -494,14 +494,14 @@ Public Class Form93
                 x = x + vvv.Length * 16 + 24
                 i = i + vvv.Length + 1
                 g2.DrawLine(pen1b, xx + x - vvv.Length * 16, yy + 1, xx + x, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 Dim co As Integer
                 Dim uuu As Integer
                 Dim vvv As String
                 Dim kokka As String
                 st = st.Remove(0, 1) & "   "
                 co = st.IndexOf("@")
-                vvv = Left(st, co)
+                vvv = Strings.Left(st, co)
                 kokka = ""
                 For uuu = 1 To vvv.Length + 2
                     kokka += " "
@@ -512,14 +512,14 @@ Public Class Form93
                 g2.DrawString(vvv, fnt, Brushes.Black, xx + x + 3, yy)
                 x = x + vvv.Length * 16
                 i = i + vvv.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 Dim co As Integer
                 Dim uuu As Integer
                 Dim vvv As String
                 Dim kokka As String
                 st = st.Remove(0, 1) & "   "
                 co = st.IndexOf("¢")
-                vvv = Left(st, co)
+                vvv = Strings.Left(st, co)
                 kokka = ""
                 For uuu = 1 To vvv.Length + 2
                     kokka += " "
@@ -538,14 +538,14 @@ Public Class Form93
                     g2.DrawArc(pen1b, xx + x - vvv.Length * 8 - 17, yy - 2, 40, 10, 185, 170)
 
                 End If
-            ElseIf Left(st, 1) = "£" Then
+            ElseIf Strings.Left(st, 1) = "£" Then
                 Dim co As Integer
                 Dim uuu As Integer
                 Dim vvv As String
                 Dim kokka As String
                 st = st.Remove(0, 1) & "   "
                 co = st.IndexOf("£")
-                vvv = Left(st, co)
+                vvv = Strings.Left(st, co)
                 kokka = ""
                 For uuu = 1 To vvv.Length + 2
                     kokka += " "
@@ -565,28 +565,28 @@ Public Class Form93
                     x = x + (LenB(vvv) - vvv.Length) * 32 + (vvv.Length - (LenB(vvv) - vvv.Length)) * 14
                     i = i + (LenB(vvv) - vvv.Length) + (vvv.Length - (LenB(vvv) - vvv.Length)) / 2
                 End If
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g2.DrawString("+", fnt, Brushes.Black, xx + x + 3, yy - 2)
                 g2.DrawString("-", fnt, Brushes.Black, xx + x + 3, yy + 8)
                 x = x + 17
                 i = i + 1
 
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g2.DrawString("2", fntt, Brushes.Black, xx + x + 3, yy) '文字描画
                 x = x + 12
                 i = i + 1
 
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 Dim co As Integer
                 Dim hi1, hi2 As String
                 Dim s1, j As Integer
 
                 st = st.Remove(0, 1) & " "
                 co = st.IndexOf("/")
-                hi1 = Left(st, co)
+                hi1 = Strings.Left(st, co)
                 st = st.Remove(0, co + 1) & "   　  "
                 co = st.IndexOf("#")
-                hi2 = Left(st, co)
+                hi2 = Strings.Left(st, co)
                 st = st.Remove(0, co) & "    　 "
                 If hi1 = "0" Then
                     g2.DrawString("0", fnt, Brushes.Black, xx + x, yy)
@@ -674,13 +674,13 @@ Public Class Form93
                     End If
                 End If
             Else
-                g2.DrawString(Left(st, 1), fnt, Brushes.Black, xx + x, yy) '文字描画
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g2.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + x, yy) '文字描画
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     x = x + 14
                     i = i + 1
                 Else
                     ' "°" is double-byte in Shift_JIS but narrow, so it advances only 12 px.
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         x = x + 12
                     Else
                         x = x + 28
