@@ -523,7 +523,7 @@ Partial Public Class Form41
 
     Private Sub Form41_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         Form32.Close()
-        Form33.Close()
+        Form43.Close()
         Form15.Close()
         Form34.Close()
     End Sub
