@@ -26,7 +26,7 @@ Partial Class Form55
         Me.Controls.Add(Me.Label1)
         Me.Name = "Form55"
         Me.Padding = New System.Windows.Forms.Padding(0, 0, 12, 12)
-        Me.Text = "反比例の式"
+        Me.Text = "反比例の変域"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -26,7 +26,7 @@ Partial Class Form56
         Me.Controls.Add(Me.Label1)
         Me.Name = "Form56"
         Me.Padding = New System.Windows.Forms.Padding(0, 0, 12, 12)
-        Me.Text = "反比例の変域"
+        Me.Text = "反比例の式"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
