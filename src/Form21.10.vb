@@ -110,13 +110,9 @@ Partial Public Class Form21
         g3.FillRectangle(Brushes.White, 0, 0, PictureBox3.Width, PictureBox3.Height)
         If monnum > 0 Then g3.DrawString(Mid("１２３４５６", monnum, 1) & "．", fnt, Brushes.Black, 0, 0)
         Select Case monnum
-            Case 1 To 4
-                For i = 1 To 4
+            Case 1 To 5
+                For i = 1 To If(monnum = 5, 5, 4)
                     gyou23(0, i * 40 - 13, "(" & i.ToString & ") " & monkotas(monnum * 4 - 4 + i), 15)
-                Next
-            Case 5
-                For i = 1 To 5
-                    gyou23(0, i * 40 - 13, "(" & i.ToString & ") " & monkotas(16 + i), 15)
                 Next
             Case 6
                 g3.DrawImage(kotacan, 0, 30, 270, 270)
