@@ -430,7 +430,7 @@ Partial Public Class Form86
     Private Sub Form86_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         Form87.Close()
         Form88.Close()
-        Form15.Close()
+        Form54.Close()
         Form34.Close()
         Form14.Close()
     End Sub

@@ -52,6 +52,7 @@ Public Class SectionTests
     <Theory>
     <InlineData(5, "Form51", 2, "Form55", "Form56")>
     <InlineData(2, "Form21", 1, "Form15", "Form34")>
+    <InlineData(9, "Form86", 1, "Form54", "Form34")>
     Sub HintOpensTheWindowsOfTheProblem(menuButton As Integer, name As String, problem As Integer, hint1 As String, hint2 As String)
         Dim f = Open(menuButton, name)
         Click(f, "Button" & problem)
