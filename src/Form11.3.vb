@@ -75,7 +75,7 @@ Partial Public Class Form11
                                 g3.DrawString(st3, fnt, Brushes.Black, xx + x + 3, yy)
                                 x = x + st3.Length * 16
                                 x2 = x2 + st3.Length
-                                g3.DrawArc(pen1b, x - st3.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                g3.DrawArc(pen1b, xx + x - st3.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                             Else
                                 If Strings.Left(st, 1) = "Æ" Then
                                     g3.DrawString("+", fnt, Brushes.Black, xx + x + 3, yy - 2)
@@ -230,9 +230,9 @@ Partial Public Class Form11
         ' B(10,0), C(3,5) give a = 100, AH = 300, H = (3, 0).
         AH = (cy - by) * (ay - by) * (ax - bx) + ((ay - by) ^ 2) * bx + ((ax - bx) ^ 2) * cx
         x(1) = AH / a
-        ' H's y comes from the line through B with slope (ay−by)/(ax−bx), using the already
-        ' rounded x. So ax must differ from bx, and A from B for a to be nonzero.
-        x(2) = (ay - by) * (x(1) - bx) / (ax - bx) + by ' 直線 AB 上の点 H の座標
+        ' H's y is the y part of the same projection, so AB may be vertical. A must differ from B
+        ' for a to be nonzero.
+        x(2) = ((cx - bx) * (ax - bx) * (ay - by) + ((ax - bx) ^ 2) * by + ((ay - by) ^ 2) * cy) / a ' 直線 AB 上の点 H の座標
         Select Case kaku '90度
             Case 0
             Case 1
