@@ -281,7 +281,6 @@ Partial Public Class Form11
                                     g.DrawString(bunb.ToString, fnt1, Brushes.Black, (hidari + seki1) + 5, 23 + tate - 12)
                                     haba = ((bunb.ToString.Length * 13)) + 5
                                     g.DrawLine(pen2b, (hidari + seki1) + 5, 25 + tate - 12, (hidari + seki1) + haba + 7, 25 + tate - 12)
-                                    seki1 = seki1 + haba + 7 + 5
                                     seki1b = seki1b + bunb.ToString.Length + 1
 
                                 Else
