@@ -207,7 +207,6 @@ Partial Public Class Form11
                                     pg.DrawString(su2.ToString, fnt1, Brushes.Black, a + h1 + 5, 23 + h2 - 12)
                                     n = (su2.ToString.Length * 13) + 5
                                     pg.DrawLine(pen2b, a + h1 + 5, 25 + h2 - 12, a + h1 + n + 7, 25 + h2 - 12)
-                                    h1 = h1 + n + 7 + 5
                                     a1 = a1 + su2.ToString.Length + 1
                                 Else
                                     m = (su1.ToString.Length - su2.ToString.Length) * 7
