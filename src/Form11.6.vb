@@ -198,7 +198,6 @@ Partial Public Class Form11
                             g4.DrawString(sb.ToString, fnt1, Brushes.Black, x + xoffset + 5, 23 + y - 12)
                             l = sb.ToString.Length * 13 + 5
                             g4.DrawLine(pen2b, x + xoffset + 5, 25 + y - 12, x + xoffset + l + 7, 25 + y - 12)
-                            xoffset += l + 7 + 5
                             indexcount += sb.ToString.Length + 1
                         Else
                             Dim offset As Integer = (saa.ToString.Length - sb.ToString.Length) * 7
