@@ -235,7 +235,6 @@ Partial Public Class Form11
                                     g.DrawString(CStr(idata1.ToString), fnt1, Brushes.Black, CSng(point + point2 + 5), CSng(23 + point1 - 12))
                                     point5 = CInt(idata1.ToString.Length * 13 + 5)
                                     g.DrawLine(pen2b, CInt(point + point2 + 5), CInt(25 + point1 - 12), CInt(point + point2 + point5 + 7), CInt(25 + point1 - 12))
-                                    point2 = CInt(point2 + point5 + 7 + 5)
                                     point3 = CInt(point3 + idata1.ToString.Length + 1)
                                 Else
                                     point4 = CInt((idata.ToString.Length - idata1.ToString.Length) * 7)
