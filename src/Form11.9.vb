@@ -151,8 +151,8 @@ Partial Public Class Form11
         Dim i(2) As Integer
         Dim x3, y3 As Integer
         If x1 = x2 Then
-            x3 = cx
-            y3 = cy + 100
+            x3 = cx + 100
+            y3 = cy
 
         Else
             ' Uses x2 when x1 equals cx, so the point returned is not (cx, cy) itself. This branch
