@@ -131,6 +131,7 @@ Public Class Form13
         ' The button is shown again afterwards.
         Button1.Hide()
         Me.BackColor = Color.White
+        Me.Refresh()
         PrintForm(Me)
         Me.BackColor = SystemColors.Control
         Button1.Show()
@@ -206,7 +207,7 @@ Public Class Form13
         xxx = 0
         mx = 0
         For i = 1 To st.Length
-            If (Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, i) <= "z") Then
+            If (Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z") Then
                 g.DrawString(Microsoft.VisualBasic.Left(st, 1), fntcc, Brushes.Black, xx + xxx, yy - 6)
                 xxx = xxx + 15
                 mx = mx + 1
@@ -351,7 +352,7 @@ Public Class Form13
         xxx = 0
         mx = 0
         For i = 1 To st.Length
-            If (Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, i) <= "z") Then
+            If (Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z") Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fntcc, Brushes.Black, xx + xxx, yy - 6)
                 xxx = xxx + 15
                 mx = mx + 1
@@ -539,6 +540,21 @@ Public Class Form13
         PictureBox1.Image = img
 
 
+    End Sub
+
+    Private Sub Form13_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        g.Dispose()
+        g2.Dispose()
+        g3.Dispose()
+        img.Dispose()
+        img2.Dispose()
+        img3.Dispose()
+        fntc.Dispose()
+        fntcc.Dispose()
+        fnt.Dispose()
+        fntt.Dispose()
+        pen1b.Dispose()
+        pen2b.Dispose()
     End Sub
 
     Private Sub PictureBox1_MouseClick(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseClick
