@@ -152,11 +152,10 @@ Partial Public Class Form21
                                                 ' m1 is the text before "/", and m2 the text up to
                                                 ' the closing "#", which stays at the front for the
                                                 ' final Remove. The loop skips m1.Length + m2.Length
-                                                ' + 2 passes, but the padding is a fixed 13
-                                                ' characters (1 + 6 + 6, two of them full-width
-                                                ' spaces) plus whatever earlier groups left. Without
-                                                ' such leftovers, st lasts only while the two parts
-                                                ' together hold at most 11 characters.
+                                                ' + 2 passes. The padding is 13 characters (1 + 6 +
+                                                ' 6, two of them full-width spaces), plus one space
+                                                ' for each character the two parts hold beyond 11,
+                                                ' so st cannot run out.
                                                 st = st.Remove(0, 1) & " "
                                                 Dim k As Integer
                                                 k = st.IndexOf("/")
@@ -166,7 +165,7 @@ Partial Public Class Form21
                                                 k = st.IndexOf("#")
                                                 Dim m2 As String
                                                 m2 = Strings.Left(st, k)
-                                                st = st.Remove(0, k) & "    　 "
+                                                st = st.Remove(0, k) & "    　 " & Space(Math.Max(0, m1.Length + m2.Length - 11))
                                                 ' A numerator of "0" is drawn as a plain 0 and the
                                                 ' denominator is dropped. A denominator of "1"
                                                 ' prints the numerator inline at 15 pixels per
@@ -195,7 +194,6 @@ Partial Public Class Form21
                                                             Else
                                                                 g.DrawString(m1.ToString, fnt, Brushes.Black, xx + left1 + 5 + ib, yy - 12)
                                                             End If
-                                                            g.DrawString(m1.ToString, fnt, Brushes.Black, xx + left1 + 5 + ib, yy - 12)
                                                             g.DrawString(m2.ToString, fnt, Brushes.Black, xx + left1 + 5, 23 + yy - 12)
                                                             Dim hb As Integer
                                                             hb = m2.ToString.Length * 13 + 5
@@ -454,10 +452,8 @@ Partial Public Class Form21
                                             totu += 1
                                         Else
                                             If Strings.Left(st, 1) = "#" Then
-                                                ' Same fraction parsing as gyou2, with the fixed
-                                                ' 13-character padding. Numerator and denominator
-                                                ' together hold at most 11 characters before st can
-                                                ' run out.
+                                                ' Same fraction parsing and padding as gyou2, so st
+                                                ' cannot run out.
                                                 st = st.Remove(0, 1) & " "
                                                 Dim k As Integer
                                                 k = st.IndexOf("/")
@@ -467,7 +463,7 @@ Partial Public Class Form21
                                                 k = st.IndexOf("#")
                                                 Dim m2 As String
                                                 m2 = Strings.Left(st, k)
-                                                st = st.Remove(0, k) & "    　 "
+                                                st = st.Remove(0, k) & "    　 " & Space(Math.Max(0, m1.Length + m2.Length - 11))
                                                 If m1 = "0" Then
                                                     pg.DrawString("0", fnt, Brushes.Black, xx + left1, yy)
                                                     left1 = left1 + 15
