@@ -75,7 +75,7 @@ Partial Public Class Form21
                                 g3.DrawString(h1, fnt, Brushes.Black, xx + aaa + 3, yy)
                                 aaa = aaa + h1.Length * 16
                                 rr = rr + h1.Length
-                                g3.DrawArc(pen1b, aaa - h1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                g3.DrawArc(pen1b, xx + aaa - h1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                             Else
                                 If Strings.Left(st, 1) = "Æ" Then
                                     g3.DrawString("+", fnt, Brushes.Black, xx + aaa + 3, yy - 2)
@@ -250,9 +250,8 @@ Partial Public Class Form21
         ' makes ABxy zero.
         ABhaba = (cy - by) * (ay - by) * (ax - bx) + (ay - by) ^ 2 * bx + (ax - bx) ^ 2 * cx
         xx(1) = ABhaba / ABxy
-        ' y comes from the line through B with slope (ay-by)/(ax-bx), so AB must not be vertical:
-        ' ax = bx divides by zero.
-        xx(2) = (ay - by) * (xx(1) - bx) / (ax - bx) + by
+        ' y is the y part of the same projection, so a vertical AB (ax = bx) needs no special case.
+        xx(2) = ((cx - bx) * (ax - bx) * (ay - by) + (ax - bx) ^ 2 * by + (ay - by) ^ 2 * cy) / ABxy
         Dim kp As Single
         Dim hankei, p1, p2, p3, p4, p5, p6 As Integer
         Select Case kaku
