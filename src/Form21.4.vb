@@ -232,7 +232,7 @@ Partial Public Class Form21
                                 g.DrawString(b2.ToString, fnt1, Brushes.Black, x + q + 5, 23 + y - 12)
                                 sen3 = b2.ToString.Length * 13 + 5
                                 g.DrawLine(pen2b, x + q + 5, 25 + y - 12, x + q + sen3 + 7, 25 + y - 12)
-                                q = q + sen3 + 7 + 5 : iro2m = iro2m + b2.ToString.Length + 1
+                                iro2m = iro2m + b2.ToString.Length + 1
                             Else
 
                                 kuuhaku2 = (b1.ToString.Length - b2.ToString.Length) * 7
