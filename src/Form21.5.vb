@@ -233,7 +233,6 @@ Partial Public Class Form21
                                 ' Bar spans 13 px per denominator character plus 5.
                                 haba = bsh.ToString.Length * 13 + 5
                                 pg.DrawLine(pen2b, x + fbk + 5, 25 + y - 12, x + fbk + haba + 7, 25 + y - 12)   'y座標
-                                fbk = fbk + haba + 7 + 5
                                 gbk = gbk + bsh.ToString.Length + 1
 
                             Else
