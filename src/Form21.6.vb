@@ -141,9 +141,9 @@ Partial Public Class Form21
                         If sx2 <> 0 Then
                             g4.DrawLine(pen2b, sx2, ky - 10, sx4, ky - 11)
                         End If
+                        g4.DrawString(str2, fnt1, Brushes.Black, sx1 + 5, ky - 12)
                     End If
                 End If
-                g4.DrawString(str2, fnt1, Brushes.Black, sx1 + 5, ky - 12)
                 ' This is the length in units of bai pixels, rounded half to even when stored as
                 ' Integer: 350 / 100 gives 4 and 250 / 100 gives 2. With bai = 0 the quotient is
                 ' infinite or NaN, and the conversion throws OverflowException.
@@ -223,7 +223,6 @@ Partial Public Class Form21
                                     g4.DrawString(sh2.ToString, fnt1, Brushes.Black, fx1 + sx6 + 5, 23 + sy1 - 12)
                                     sx9 = sh2.ToString.Length * 13 + 5
                                     g4.DrawLine(pen2b, fx1 + sx6 + 5, 25 + sy1 - 12, fx1 + sx6 + sx9 + 7, 25 + sy1 - 12)
-                                    sx6 = sx6 + sx9 + 7 + 5
                                     sy3 = sy3 + sh2.ToString.Length + 1
                                 Else
                                     sx5 = (sh1.ToString.Length - sh2.ToString.Length) * 7
