@@ -89,10 +89,9 @@ Partial Public Class Form21
                         xkb = xk + 7
                         If xka <> 0 Then g.DrawLine(pen2b, xka, ty - 12 + 2, xkb, ty - 12 + 1)
 
-
+                        g.DrawString(sen2, fnt1, Brushes.Black, xk + 5, ty - 12)
                     End If
                 End If
-                g.DrawString(sen2, fnt1, Brushes.Black, xk + 5, ty - 12)
 
                 ' Cases 0 and 1 return the length divided by bai, rounded, e.g. rr1 150 and bai 30
                 ' give 5. A bai of 0 makes CInt throw.
@@ -157,7 +156,6 @@ Partial Public Class Form21
                                     g.DrawString(sobun2.ToString, fnt1, Brushes.Black, x + xa + 5, 23 + ub - 12)
                                     bun3 = CInt((sobun2.ToString).Length * 13 + 5)
                                     g.DrawLine(pen2b, x + xa + 5, 25 + ub - 12, x + xa + bun3 + 7, 25 + ub - 12)
-                                    xa += bun3 + 7 + 5
                                     mojisu += sobun2.ToString.Length + 1
                                 Else
 
