@@ -158,8 +158,8 @@ Partial Public Class Form21
         Dim k(2) As Integer
         Dim dx, dy As Integer
         If x1 = x2 Then
-            dx = cx
-            dy = cy + 100
+            dx = cx + 100
+            dy = cy
         Else
             ' The point is placed at whichever of x1, x2 is not cx, so it never coincides with
             ' (cx, cy). This branch needs y1 <> y2, or the division overflows on conversion to
@@ -550,7 +550,7 @@ Partial Public Class Form21
             Case 1
                 ch(1) = rnd.Next(40, 60)
                 cc3 = "　時速" + ch(1).ToString + "@km@で走行している車が，x@km@離れたところに着くまでにかかるy時間"
-                monkotas(11) = "y=#x/" + ch(1).ToString + "#"
+                monkotas(11) = "y=#x/" + ch(1).ToString + "#  ○"
             Case 2
                 ' rnd.Next(10, 11) always returns 10, so this distance is always 100.
                 ch(1) = rnd.Next(10, 11) * 10
@@ -586,7 +586,7 @@ Partial Public Class Form21
                 ' ch(1) is even, 10..60. The answer y = 2·area / x is not proportional, so it
                 ' carries no ○.
                 ch(1) = rnd.Next(5, 31) * 2
-                cc4 = "　面積" + ch(1).ToString + "@cm@^，高さをx@cm@の三角形の高さy@cm@"
+                cc4 = "　面積" + ch(1).ToString + "@cm@^，底辺がx@cm@の三角形の高さy@cm@"
                 monkotas(12) = "y=#" + (ch(1) * 2).ToString + "/x#"
 
         End Select
@@ -657,7 +657,7 @@ Partial Public Class Form21
                 ch(1) = rnd.Next(5, 21)
                 cc1 = "　海抜0@m@で" + ch(1).ToString + "℃の地点で，高さが100@m@高くなる毎に0.6℃温度が下がるとき，高さx@m@のところの温度y℃"
 
-                monkotas(13) = "y=-0.6x+" + ch(1).ToString
+                monkotas(13) = "y=-0.006x+" + ch(1).ToString
 
         End Select
 
