@@ -104,6 +104,7 @@ Public Class Form23
         ' The button is hidden so it does not appear in the captured image.
         Button1.Hide()
         Me.BackColor = Color.White
+        Me.Refresh()
         PrintForm(Me)
         Me.BackColor = SystemColors.Control
         Button1.Show()
