@@ -558,6 +558,7 @@ Partial Public Class Form31
         moji = "　yはxに比例している表の空欄を埋め，yをxの式で表しグラフを書きなさい。"
         gyou2(0, 0, "１．", 5)
         gyou2(20, 0, moji, 20)
+        pen4.Dispose()
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         mon2()
