@@ -349,6 +349,7 @@ Partial Public Class Form31
             pg.DrawLine(pen2b, bas(5), 70 + z, bas(6), 570 + z)
         End If
 
+        pen4.Dispose()
         gc4.DrawImage(pic, 0, 0, 600, 600)
         PictureBox1.Image = img
 
@@ -668,6 +669,7 @@ Partial Public Class Form31
             pg.DrawLine(pen2b, bas(5), 70 + z, bas(6), 570 + z)
         End If
 
+        pen4.Dispose()
         gc5.DrawImage(pic, 0, 0, 600, 600)
         PictureBox1.Image = img
 
