@@ -303,6 +303,7 @@ Partial Public Class Form31
             pg.DrawLine(spn, 50 + xx, 70 + i * 25 + yy, 550 + xx, 70 + i * 25 + yy)
             pg.DrawLine(spn, 50 + xx + i * 25, 70 + yy, 50 + i * 25 + xx, 570 + yy)
         Next
+        spn.Dispose()
         pg.DrawLine(pen3b, 50 + xx, 320 + yy, 550 + xx, 320 + yy)
         pg.DrawLine(pen3b, 50 + xx + 250, 70 + yy, 300 + xx, 570 + yy)
         pg.DrawString("5", fntg, Brushes.Black, 280 + xx, 183 + yy)
