@@ -157,7 +157,6 @@ Partial Public Class Form31
                         Else
                             gc.DrawString(sc1.ToString, fnt, Brushes.Black, xx + i1 + 5 + kk5, yy - 12)
                         End If
-                        gc.DrawString(sc1.ToString, fnt, Brushes.Black, xx + i1 + 5 + kk5, yy - 12)
                         gc.DrawString(sc2.ToString, fnt, Brushes.Black, xx + i1 + 5, 23 + yy - 12)
                         kk3 = sc2.ToString.Length * 13 + 5
                         gc.DrawLine(pen1b, xx + i1 + 5, 25 + yy - 12, xx + i1 + kk3 + 7, 25 + yy - 12)
@@ -390,7 +389,6 @@ Partial Public Class Form31
                         Else
                             g44.DrawString(sc1.ToString, fnt, Brushes.Black, xx + i1 + 5 + kk5, yy - 12)
                         End If
-                        g44.DrawString(sc1.ToString, fnt, Brushes.Black, xx + i1 + 5 + kk5, yy - 12)
                         g44.DrawString(sc2.ToString, fnt, Brushes.Black, xx + i1 + 5, 23 + yy - 12)
                         kk3 = sc2.ToString.Length * 13 + 5
                         g44.DrawLine(pen1b, xx + i1 + 5, 25 + yy - 12, xx + i1 + kk3 + 7, 25 + yy - 12)
