@@ -161,7 +161,7 @@ Partial Public Class Form31
                 st = st.Remove(0, sx + 1) + "   　  "
                 sx = st.IndexOf("#") '記号をさがしてる
                 s2 = Strings.Left(st, sx)
-                st = st.Remove(0, sx) + "    　 "
+                st = st.Remove(0, sx) + "    　 " + New String(" "c, Math.Max(0, s1.Length + s2.Length - 11))
 
                 ' Numerator "0" is drawn as a plain 0, and denominator "1" as the bare numerator,
                 ' so neither gets a bar.
