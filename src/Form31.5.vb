@@ -373,8 +373,6 @@ Partial Public Class Form31
                                     waxx = bunbo.ToString.Length * 13 + 5
                                     ' The bar spans 13 px per denominator character plus 12 px.
                                     g.DrawLine(pen2b, wax + xxx + 5, 25 + way - 12, wax + xxx + waxx + 7, 25 + way - 12)
-                                    '開始位置移動
-                                    xxx = xxx + waxx + 7 + 5
                                     sg = sg + bunbo.ToString.Length + 1
                                 Else
                                     '分子より分母の長さが短いとき分母を左にずらして表示
