@@ -228,7 +228,6 @@ Partial Public Class Form31
                                     ' line adds 7 more.
                                     sennn = Msgho.ToString.Length * 13 + 5
                                     pg.DrawLine(pen2b, x + su1 + 5, (25 + y) - 12, x + su1 + sennn + 7, (25 + y) - 12)
-                                    su1 += sennn + 7 + 5
                                     su2 += Msgho.ToString.Length + 1
                                 Else
                                     ' A numerator at least as long shifts the denominator right by
