@@ -309,7 +309,6 @@ Partial Public Class Form31
                                 '若干幅を伸ばしてる
                                 g4.DrawLine(pen2b, g4x9r + g4x10r + 5, 25 + g4y9r - 12, g4x9r + g4x10r + g4hako3 + 7, 25 + g4y9r - 12)
 
-                                g4x10r += g4hako3 + 7 + 5
                                 kesenakerebaiketa += moji2.ToString.Length + 1
                             Else
                                 g4hako6r = (moji1.ToString.Length - moji2.ToString.Length) * 7
