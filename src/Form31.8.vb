@@ -208,7 +208,6 @@ Partial Public Class Form31
                                     g.DrawString(moji.ToString, fnt1, Brushes.Black, tx + hx1 + 5, 23 + ty - 12)
                                     hx3 = moji.ToString.Length * 13 + 5
                                     g.DrawLine(pen2b, tx + hx1 + 5, 25 + ty - 12, tx + hx1 + hx3 + 7, 25 + ty - 12)
-                                    hx1 = hx1 + hx3 + 7 + 5
                                     hy1 = hy1 + moji.ToString.Length + 1
                                 Else
                                     hx2 = (bunsi.ToString.Length - moji.ToString.Length) * 7
