@@ -29,6 +29,10 @@ Public Class Form32
             End If
         End If
 
+        psd.Dispose()
+        ppd.Dispose()
+        pd.Dispose()
+
     End Sub
 
     Private Sub pd_PrintPage(ByVal sender As Object,
