@@ -144,6 +144,7 @@ Public Class Form33
         ' The button is hidden and the background set white so that neither shows in the capture.
         Button1.Hide()
         Me.BackColor = Color.White
+        Me.Refresh()
         '印刷のメソッドを呼び出し
         PrintForm(Me)
         ' After printing, the form background stays SystemColors.Control.
