@@ -153,8 +153,8 @@ Partial Public Class Form41
         Dim suis(2) As Integer
         Dim sx, sy As Integer
         If x1 = x2 Then
-            sx = cx
-            sy = cy + 100
+            sx = cx + 100
+            sy = cy
         Else
             ' With x1 <> x2 the perpendicular's slope is (x1 - x2) / (y2 - y1), so y1 = y2 divides
             ' by zero and the Integer conversion throws. Example: (0,0)-(4,2) with centre (0,0)
@@ -333,6 +333,7 @@ Partial Public Class Form41
         monz = "　関数" & monkotas(1) & "のグラフを書きなさい。"
         gyou2(0, 0, "１．", 5)
         gyou2(20, 0, monz, 20)
+        pen3.Dispose()
 
     End Sub
 
@@ -473,6 +474,7 @@ Partial Public Class Form41
         monz = "　関数" & monkotas(5) & "のグラフを書きなさい。"
         gyou2(0, 0, "２．", 5)
         gyou2(20, 0, monz, 20)
+        pen3.Dispose()
 
     End Sub
 
@@ -612,6 +614,7 @@ Partial Public Class Form41
         monz = "　関数" & monkotas(9) & "のグラフを書きなさい。"
         gyou2(0, 0, "３．", 5)
         gyou2(20, 0, monz, 20)
+        pen3.Dispose()
 
 
     End Sub
