@@ -156,7 +156,6 @@ Partial Public Class Form41
                         Else
                             gc.DrawString(moji4.ToString, fnt, Brushes.Black, xx + Leftm + 5 + nn, yy - 12)
                         End If
-                        gc.DrawString(moji4.ToString, fnt, Brushes.Black, xx + Leftm + 5 + nn, yy - 12)
                         gc.DrawString(st4.ToString, fnt, Brushes.Black, xx + Leftm + 5, 23 + yy - 12)
                         ' The bar follows the denominator at 13 px per character plus 5. For "12",
                         ' nn1 is 31, the bar runs +5..+38 and Leftm advances 43.
@@ -390,7 +389,6 @@ Partial Public Class Form41
                         Else
                             g44.DrawString(moji4.ToString, fnt, Brushes.Black, xx + Leftm + 5 + nn, yy - 12)
                         End If
-                        g44.DrawString(moji4.ToString, fnt, Brushes.Black, xx + Leftm + 5 + nn, yy - 12)
                         g44.DrawString(st4.ToString, fnt, Brushes.Black, xx + Leftm + 5, 23 + yy - 12)
                         nn1 = (st4.ToString.Length * 13) + 5
                         g44.DrawLine(pen1b, xx + Leftm + 5, 25 + yy - 12, xx + Leftm + nn1 + 7, 25 + yy - 12)
