@@ -185,7 +185,6 @@ Partial Public Class Form41
                                                             Else
                                                                 g4.DrawString(st1.ToString, fnt, Brushes.Black, xx + lsl + 5 + len, yy - 12)
                                                             End If
-                                                            g4.DrawString(st1.ToString, fnt, Brushes.Black, xx + lsl + 5 + len, yy - 12)
                                                             g4.DrawString(st2.ToString, fnt, Brushes.Black, xx + lsl + 5, 23 + yy - 12)
                                                             len3 = st2.ToString.Length * 13 + 5
                                                             g4.DrawLine(pen1b, xx + lsl + 5, 25 + yy - 12, xx + lsl + len3 + 7, 25 + yy - 12)
@@ -460,7 +459,6 @@ Partial Public Class Form41
                                                             Else
                                                                 g.DrawString(st1.ToString, fnt, Brushes.Black, xx + lsl + 5 + len, yy - 12)
                                                             End If
-                                                            g.DrawString(st1.ToString, fnt, Brushes.Black, xx + lsl + 5 + len, yy - 12)
                                                             g.DrawString(st2.ToString, fnt, Brushes.Black, xx + lsl + 5, 23 + yy - 12)
                                                             len3 = st2.ToString.Length * 13 + 5
                                                             g.DrawLine(pen1b, xx + lsl + 5, 25 + yy - 12, xx + lsl + len3 + 7, 25 + yy - 12)
