@@ -578,11 +578,10 @@ Partial Class Form41
         ta = CInt((ay - by) ^ 2 + (ax - bx) ^ 2)
         tb = CInt((cy - by) * (ay - by) * (ax - bx) + ((ay - by) ^ 2) * bx + ((ax - bx) ^ 2) * cx)
         eprie(1) = CType(tb / ta, Integer)
-        ' y comes from the line through B with slope dy/dx, using the already rounded x; for the
-        ' example above this gives y = 5, so the foot is (5,5). ax must differ from bx and A must
-        ' differ from B: a zero divisor yields infinity or NaN, and the conversion to Integer
-        ' throws OverflowException.
-        eprie(2) = CType(((ay - by) * (eprie(1) - bx) / (ax - bx)) + by, Integer)
+        ' y comes from the same projection with x and y exchanged; for the example above this
+        ' gives y = 5, so the foot is (5,5). A must differ from B: a zero divisor yields NaN, and
+        ' the conversion to Integer throws OverflowException.
+        eprie(2) = CType(((cx - bx) * (ay - by) * (ax - bx) + ((ax - bx) ^ 2) * by + ((ay - by) ^ 2) * cy) / ta, Integer)
         Dim fuyo As Single
         Dim ax2 As Integer = 20
         Dim bx2, by2, cx2, cy2, dx2, dy2 As Integer
