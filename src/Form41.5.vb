@@ -232,9 +232,9 @@ Partial Public Class Form41
 							' The overbar is drawn only when a "√" was seen.
 							g.DrawLine(pen2b, sinex, emy - 12 + 2, sintx, emy - 12 + 1)
 						End If
+						g.DrawString(sn, fnt1, Brushes.Black, CType(paax + 5, Single), CType(emy - 12, Single))
 					End If
 				End If
-				g.DrawString(sn, fnt1, Brushes.Black, CType(paax + 5, Single), CType(emy - 12, Single))
 				' bai must not be zero here, or the division gives Infinity and CType throws
 				' OverflowException.
 				saby = CType(sab / bai, Integer)
@@ -307,7 +307,6 @@ Partial Public Class Form41
 
 									ptx = CType(sita.ToString.Length * 13 + 5, Integer)
 									g.DrawLine(pen2b, paax + sinex + 5, CType(25 + pby - 12, Integer), CType(paax + sinex + ptx + 7, Integer), CType(25 + pby - 12, Integer))
-									sinex = CType(sinex + ptx + 7 + 5, Integer)
 									sintx = CType(sintx + sita.ToString.Length + 1, Integer)
 								Else
 									pty = CType((ue.ToString.Length - sita.ToString.Length) * 7, Integer)
