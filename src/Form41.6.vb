@@ -300,7 +300,6 @@ Partial Public Class Form41
                                 swww = sw3.ToString.Length * 13 + 5
                                 pg.DrawLine(pen2b, xxxx + hen1 + 5, 25 + yohaku - 12, xxxx + hen1 + swww + 7, 25 + yohaku - 12)
 
-                                hen1 = hen1 + swww + 7 + 5
                                 keta = keta + sw3.ToString.Length + 1
 
                             Else
