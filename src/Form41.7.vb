@@ -205,7 +205,6 @@ Partial Public Class Form41
                                     g4.DrawString(分数.ToString, fnt1, Brushes.Black, 分子ax + 分数幅 + 5, 23 + 分子y - 12)
                                     分数長さ = 分数.ToString.Length * 13 + 5
                                     g4.DrawLine(pen2b, 分子ax + 分数幅 + 5, 25 + 分子y - 12, 分子ax + 分数幅 + 分数長さ + 7, 25 + 分子y - 12)
-                                    分数幅 = 分数幅 + 分数長さ + 7 + 5
                                     syuu = syuu + 分数.ToString.Length + 1
                                 Else
                                     'ルート用
