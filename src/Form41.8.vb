@@ -182,10 +182,10 @@ Partial Public Class Form41
                             g.DrawLine(pen2b, jj, my - 12 + 2, jj2, my - 12 + 1)
 
                         End If
+                        g.DrawString(f, fnt1, Brushes.Black, xp + 5, my - 12)
 
                     End If
                 End If
-                g.DrawString(f, fnt1, Brushes.Black, xp + 5, my - 12)
 
                 ' Dividing by bai turns pixels into the shown length, so bai must be nonzero. ll /
                 ' 0 gives infinity, and assigning it to the Integer return throws
@@ -261,7 +261,6 @@ Partial Public Class Form41
                                     g.DrawString(y051.ToString, fnt1, Brushes.Black, x5 + xo + 5, 23 + y5 - 12)
                                     y052 = y051.ToString.Length * 13 + 5
                                     g.DrawLine(pen2b, x5 + xo + 5, 25 + y5 - 12, x5 + xo + y052 + 7, 25 + y5 - 12)
-                                    xo = xo + y052 + 7 + 5
                                     yo = yo + y051.ToString.Length + 1
                                 Else
                                     x052 = (x051.ToString.Length - y051.ToString.Length) * 7
