@@ -95,17 +95,19 @@ Public Class Form43
         'Bitmapを作成する
         memoryImage = CaptureControl(frm)
 
-        '印刷する
-        Dim pd As New System.Drawing.Printing.PrintDocument()
-        AddHandler pd.PrintPage, AddressOf PrintDocument1_PrintPage
-        Dim pdi As New PrintDialog()
-        pdi.Document = pd
-        If pdi.ShowDialog() = DialogResult.OK Then
-            pd.Print()
-        End If
-
-        'Bitmapを解放する
-        memoryImage.Dispose()
+        Try
+            '印刷する
+            Dim pd As New System.Drawing.Printing.PrintDocument()
+            AddHandler pd.PrintPage, AddressOf PrintDocument1_PrintPage
+            Dim pdi As New PrintDialog()
+            pdi.Document = pd
+            If pdi.ShowDialog() = DialogResult.OK Then
+                pd.Print()
+            End If
+        Finally
+            'Bitmapを解放する
+            memoryImage.Dispose()
+        End Try
     End Sub
 
 
@@ -171,9 +173,13 @@ Public Class Form43
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Me.Button1.Hide()
         Me.BackColor = Color.White
-        PrintForm(Me)
-        Me.BackColor = SystemColors.Control
-        Me.Button1.Show()
+        Me.Refresh()
+        Try
+            PrintForm(Me)
+        Finally
+            Me.BackColor = SystemColors.Control
+            Me.Button1.Show()
+        End Try
     End Sub
 
     ''' <summary>
