@@ -264,7 +264,7 @@ Partial Public Class Form51
             If Not (i = 4) Then
                 ss = kotaa
                 ' y = kotaa/(kotab*x). The sign moves to the numerator so the denominator stays
-                ' positive, then both are divided by their largest common divisor up to 16. For
+                ' positive, then both are divided by their largest common divisor up to 100. For
                 ' example, kotaa=-12, kotab=1, kantan=2, i=1 gives x=-6, and 12/6 reduces to 2/1,
                 ' so "2" is drawn.
                 ss1 = kotab * (i - 4) * kantan
@@ -273,7 +273,7 @@ Partial Public Class Form51
                     ss1 = -1 * ss1
                 End If
                 ss2 = 1
-                For j = 1 To 16
+                For j = 1 To 100
                     ' Mod of a negative ss gives a negative or zero remainder, so the zero test
                     ' works whatever the sign.
                     If ss Mod j = 0 And ss1 Mod j = 0 Then
@@ -424,7 +424,7 @@ Partial Public Class Form51
             ss1 = -1 * ss1
         End If
         ss2 = 1
-        For j = 1 To 16
+        For j = 1 To 100
             If ss Mod j = 0 And ss1 Mod j = 0 Then
                 ss2 = j
             End If
@@ -450,7 +450,7 @@ Partial Public Class Form51
             ss1 = -1 * ss1
         End If
         ss2 = 1
-        For j = 1 To 16
+        For j = 1 To 100
             If ss Mod j = 0 And ss1 Mod j = 0 Then
                 ss2 = j
             End If
@@ -476,7 +476,7 @@ Partial Public Class Form51
             ss1 = -1 * ss1
         End If
         ss2 = 1
-        For j = 1 To 16
+        For j = 1 To 100
             If ss Mod j = 0 And ss1 Mod j = 0 Then
                 ss2 = j
             End If
@@ -532,7 +532,7 @@ Partial Public Class Form51
             ss1 = -1 * ss1
         End If
         ss2 = 1
-        For j = 1 To 16
+        For j = 1 To 100
             If ss Mod j = 0 And ss1 Mod j = 0 Then
                 ss2 = j
             End If
@@ -567,7 +567,7 @@ Partial Public Class Form51
             ss1 = -1 * ss1
         End If
         ss2 = 1
-        For j = 1 To 16
+        For j = 1 To 100
             If ss Mod j = 0 And ss1 Mod j = 0 Then
                 ss2 = j
             End If
@@ -697,7 +697,7 @@ Partial Public Class Form51
         End If
         ss2 = 1
         ' Divisors up to 100 are tried here, since kotab*|cc(1)| can reach 90. The loop for cc(2)
-        ' below tries only up to 16.
+        ' below does the same.
         For j = 1 To 100
             If ss Mod j = 0 And ss1 Mod j = 0 Then
                 ss2 = j
@@ -731,7 +731,7 @@ Partial Public Class Form51
             ss1 = -1 * ss1
         End If
         ss2 = 1
-        For j = 1 To 16
+        For j = 1 To 100
             If ss Mod j = 0 And ss1 Mod j = 0 Then
                 ss2 = j
             End If
