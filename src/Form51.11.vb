@@ -92,7 +92,7 @@ Partial Public Class Form51
             y3 = -1 * y3
         End If
         s3 = 1
-        For i = 1 To 16
+        For i = 1 To 100
             If y2 Mod i = 0 And y3 Mod i = 0 Then s3 = i
         Next
         y2 = y2 / s3
@@ -118,7 +118,7 @@ Partial Public Class Form51
             y3 = -1 * y3
         End If
         s3 = 1
-        For i = 1 To 16
+        For i = 1 To 100
             If y2 Mod i = 0 And y3 Mod i = 0 Then s3 = i
         Next
         y2 = y2 / s3
@@ -245,7 +245,7 @@ Partial Public Class Form51
             End If
         End If
 
-        Dim txt1 As String = "　yはxに反比例し,x=" & ansk(3).ToString & "のとき，" & y6 & "であった。以下の問いに答えなさい。"
+        Dim txt1 As String = "　yはxに反比例し,x=" & ansk(3).ToString & "のとき，" & y8 & "であった。以下の問いに答えなさい。"
 
         Call gyou2(0, 0, "３．", 5)
         Call gyou2(30, 0, txt1, 20)
@@ -256,7 +256,7 @@ Partial Public Class Form51
         Call gyou2(20, 400, "(4)", 5)
         Call gyou2(60, 100, "　yをxの式で表しなさい。", 25)
         Call gyou2(60, 200, "  x=" & ansk(1).ToString & "のとき，yの値を求めなさい。", 25)
-        Call gyou2(60, 300, "  " & y8 & "のとき，xの値を求めなさい。", 25)
+        Call gyou2(60, 300, "  " & y6 & "のとき，xの値を求めなさい。", 25)
         Call gyou2(60, 400, "  xの変域が" & y12 & "のときのyの変域を求めなさい。", 18)
 
         PictureBox1.Image = img
