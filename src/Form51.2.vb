@@ -157,7 +157,7 @@ Partial Public Class Form51
                 st = st.Remove(0, il + 1) & "   　  "
                 il = st.IndexOf("#")
                 co = Strings.Left(st, il)
-                st = st.Remove(0, il) & "    　 "
+                st = st.Remove(0, il) & "    　 " & Space(oh.Length + co.Length)
 
                 ' A zero value or a bottom of "1" is drawn inline as plain text, with no bar.
                 If oh = "0" Then        '大分子が0の時
@@ -184,7 +184,6 @@ Partial Public Class Form51
                             gc.DrawString(oh.ToString, fnt, Brushes.Black, xx + ix + 5 + ix1, yy - 12)
 
                         End If
-                        gc.DrawString(oh.ToString, fnt, Brushes.Black, xx + ix + 5 + ix1, yy - 12)
 
                         '↓分子
                         gc.DrawString(co.ToString, fnt, Brushes.Black, xx + ix + 5, 23 + yy - 12)
@@ -442,7 +441,7 @@ Partial Public Class Form51
                 st = st.Remove(0, il + 1) & "   　  "
                 il = st.IndexOf("#")
                 co = Strings.Left(st, il)
-                st = st.Remove(0, il) & "    　 "
+                st = st.Remove(0, il) & "    　 " & Space(oh.Length + co.Length)
 
                 If oh = "0" Then        '大分子が0の時
 
@@ -466,7 +465,6 @@ Partial Public Class Form51
                             g44.DrawString(oh.ToString, fnt, Brushes.Black, xx + ix + 5 + ix1, yy - 12)
 
                         End If
-                        g44.DrawString(oh.ToString, fnt, Brushes.Black, xx + ix + 5 + ix1, yy - 12)
 
                         '↓分子
                         g44.DrawString(co.ToString, fnt, Brushes.Black, xx + ix + 5, 23 + yy - 12)
