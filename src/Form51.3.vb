@@ -175,7 +175,6 @@ Partial Public Class Form51
                                                             Else
                                                                 g4.DrawString(bunsuu1.ToString, fnt, Brushes.Black, xx + cnt + 5 + k1, yy - 12)
                                                             End If
-                                                            g4.DrawString(bunsuu1.ToString, fnt, Brushes.Black, xx + cnt + 5 + k1, yy - 12)
                                                             g4.DrawString(bunsuu2.ToString, fnt, Brushes.Black, xx + cnt + 5, 23 + yy - 12)
                                                             ' The bar width follows the denominator. "#1/12#"
                                                             ' gives k2 = 31 and a bar from cnt + 5 to cnt + 38
@@ -420,7 +419,6 @@ Partial Public Class Form51
                                                             Else
                                                                 g.DrawString(bunsuu1.ToString, fnt, Brushes.Black, xx + cnt + 5 + k1, yy - 12)
                                                             End If
-                                                            g.DrawString(bunsuu1.ToString, fnt, Brushes.Black, xx + cnt + 5 + k1, yy - 12)
                                                             g.DrawString(bunsuu2.ToString, fnt, Brushes.Black, xx + cnt + 5, 23 + yy - 12)
                                                             k2 = bunsuu2.ToString.Length * 13 + 5
                                                             g.DrawLine(pen1b, xx + cnt + 5, 25 + yy - 12, xx + cnt + k2 + 7, 25 + yy - 12)
