@@ -20,8 +20,8 @@ Partial Public Class Form51
         ' The quotient is a Double that is rounded to the nearest whole pixel when stored in the
         ' Integer array.
         xy(1) = v / u
-        ' The foot's y comes from the slope of AB, so A and B must have different x values here.
-        xy(2) = ((ay - by) * (xy(1) - bx)) / (ax - bx) + by
+        ' The foot's y is the y part of the same projection, so AB may be vertical.
+        xy(2) = ((cx - bx) * (ax - bx) * (ay - by) + (ax - bx) ^ 2 * by + (ay - by) ^ 2 * cy) / u
         Dim sita As Single
         Dim s, x0, y0, x01, y01, x02, y02 As Integer
         Select Case kaku
@@ -483,7 +483,6 @@ Partial Public Class Form51
                                     g.DrawLine(pen2b, zx + zx3 + 5, 25 + zx2 - 12, zx + zx3 + sss1x + 7, 25 + zx2 - 12)
 
                                     '次文字の始点
-                                    zx3 = zx3 + sss1x + 7 + 5
                                     zxx = zxx + sss1.ToString.Length + 1
                                 Else
                                     Dim sa As Integer
