@@ -237,7 +237,6 @@ Partial Public Class Form51
 
                                 '累計座標
                                 '前の文字列から、右のすこしひだりのところ、xy座標
-                                sa = sa + sl + 7 + 5
                                 tmp = tmp + kotae2.ToString.Length + 1
                             Else
                                 Dim shift As Integer = (kotae1.ToString.Length - kotae2.ToString.Length) * 7
