@@ -146,10 +146,10 @@ Partial Public Class Form51
                         If sb2 <> 0 Then
                             g4.DrawLine(pen2b, sb2, u2y - 12 + 2, sb3, u2y - 12 + 1)
                         End If
+                        g4.DrawString(tss, fnt1, Brushes.Black, sb1 + 5, u2y - 12)
                     End If
                 End If
 
-                g4.DrawString(tss, fnt1, Brushes.Black, sb1 + 5, u2y - 12)
                 ' bai must not be zero. Otherwise the division gives infinity and CInt throws an
                 ' OverflowException. For example, kyori 350 and bai 50 give 7 px per unit.
                 hperiod = CInt(kyori / bai) '1目盛り
@@ -222,7 +222,6 @@ Partial Public Class Form51
                                 ' The fraction bar is 13 px per denominator digit plus 5.
                                 mk1 = su2.ToString().Length * 13 + 5
                                 g4.DrawLine(pen2b, sb1 + ib1 + 5, 25 + kb1 - 12, sb1 + ib1 + mk1 + 7, 25 + kb1 - 12)
-                                ib1 = ib1 + mk1 + 7 + 5
                                 keta = keta + su2.ToString().Length + 1
                             Else
                                 sb2 = (su1.ToString().Length - su2.ToString().Length) * 7 '分子が分母より大きい場合
