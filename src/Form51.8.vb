@@ -147,10 +147,10 @@ Partial Public Class Form51
                         If set1y <> 0 Then
                             g.DrawLine(pen2b, set1y, setubi - 12 + 2, endx, setubi - 12 + 1)
                         End If
+                        g.DrawString(ue, fnt1, Brushes.Black, set1x + 5, setubi - 12)
 
                     End If
                 End If
-                g.DrawString(ue, fnt1, Brushes.Black, set1x + 5, setubi - 12)
                 ' Cases 0 and 1 return the length divided by the scale bai and rounded. Cases 2
                 ' and 3 return raw pixels. A bai of zero gives an infinite quotient, and CInt
                 ' throws.
@@ -233,7 +233,6 @@ Partial Public Class Form51
                                     g.DrawString(mmsita.ToString, fnt1, Brushes.Black, set1x + keyta + 5, 23 + set1y - 12)
                                     smx = mmsita.ToString.Length * 13 + 5
                                     g.DrawLine(pen2b, set1x + keyta + 5, 25 + set1y - 12, set1x + keyta + smx + 7, 25 + set1y - 12)
-                                    keyta = keyta + smx + 7 + 5
                                     moji3 = moji3 + mmsita.ToString.Length + 1
                                 Else
                                     mmsita1 = (mmue.ToString.Length - mmsita.ToString.Length) * 7
