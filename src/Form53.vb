@@ -128,13 +128,14 @@ Public Class Form53
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' The button is hidden and the background set white so that neither shows on the printout.
+        Dim prevBackColor As Color = Me.BackColor
         Button1.Hide()
         Me.BackColor = Color.White
+        Me.Refresh()
         'フォーム全体を印刷する
         PrintForm(Me)
-        ' After printing, the background is SystemColors.Control rather than the White set in the
-        ' designer.
-        Me.BackColor = SystemColors.Control
+        ' After printing, the background returns to the color it had before the click.
+        Me.BackColor = prevBackColor
         Button1.Show()
     End Sub
     ''' <summary>
