@@ -173,10 +173,10 @@ Partial Public Class Form61
 
         x = A / B
 
-        ' y comes from the line's slope, so x1 = x2 (or B = 0 above) divides by zero, and
-        ' converting the infinite or NaN result to Integer throws OverflowException.
-        A = (y2 - y1) * (x - x1) + y1 * (x2 - x1)
-        B = (x2 - x1)
+        ' y is the y part of the same projection, so a vertical line needs no special case. If B =
+        ' 0 above, converting the NaN result to Integer throws OverflowException.
+        A = (x3 - x1) * (y2 - y1) * (x2 - x1) + y3 * (y2 - y1) * (y2 - y1) + y1 * (x2 - x1) * (x2 - x1)
+        B = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
 
         y = A / B
 
@@ -195,6 +195,9 @@ Partial Public Class Form61
         Dim py As Integer
 
         If x1 = x2 Then
+            px = cx + 100
+            py = cy
+        ElseIf y1 = y2 Then
             px = cx
             py = cy + 100
         Else
@@ -202,7 +205,7 @@ Partial Public Class Form61
             ' with c = (5,0) gives (0,5).
             If x1 = cx Then
                 px = x2
-                ' When y1 = y2 this divides by zero and the Integer conversion throws.
+                ' y1 = y2 is handled above, so y2 - y1 is not zero here.
                 py = (x1 - x2) * (x2 - cx) / (y2 - y1) + cy
             Else
                 px = x1
@@ -274,6 +277,7 @@ Partial Public Class Form61
         Dim p022 = New Point(2.5 + x, y - (a1 * 25) / (0.1))
         Dim pth2() As Point = {p01, p02, p03, p04, p05, p06, p07, p08, p09, p010, p011, p012, p013, p014, p015, p016, p017, p018, p019, p020, p021, p022}
         pg.DrawCurve(pen, pth2, 0.9)
+        pen.Dispose()
 
 
 
