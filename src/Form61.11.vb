@@ -173,6 +173,7 @@ Partial Public Class Form61
                 Next
                 bunsi = bunsi / n
                 bunbo = bunbo / n
+                mbun = bunbo.ToString.Length
             End If
             Select Case i
                 Case 0 To 3
@@ -459,6 +460,7 @@ Partial Public Class Form61
         gyou2(0, 0, "１．", 5)
         gyou2(20, 0, midasi2, 20)
 
+        pen14b.Dispose()
     End Sub
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         mon2()
