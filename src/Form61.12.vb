@@ -412,6 +412,7 @@ Partial Public Class Form61
             pg.DrawLine(penk, 50 + c, 70 + i * 25 + d, 550 + c, 70 + i * 25 + d)
             pg.DrawLine(penk, 50 + c + i * 25, 70 + d, 50 + i * 25 + c, 570 + d)
         Next
+        penk.Dispose()
         pg.DrawLine(pen3b, 50 + c, 320 + d, 550 + c, 320 + d)
         pg.DrawLine(pen3b, 50 + c + 250, 70 + d, 300 + c, 570 + d)
         pg.DrawString("5", fntg, Brushes.Black, 280 + c, 183 + d)
