@@ -386,6 +386,7 @@ Partial Public Class Form61
             pg.DrawLine(pen, 50 + x, 70 + a * 25 + y, 550 + x, 70 + a * 25 + y)
             pg.DrawLine(pen, 50 + x + a * 25, 70 + y, 50 + a * 25 + x, 570 + y)
         Next
+        pen.Dispose()
         pg.DrawLine(pen3b, 50 + x, 320 + y, 550 + x, 320 + y)
         pg.DrawLine(pen3b, 50 + x + 250, 70 + y, 300 + x, 570 + y)
         pg.DrawString("5", fntg, Brushes.Black, 280 + x, 183 + y)
