@@ -213,6 +213,8 @@ Partial Public Class Form61
                         If bunsi < 0 Then
                             bb = bunbo.ToString.Length + 1
                             keta = bunbo.ToString.Length + 1
+                        Else
+                            bb = bunbo.ToString.Length
                         End If
                         If bunsi.ToString.Length > bb Then
                             keta = bunsi.ToString.Length
@@ -262,6 +264,8 @@ Partial Public Class Form61
                         If bunsi < 0 Then
                             bb = bunbo.ToString.Length + 1
                             keta = bunbo.ToString.Length + 1
+                        Else
+                            bb = bunbo.ToString.Length
                         End If
                         If bunsi.ToString.Length > bb Then
                             keta = bunsi.ToString.Length
@@ -493,6 +497,8 @@ Partial Public Class Form61
 
         gyou2(0, 0, "４．", 5)
         gyou2(20, 0, htai, 20)
+
+        myPen.Dispose()
 
 
     End Sub
