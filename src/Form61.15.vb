@@ -219,6 +219,8 @@ Partial Public Class Form61
                         If xlx < 0 Then
                             xs = yly.ToString.Length + 1
                             aby = yly.ToString.Length + 1
+                        Else
+                            xs = yly.ToString.Length
                         End If
 
                         If xlx.ToString.Length > xs Then
@@ -266,6 +268,8 @@ Partial Public Class Form61
                         If xlx < 0 Then
                             xs = yly.ToString.Length + 1
                             aby = yly.ToString.Length + 1
+                        Else
+                            xs = yly.ToString.Length
                         End If
 
                         If xlx.ToString.Length > xs Then
@@ -477,6 +481,7 @@ Partial Public Class Form61
             pg.DrawLine(pe1, 50 + s5, 70 + ss5 * 25 + t5, 550 + s5, 70 + ss5 * 25 + t5)
             pg.DrawLine(pe1, 50 + s5 + ss5 * 25, 70 + t5, 50 + ss5 * 25 + s5, 570 + t5)
         Next
+        pe1.Dispose()
         pg.DrawLine(pen3b, 50 + s5, 320 + t5, 550 + s5, 320 + t5)
         pg.DrawLine(pen3b, 50 + s5 + 250, 70 + t5, 300 + s5, 570 + t5)
         pg.DrawString("5", fntg, Brushes.Black, 280 + s5, 183 + t5)
