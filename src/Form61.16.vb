@@ -421,6 +421,7 @@ Do3None:
             pg.DrawLine(penl, 50 + sy, 70 + i * 25 + my, 550 + sy, 70 + i * 25 + my)
             pg.DrawLine(penl, 50 + sy + i * 25, 70 + my, 50 + i * 25 + sy, 570 + my)
         Next
+        penl.Dispose()
         pg.DrawLine(pen3b, 50 + sy, 270 + 50 + my, 550 + sy, 270 + 50 + my)
         pg.DrawLine(pen3b, 50 + sy + 250, 70 + my, 50 + 250 + sy, 570 + my)
         pg.DrawString("5", fntg, Brushes.Black, 280 + sy, 133 + 50 + my)
