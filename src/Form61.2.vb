@@ -125,7 +125,7 @@ Partial Public Class Form61
                 st = st.Remove(0, a + 1) + "   　  "
                 a = st.IndexOf("#")
                 s2 = Microsoft.VisualBasic.Left(st, a)
-                st = st.Remove(0, a) + "    　 "
+                st = st.Remove(0, a) + "    　 " + Space(s1.Length + s2.Length)
 
                 ' A numerator of "0" collapses to a plain 0. A denominator of "1" leaves only the
                 ' numerator, with no bar.
@@ -149,7 +149,6 @@ Partial Public Class Form61
                         Else
                             gc.DrawString(s1.ToString, fnt, Brushes.Black, xx + w + 5 + lx3, yy - 12)
                         End If
-                        gc.DrawString(s1.ToString, fnt, Brushes.Black, xx + w + 5 + lx3, yy - 12)
                         gc.DrawString(s2.ToString, fnt, Brushes.Black, xx + w + 5, 23 + yy - 12)
                         lx2 = s2.ToString.Length * 13 + 5
                         gc.DrawLine(pen1b, xx + w + 5, 25 + yy - 12, xx + w + lx2 + 7, 25 + yy - 12)
@@ -380,7 +379,7 @@ Partial Public Class Form61
                 st = st.Remove(0, a + 1) + "   　  "
                 a = st.IndexOf("#")
                 s2 = Microsoft.VisualBasic.Left(st, a)
-                st = st.Remove(0, a) + "    　 "
+                st = st.Remove(0, a) + "    　 " + Space(s1.Length + s2.Length)
 
                 If s1 = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, xx + w, yy)
@@ -400,7 +399,6 @@ Partial Public Class Form61
                         Else
                             g44.DrawString(s1.ToString, fnt, Brushes.Black, xx + w + 5 + lx3, yy - 12)
                         End If
-                        g44.DrawString(s1.ToString, fnt, Brushes.Black, xx + w + 5 + lx3, yy - 12)
                         g44.DrawString(s2.ToString, fnt, Brushes.Black, xx + w + 5, 23 + yy - 12)
                         lx2 = s2.ToString.Length * 13 + 5
                         g44.DrawLine(pen1b, xx + w + 5, 25 + yy - 12, xx + w + lx2 + 7, 25 + yy - 12)
