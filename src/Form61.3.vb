@@ -181,7 +181,6 @@ Partial Class Form61
                         Else
                             g4.DrawString(q.ToString, fnt, Brushes.Black, xx + db + 5 + k, yy - 12)
                         End If
-                        g4.DrawString(q.ToString, fnt, Brushes.Black, xx + db + 5 + k, yy - 12)
                         g4.DrawString(r.ToString, fnt, Brushes.Black, xx + db + 5, 23 + yy - 12)
                         i = r.ToString.Length * 13 + 5
                         g4.DrawLine(pen1b, xx + db + 5, 25 + yy - 12, xx + db + i + 7, 25 + yy - 12)
@@ -208,6 +207,7 @@ Partial Class Form61
                                 l = l + 15 + 2
                                 n = 6
                                 w = 2
+                                m = 0
                             ElseIf q.Substring(z, 1) = "Æ" Then
                                 g4.DrawString("+", fnt, Brushes.Black, l, yy - 14)
                                 g4.DrawString("-", fnt, Brushes.Black, l, yy - 4)
@@ -448,7 +448,6 @@ t10:
                         Else
                             g.DrawString(q.ToString, fnt, Brushes.Black, xx + db + 5 + k, yy - 12)
                         End If
-                        g.DrawString(q.ToString, fnt, Brushes.Black, xx + db + 5 + k, yy - 12)
                         g.DrawString(r.ToString, fnt, Brushes.Black, xx + db + 5, 23 + yy - 12)
                         i = r.ToString.Length * 13 + 5
                         g.DrawLine(pen1b, xx + db + 5, 25 + yy - 12, xx + db + i + 7, 25 + yy - 12)
@@ -469,6 +468,7 @@ t10:
                                 l = l + 15 + 2
                                 n = 6
                                 w = 2
+                                m = 0
                             ElseIf q.Substring(z, 1) = "Æ" Then
                                 g.DrawString("+", fnt, Brushes.Black, l, yy - 14)
                                 g.DrawString("-", fnt, Brushes.Black, l, yy - 4)
