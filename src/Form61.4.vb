@@ -16,7 +16,7 @@ Partial Public Class Form61
         ' The loop runs once per character of the original text, but the marker branches use up a
         ' whole segment in one pass. They append spaces to st to keep it from running out before
         ' the pass count ends, because the final Remove(0,1) throws on an empty string. A fraction
-        ' uses len(num)+len(den)+3 characters and appends 13.
+        ' uses len(num)+len(den)+3 characters and appends 13 plus len(num)+len(den).
         For i As Integer = 1 To l
             ' Lowercase a to z are drawn in fntcc, 6 px higher. m and w advance 22 px, other
             ' letters 15 px.
@@ -124,7 +124,7 @@ Partial Public Class Form61
                 st = st.Remove(0, n1 + 1) & "   　  "
                 n1 = st.IndexOf("#")
                 moji2 = Microsoft.VisualBasic.Left(st, n1)
-                st = st.Remove(0, n1) & "    　 "
+                st = st.Remove(0, n1) & "    　 " & Microsoft.VisualBasic.Space(moji1.Length + moji2.Length)
                 ' 0/5 shows as 0 and 3/1 shows as 3, with no bar.
                 If moji1 = "0" Then
                     pg.DrawString("0", fnt, Brushes.Black, xx + x, yy)
@@ -343,7 +343,7 @@ Partial Public Class Form61
                 st = st.Remove(0, n1 + 1) & "   　  "
                 n1 = st.IndexOf("#")
                 moji2 = Microsoft.VisualBasic.Left(st, n1)
-                st = st.Remove(0, n1) & "    　 "
+                st = st.Remove(0, n1) & "    　 " & Microsoft.VisualBasic.Space(moji1.Length + moji2.Length)
                 If moji1 = "0" Then
                     g3.DrawString("0", fnt, Brushes.Black, xx + x, yy)
                     x = x + 15
