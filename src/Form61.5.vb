@@ -447,7 +447,6 @@ Partial Public Class Form61
                                     g.DrawString(so.ToString, fnt1, Brushes.Black, c + d + 5, 23 + f - 12)
                                     suu = so.ToString.Length * 13 + 5
                                     g.DrawLine(pen2b, c + d + 5, 25 + f - 12, c + d + suu + 7, 25 + f - 12)
-                                    d = d + suu + 7 + 5
                                     e = e + so.ToString.Length + 1
                                 Else
                                     Dim su, saix, xes, sxq As Integer
