@@ -171,12 +171,12 @@ Partial Public Class Form61
                         If sx3 <> 0 Then
                             pg.DrawLine(pen2b, sx3, sy1 - 12 + 2, sx4, sy1 - 12 + 1) ' pen atumi  x1,y1, x2,y2, outerkari? has to +2
                         End If
+
+                        pg.DrawString(s, fnt1, Brushes.Black, sx2 + 5, sy1 - 12)
                     End If
 
                 End If
                 '------
-
-                pg.DrawString(s, fnt1, Brushes.Black, sx2 + 5, sy1 - 12)
 
                 GSenatai = CInt(shx1 / bai)
 
@@ -251,7 +251,6 @@ Partial Public Class Form61
                                     sx5 = (s2.ToString.Length * 13) + 5
                                     pg.DrawLine(pen2b, sx2 + sx3 + 5, 25 + sy2 - 12, sx2 + sx3 + sx5 + 7, 25 + sy2 - 12)
 
-                                    sx3 = sx3 + sx5 + 7 + 5
                                     sx4 = sx4 + s2.ToString.Length + 1
 
                                 Else
