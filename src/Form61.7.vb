@@ -227,7 +227,6 @@ Partial Public Class Form61
                             ' drawn between the numerator (above) and the denominator (below).
                             s215Lg = cmx.ToString.Length * 13 + 5
                             g4.DrawLine(pen2b, As1x + sab + 5, 25 + As1y - 12, As1x + sab + s215Lg + 7, 25 + As1y - 12)
-                            sab = sab + s215Lg + 7 + 5
                             ls17 = ls17 + cmx.ToString.Length + 1
                         Else
                             smmx = (smx.ToString.Length - cmx.ToString.Length) * 7
