@@ -273,7 +273,6 @@ Partial Public Class Form61
                                     g.DrawString(sh3.ToString(), fnt1, Brushes.Black, ku2X + bown + 5, 23 + ku3X - 12)
                                     kugirisenX2 = sh3.ToString().Length * 13 + 5
                                     g.DrawLine(pen2b, ku2X + bown + 5, 25 + ku3X - 12, ku2X + bown + kugirisenX2 + 7, 25 + ku3X - 12)
-                                    bown = bown + kugirisenX2 + 7 + 5
                                     byosu = byosu + sh3.ToString.Length + 1
                                 Else
 
