@@ -119,6 +119,7 @@ Public Class Form63
         ' The button is hidden so it is left out of the captured image.
         Button1.Hide()
         BackColor = Color.White
+        Refresh()
         PrintForm(Me)
         BackColor = SystemColors.Control
         Button1.Show()
