@@ -174,6 +174,9 @@ Partial Public Class Form71
         Dim x, y As Integer
 
         If (x1 = x2) Then
+            x = cx + 100
+            y = cy
+        ElseIf (y1 = y2) Then
             x = cx
             y = cy + 100
         Else
@@ -255,6 +258,7 @@ Partial Public Class Form71
         Dim points2 As Point() = {pt1, pt2, pt3, pt4, pt5, pt6, pt7, pt8, pt9, pt10,
                                   pt11, pt12, pt13, pt14, pt15, pt16, pt17, pt18, pt19, pt20, pt21, pt22}
         pg.DrawCurve(pn, points2, 0.9F)
+        pn.Dispose()
         ' Masks the parts of both branches that run past the right, top and bottom grid edges.
         ' Near x = 0 the curve leaves the grid by far: a1 = 32 at x = 0.1 gives y = 320 units. The
         ' right and bottom masks start 3 px beyond the edge. These fills must come after both
@@ -383,10 +387,6 @@ Partial Public Class Form71
         End Select
         ay1 = rnd.Next(1, 4)
 
-        ' mon2 compares its own key against this "numerator,denominator" text. monkotas needs at
-        ' least 27 elements for slots 25 and 26.
-        monkotas(25) = ax1.ToString + "," + ay1.ToString
-
 
         ' rnd.Next(0, 11) gives 0 to 10, so the denominator is 1 with chance 9/11, and 2 or 3 with
         ' chance 1/11 each.
@@ -412,6 +412,10 @@ Partial Public Class Form71
         ' Exact, since ay11 divides both values.
         ax1 = ax1 / ay11
         ay1 = ay1 / ay11
+
+        ' mon2 compares its own key against this "numerator,denominator" text. monkotas needs at
+        ' least 27 elements for slots 25 and 26.
+        monkotas(25) = ax1.ToString + "," + ay1.ToString
 
         a2 = ax1
         a3 = ay1
@@ -468,6 +472,7 @@ Partial Public Class Form71
 
         '目盛り
         gc1.DrawImage(pic, 0, 0, 600, 600)
+        pen4.Dispose()
         '式
         PictureBox1.Image = img
         moka = "　関数" + monkotas(1) + "のグラフを書きなさい。"
@@ -658,6 +663,7 @@ zhikai2:
 
         '目盛り
         gc2.DrawImage(pic, 0, 0, 600, 600)
+        pen4.Dispose()
         '式
         PictureBox1.Image = img
         moka = "　関数" + monkotas(2) + "のグラフを書きなさい。"
