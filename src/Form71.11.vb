@@ -207,6 +207,7 @@ Partial Public Class Form71
         mondai = "　関数" & monkotas(3) & "のグラフを書きなさい。"
         gyou2(0, 0, "３．", 5)
         gyou2(20, 0, mondai, 20)
+        penl.Dispose()
 
     End Sub
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
@@ -395,6 +396,7 @@ Partial Public Class Form71
         mondai = "　関数" & monkotas(4) & "のグラフを書きなさい。"
         gyou2(0, 0, "４．", 5)
         gyou2(20, 0, mondai, 20)
+        penl.Dispose()
 
     End Sub
 
@@ -585,6 +587,7 @@ Partial Public Class Form71
         mondai = "　関数" & monkotas(5) & "のグラフを書きなさい。"
         gyou2(0, 0, "５．", 5)
         gyou2(20, 0, mondai, 20)
+        penl.Dispose()
 
     End Sub
 
