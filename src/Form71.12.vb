@@ -271,6 +271,7 @@ Partial Public Class Form71
         sk = "　関数" & monkotas(6) & "のグラフを書きなさい。"
         gyou2(0, 0, "６．", 5)
         gyou2(20, 0, sk, 20)
+        pen3.Dispose()
     End Sub
 
 
