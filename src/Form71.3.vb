@@ -154,7 +154,6 @@ Partial Public Class Form71
                     Else
                         g4.DrawString(hh.ToString, fnt, Brushes.Black, xx + xcnt + 5 + cal, yy - 12)
                     End If
-                    g4.DrawString(hh.ToString, fnt, Brushes.Black, xx + xcnt + 5 + cal, yy - 12)
                     g4.DrawString(bb.ToString, fnt, Brushes.Black, xx + xcnt + 5, 23 + yy - 12)
                     zw = bb.ToString.Length * 13 + 5
                     g4.DrawLine(pen1b, xx + xcnt + 5, 25 + yy - 12, xx + xcnt + zw + 7, 25 + yy - 12)
@@ -379,7 +378,6 @@ Partial Public Class Form71
                     Else
                         g.DrawString(hh.ToString, fnt, Brushes.Black, xx + xcnt + 5 + cal, yy - 12)
                     End If
-                    g.DrawString(hh.ToString, fnt, Brushes.Black, xx + xcnt + 5 + cal, yy - 12)
                     g.DrawString(bb.ToString, fnt, Brushes.Black, xx + xcnt + 5, 23 + yy - 12)
                     zw = bb.ToString.Length * 13 + 5
                     g.DrawLine(pen1b, xx + xcnt + 5, 25 + yy - 12, xx + xcnt + zw + 7, 25 + yy - 12)
