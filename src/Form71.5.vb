@@ -366,7 +366,6 @@ Partial Public Class Form71
                                     g.DrawString(moji7.ToString, fnt1, Brushes.Black, x + x2 + 5, 23 + y - 12)
                                     longpen = moji7.ToString.Length * 13 + 5  '横線の長さ
                                     g.DrawLine(pen2b, x + x2 + 5, 25 + y - 12, x + x2 + longpen + 7, 25 + y - 12)
-                                    x2 = x2 + longpen + 7 + 5
                                     index2 = index2 + moji7.ToString.Length + 1
                                 Else
                                     ' Here the numerator is the longer part, so hosei centres the
