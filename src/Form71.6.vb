@@ -279,7 +279,6 @@ Partial Public Class Form71
 
                                     l1 = br.ToString.Length * 13 + 5
                                     pg.DrawLine(pen2b, zx + bn + 5, 25 + zy - 12, zx + bn + l1 + 7, 25 + zy - 12)
-                                    bn = bn + l1 + 7 + 5
                                     bn2 = bn2 + br.ToString.Length + 1
                                 Else
 
