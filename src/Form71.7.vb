@@ -296,7 +296,6 @@ Partial Public Class Form71
                                 g4.DrawString(O.ToString, fnt1, Brushes.Black, tyukny1 + lenN + 5, 23 + tyukny2 - 12) '文字と記号をセットで出力
                                 smpm_yu = O.ToString.Length * 13 + 5
                                 g4.DrawLine(pen2b, tyukny1 + lenN + 5, 25 + tyukny2 - 12, tyukny1 + lenN + smpm_yu + 7, 25 + tyukny2 - 12)
-                                lenN = lenN + smpm_yu + 7 + 5
                                 juni = juni + O.ToString.Length + 1
                             Else
                                 midasikoex = (N.ToString.Length - O.ToString.Length) * 7
