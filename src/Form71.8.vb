@@ -169,10 +169,10 @@ Partial Public Class Form71
                         wx2 = x11 + 7
                         ' The root's overbar is drawn only if a "√" was seen.
                         If wx1 <> 0 Then g.DrawLine(pen2b, wx1, ty - 12 + 2, wx2, ty - 12 + 1)
+                        g.DrawString(t1, fnt1, Brushes.Black, x11 + 5, ty - 12)
                     End If
                 End If
 
-                g.DrawString(t1, fnt1, Brushes.Black, x11 + 5, ty - 12)
 
                 ' bai is pixels per unit, so len 300 with bai 30 returns 10. A zero bai throws
                 ' OverflowException in CInt.
@@ -270,7 +270,6 @@ Partial Public Class Form71
                                     ky = shita1.ToString.Length * 13 + 5
 
                                     g.DrawLine(pen2b, x10 + k1 + 5, 25 + y10 - 12, x10 + k1 + ky + 7, 25 + y10 - 12)
-                                    k1 = k1 + ky + 7 + 5
                                     k = k + shita1.ToString.Length + 1
 
                                 Else
