@@ -54,12 +54,16 @@ Public Class Form73
         '印刷ダイアログ
         Dim prDialog As New PrintDialog()
         prDialog.Document = pd
-        If prDialog.ShowDialog() = DialogResult.OK Then
-            '印刷
-            pd.Print()
-        End If
-
-        memoryImage.Dispose()
+        Try
+            If prDialog.ShowDialog() = DialogResult.OK Then
+                '印刷
+                pd.Print()
+            End If
+        Finally
+            prDialog.Dispose()
+            pd.Dispose()
+            memoryImage.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' Copies the on-screen pixels of the client area through the window's device context. Any
@@ -98,6 +102,7 @@ Public Class Form73
         '印刷
         Button1.Hide()
         BackColor = Color.White
+        Refresh()
         PrintForm(Me)
         BackColor = SystemColors.Control
         Button1.Show()
@@ -159,7 +164,7 @@ Public Class Form73
             End If
             ' su is a line width in full-width characters, because su2 counts half-width as 1 and
             ' full-width as 2.
-            If su2 > su * 2 Then
+            If su2 >= su * 2 Then
 
                 ' A following stop or comma is drawn at the end of this line so it never starts
                 ' the next one. A space is appended because an extra character is consumed, which
