@@ -158,8 +158,8 @@ Partial Public Class Form81
         Dim tx(2) As Integer
         Dim tx1, ty1 As Integer
         If x1 = x2 Then
-            tx1 = cx
-            ty1 = cy + 100
+            tx1 = cx + 100
+            ty1 = cy
         Else
             If x1 = cx Then
                 tx1 = x2
@@ -467,6 +467,7 @@ Partial Public Class Form81
         mgen = "　関数" + monkotas(1) + "のグラフを書き，yの変域を求めなさい。"
         Call gyou2(0, 0, "１．", 5)
         Call gyou2(20, 0, mgen, 20)
+        pen1.Dispose()
 
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -628,7 +629,7 @@ Partial Public Class Form81
             txx(3) = pa1 * txx(1) / pa2
             txx(4) = pa1 * txx(2) / pa2
             npb = npb + 1
-        Loop Until txx(2) < 9 And txx(3) > -9 And txx(3) < 9 And txx(4) > -9 And txx(4) < 9 And monkotas(3) <> monkotas(1)
+        Loop Until txx(2) < 9 And txx(3) > -9 And txx(3) < 9 And txx(4) > -9 And txx(4) < 9 And InStr(monkotas(1), monkotas(3) + "(") <> 1
 
         txx(5) = 50 + mar1 + (txx(1) + 10) * 25
         txx(6) = 50 + mar1 + (txx(2) + 10) * 25
@@ -731,6 +732,7 @@ Partial Public Class Form81
         mgen = "　関数" + monkotas(3) + "のグラフを書き，yの変域を求めなさい。"
         Call gyou2(0, 0, "２．", 5)
         Call gyou2(20, 0, mgen, 20)
+        pen1.Dispose()
 
     End Sub
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
