@@ -248,6 +248,7 @@ Partial Public Class Form81
             sin(6) = sin(6) + sin(5) + (sinfugo + ("#") + Math.Abs(hennkoak).ToString + ("/") + bomoo.ToString + ("#"))
         End If
 
+        pn.Dispose()
         monkotas(6) = sin(6)
         ' The domain is added only after the loop, because the retry branch rewrites monkotas(5)
         ' and sin(3) depends on the final kazu values.
@@ -399,7 +400,7 @@ Partial Public Class Form81
             kazu(4) = boz * kazu(2) / bomo
             i3 = i3 + 1
 
-        Loop Until kazu(2) < 9 And kazu(3) > -9 And kazu(3) < 9 And kazu(4) > -9 And kazu(4) < 9 And monkotas(7) <> monkotas(5) And monkotas(7) <> monkotas(3) And monkotas(7) <> monkotas(1)
+        Loop Until kazu(2) < 9 And kazu(3) > -9 And kazu(3) < 9 And kazu(4) > -9 And kazu(4) < 9 And monkotas(7) <> Split(monkotas(5), "(")(0) And monkotas(7) <> monkotas(3) And monkotas(7) <> monkotas(1)
         kazu(5) = 50 + t11 + (kazu(1) + 10) * 25
         kazu(6) = 50 + t11 + (kazu(2) + 10) * 25
         kazu(7) = 320 + t12 - kazu(1) * boz / bomo * 25
