@@ -173,7 +173,6 @@ Partial Public Class Form81
                                                             Else
                                                                 gc.DrawString(st1.ToString, fnt, Brushes.Black, xx + cc + 5 + w, yy - 12)
                                                             End If
-                                                            gc.DrawString(st1.ToString, fnt, Brushes.Black, xx + cc + 5 + w, yy - 12)
                                                             ' The denominator sits 23 px below the numerator and
                                                             ' the bar 25 px below it.
                                                             gc.DrawString(st0.ToString, fnt, Brushes.Black, xx + cc + 5, 23 + yy - 12)  '分母 2つ目
@@ -439,7 +438,6 @@ Partial Public Class Form81
                                                             Else
                                                                 g44.DrawString(st1.ToString, fnt, Brushes.Black, xx + cc + 5 + w, yy - 12)
                                                             End If
-                                                            g44.DrawString(st1.ToString, fnt, Brushes.Black, xx + cc + 5 + w, yy - 12)
                                                             g44.DrawString(st0.ToString, fnt, Brushes.Black, xx + cc + 5, 23 + yy - 12)  '分母 2つ目
                                                             Dim ww As Integer = st0.ToString.Length * 13 + 5
                                                             g44.DrawLine(pen1b, xx + cc + 5, 25 + yy - 12, xx + cc + ww + 7, 25 + yy - 12)
