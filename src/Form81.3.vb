@@ -189,7 +189,6 @@ Partial Public Class Form81
                                                             Else
                                                                 g4.DrawString(fraction.ToString, fnt, Brushes.Black, xx + yy2 + 5 + keisansiki, yy - 12)
                                                             End If
-                                                            g4.DrawString(fraction.ToString, fnt, Brushes.Black, xx + yy2 + 5 + keisansiki, yy - 12)
                                                             ' In a stacked fraction the numerator sits at yy-12,
                                                             ' the denominator 23 px lower and the bar 25 px
                                                             ' lower, so the fraction spans both sides of the
@@ -457,7 +456,6 @@ Partial Public Class Form81
                                                             Else
                                                                 g.DrawString(fraction.ToString, fnt, Brushes.Black, xx + yy2 + 5 + keisansiki, yy - 12)
                                                             End If
-                                                            g.DrawString(fraction.ToString, fnt, Brushes.Black, xx + yy2 + 5 + keisansiki, yy - 12)
                                                             g.DrawString(sisiki.ToString, fnt, Brushes.Black, xx + yy2 + 5, 23 + yy - 12)
                                                             anobai = sisiki.ToString.Length * 13 + 5
                                                             g.DrawLine(pen1b, xx + yy2 + 5, 25 + yy - 12, xx + yy2 + anobai + 7, 25 + yy - 12)
