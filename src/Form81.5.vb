@@ -358,7 +358,6 @@ Partial Public Class Form81
 
                             korab = ((a2.ToString.Length * 13) + 5)
                             g.DrawLine(pen2b, t1 + syoku1 + 5, (25 + y1) - 12, t1 + syoku1 + korab + 7, (25 + y1) - 12)
-                            syoku1 = syoku1 + korab + 7 + 5
                             syoku2 = syoku2 + a2.ToString.Length + 1
                         Else
                             Dim kuhaku As Integer = a1.ToString.Length - a2.ToString.Length
