@@ -246,7 +246,6 @@ Partial Public Class Form81
                                 wx = (bunbo.ToString.Length * 13) + 5
 
                                 pg.DrawLine(pen2b, sk + ansx + 5, 25 + asx - 12, sk + ansx + wx + 7, 25 + asx - 12)
-                                ansx = ansx + wx + 7 + 5
                                 keta = keta + bunbo.ToString.Length + 1
                             Else
                                 mx2 = (bunsi.ToString.Length - bunbo.ToString.Length) * 7
