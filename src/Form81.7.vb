@@ -240,7 +240,6 @@ Partial Public Class Form81
                                     ' covers the wider number.
                                     rl6 = bunbo.ToString.Length * 13 + 5
                                     g4.DrawLine(pen2b, CType(rl1 + rl2 + 5, Integer), CType(25 + rl5 - 12, Integer), CType(rl1 + rl2 + rl6 + 7, Integer), CType(25 + rl5 - 12, Integer))
-                                    rl2 = rl2 + rl6 + 7 + 5
                                     rl4 = rl4 + bunbo.ToString.Length + 1
                                 Else
                                     rl8 = (gokei1.ToString.Length - bunbo.ToString.Length) * 7
