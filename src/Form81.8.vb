@@ -320,7 +320,6 @@ Partial Public Class Form81
                                 g.DrawLine(pen2b, stax + sawatax + 5, 25 + stay - 12,
                      stax + sawatax + hutosa + 7, 25 + stay - 12)
 
-                                sawatax = sawatax + hutosa + 7 + 5
                                 kuretyaa = kuretyaa + bunbo.ToString.Length + 1
 
                             Else
