@@ -74,12 +74,17 @@ Public Class Form83
         AddHandler pd.PrintPage, AddressOf PrintDocument1_PrintPage
         'PrintDialogオブジェクトの作成
         Dim dlg As New PrintDialog()
-        dlg.Document = pd
-        'ダイアログを表示する（印刷設定画面が別途開く）
-        If dlg.ShowDialog() = DialogResult.OK Then
-            pd.Print()
-        End If
-        memoryImage.Dispose()
+        Try
+            dlg.Document = pd
+            'ダイアログを表示する（印刷設定画面が別途開く）
+            If dlg.ShowDialog() = DialogResult.OK Then
+                pd.Print()
+            End If
+        Finally
+            dlg.Dispose()
+            pd.Dispose()
+            memoryImage.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' BitBlt copies the pixels currently on screen, so anything overlapping the control at that
@@ -114,6 +119,7 @@ Public Class Form83
         ' Hidden so the print button does not appear in the captured image.
         Button1.Hide()
         Me.BackColor = Color.White
+        Me.Refresh()
         PrintForm(Me)
         Me.BackColor = System.Drawing.SystemColors.Control
         Button1.Show()
@@ -511,7 +517,6 @@ Public Class Form83
                     Else
                         g2.DrawString(moji1.ToString, fnt, Brushes.Black, xx + xx0 + 5 + sabun, yy0 - 12)
                     End If
-                    g2.DrawString(moji1.ToString, fnt, Brushes.Black, xx + xx0 + 5 + sabun, yy0 - 12)
                     g2.DrawString(moji2.ToString, fnt, Brushes.Black, xx + xx0 + 5, 23 + yy0 - 12)
                     urabun = moji2.ToString.Length * 13 + 5
                     g2.DrawLine(pen1b, xx + xx0 + 5, 25 + yy0 - 12, xx + xx0 + urabun + 7, 25 + yy0 - 12)
