@@ -149,6 +149,9 @@ Partial Public Class Form86
         Dim hantei(2) As Integer
         Dim x, y As Integer
         If x1 = x2 Then
+            x = cx + 100
+            y = cy
+        ElseIf y1 = y2 Then
             x = cx
             y = cy + 100
         Else
