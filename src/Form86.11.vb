@@ -255,6 +255,7 @@ Partial Public Class Form86
         monkotas(4) = kotae(6)
 
         monkotas(3) = monkotas(3) & kotae(3)
+        pa.Dispose()
 
         'グラフ
         gc2.DrawImage(pic, 0, 0, 600, 600)
@@ -486,6 +487,7 @@ Partial Public Class Form86
         monkotas(6) = kotae(6)
 
         monkotas(5) = monkotas(5) & kotae(3)
+        pa.Dispose()
 
         'グラフ
         gc3.DrawImage(pic, 0, 0, 600, 600)
