@@ -265,6 +265,7 @@ Partial Public Class Form86
         st = "　関数" & monkotas(7) & "のグラフを書き，yの変域を求めなさい。"
         Call gyou2(0, 0, "４．", 5)
         Call gyou2(20, 0, st, 20)
+        d1l.Dispose()
     End Sub
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
         Call mon5()
@@ -505,6 +506,7 @@ Partial Public Class Form86
         st = "　関数" & monkotas(9) & "のグラフを書き，yの変域を求めなさい。"
         Call gyou2(0, 0, "５．", 5)
         Call gyou2(20, 0, st, 20)
+        d1l.Dispose()
     End Sub
 
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
