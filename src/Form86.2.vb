@@ -181,7 +181,6 @@ Partial Public Class Form86
                                                             Else
                                                                 gc.DrawString(s1.ToString, fnt, Brushes.Black, xx + x1 + 5 + l3, yy - 12)
                                                             End If
-                                                            gc.DrawString(s1.ToString, fnt, Brushes.Black, xx + x1 + 5 + l3, yy - 12)
                                                             ' The denominator sits 23 px below the numerator,
                                                             ' and the bar 25 px below it.
                                                             gc.DrawString(s2.ToString, fnt, Brushes.Black, xx + x1 + 5, 23 + yy - 12)
@@ -448,7 +447,6 @@ Partial Public Class Form86
                                                             Else
                                                                 g44.DrawString(s1.ToString, fnt, Brushes.Black, xx + x1 + 5 + l3, yy - 12)
                                                             End If
-                                                            g44.DrawString(s1.ToString, fnt, Brushes.Black, xx + x1 + 5 + l3, yy - 12)
                                                             g44.DrawString(s2.ToString, fnt, Brushes.Black, xx + x1 + 5, 23 + yy - 12)
                                                             l2 = s2.ToString.Length * 13 + 5
                                                             g44.DrawLine(pen1b, xx + x1 + 5, 25 + yy - 12, xx + x1 + l2 + 7, 25 + yy - 12)
