@@ -209,12 +209,12 @@ Partial Public Class Form86
                                                 '左の部分を取り出し
                                                 sn1 = Strings.Left(st, m)
                                                 'サーチする
-                                                st = st.Remove(0, m + 1) & "   　  "
+                                                st = st.Remove(0, m + 1) & "   　  " & Space(m)
                                                 m = st.IndexOf("#")
                                                 '右の部分を取り出し
                                                 sn2 = Strings.Left(st, m)
                                                 'サーチする
-                                                st = st.Remove(0, m) & "    　 "
+                                                st = st.Remove(0, m) & "    　 " & Space(m)
                                                 '左が０だったとき
                                                 If sn1 = "0" Then
                                                     ' Only a numerator of exactly "0" takes this branch,
@@ -245,7 +245,6 @@ Partial Public Class Form86
                                                             g4.DrawString(sn1.ToString, fnt, Brushes.Black, xx + k + 5 + i1, yy - 12)
                                                         End If
 
-                                                        g4.DrawString(sn1.ToString, fnt, Brushes.Black, xx + k + 5 + i1, yy - 12)
                                                         g4.DrawString(sn2.ToString, fnt, Brushes.Black, xx + k + 5, 23 + yy - 12)
                                                         ' The bar is 13 px per character of the longer part
                                                         ' plus 5, so a three-character denominator gives 44
@@ -575,12 +574,12 @@ Partial Public Class Form86
                                                 '左の部分を取り出し
                                                 sn1 = Strings.Left(st, m)
                                                 'サーチする
-                                                st = st.Remove(0, m + 1) & "   　  "
+                                                st = st.Remove(0, m + 1) & "   　  " & Space(m)
                                                 m = st.IndexOf("#")
                                                 '右の部分を取り出し
                                                 sn2 = Strings.Left(st, m)
                                                 'サーチする
-                                                st = st.Remove(0, m) & "    　 "
+                                                st = st.Remove(0, m) & "    　 " & Space(m)
                                                 '左が０だったとき
                                                 If sn1 = "0" Then
                                                     g.DrawString("0", fnt, Brushes.Black, xx + k, yy)
@@ -602,7 +601,6 @@ Partial Public Class Form86
                                                             g.DrawString(sn1.ToString, fnt, Brushes.Black, xx + k + 5 + i1, yy - 12)
                                                         End If
 
-                                                        g.DrawString(sn1.ToString, fnt, Brushes.Black, xx + k + 5 + i1, yy - 12)
                                                         g.DrawString(sn2.ToString, fnt, Brushes.Black, xx + k + 5, 23 + yy - 12)
                                                         i2 = sn2.ToString.Length * 13 + 5
 
