@@ -433,10 +433,9 @@ Partial Public Class Form86
         aa = (ay - by) ^ 2 + (ax - bx) ^ 2
         bb = (cy - by) * (ay - by) * (ax - bx) + (ay - by) ^ 2 * bx + (ax - bx) ^ 2 * cx
         at(1) = bb / aa
-        ' y comes from the line through B, so ax must differ from bx: a vertical AB divides by
-        ' zero here. It is built from the already rounded at(1), so on steep lines y can be
-        ' slightly off.
-        at(2) = (ay - by) * (at(1) - bx) / (ax - bx) + by
+        ' y is found the same way as x, with the roles of x and y swapped, so it does not
+        ' depend on the rounded at(1) and a vertical AB needs no special case.
+        at(2) = ((cx - bx) * (ax - bx) * (ay - by) + (ax - bx) ^ 2 * by + (ay - by) ^ 2 * cy) / aa
         Select Case kaku
             Case 0
             Case 1
