@@ -372,7 +372,6 @@ Partial Public Class Form86
                                     ' The bar spans 13 px per denominator character plus 7. A
                                     ' two-character denominator gives a 33 px bar.
                                     g.DrawLine(pen2b, syoki1 + hanten3 + 5, 25 + nextedai1 - 12, syoki1 + hanten3 + irogineno + 7, 25 + nextedai1 - 12)
-                                    hanten3 = hanten3 + irogineno + 7 + 5
                                     hanten4 = hanten4 + shita3.ToString.Length + 1
                                 Else
                                     ti = (shita2.ToString.Length - shita3.ToString.Length) * 7
