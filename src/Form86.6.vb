@@ -213,7 +213,6 @@ Partial Public Class Form86
                                     pg.DrawString(bunsi.ToString, fnt1, Brushes.Black, rainiti + sum + 5, 23 + raitie - 12)
                                     tas = bunsi.ToString.Length * 13 + 5
                                     pg.DrawLine(pen2b, rainiti + sum + 5, 25 + raitie - 12, rainiti + sum + tas + 7, 25 + raitie - 12)
-                                    sum = sum + tas + 7 + 5
                                     rai = rai + bunsi.ToString.Length + 1
                                 Else
                                     hirosa = (gensyou.ToString.Length - bunsi.ToString.Length) * 7
