@@ -253,7 +253,6 @@ Partial Public Class Form86
                                     e4 = sb4.ToString.Length * 13 + 5
 
                                     g4.DrawLine(pen2b, sx2 + oy2 + 5, 25 + sy2 - 12, sx2 + oy2 + e4 + 7, 25 + sy2 - 12)
-                                    oy2 = oy2 + e4 + 7 + 5
                                     keta = keta + sb4.ToString.Length + 1
 
                                 Else ' 5√38/3#
