@@ -220,7 +220,6 @@ Partial Public Class Form86
                             ' gives haba 31.
                             haba = kobun.ToString.Length * 13 + 5
                             g.DrawLine(pen2b, kinnbunn + Byy + 5, 25 + sisaSpc - 12, kinnbunn + Byy + haba + 7, 25 + sisaSpc - 12)
-                            Byy = Byy + haba + 7 + 5
                             suubunn = suubunn + kobun.ToString.Length + 1
                         Else
                             zure = (bunsi.ToString.Length - kobun.ToString.Length) * 7 + 0
