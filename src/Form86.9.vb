@@ -181,7 +181,7 @@ Partial Public Class Form86
     End Function
     ''' <summary>
     ''' Same measurement and marking as Kakudo, drawn on pg. The right-angle box for hyouji 1 goes
-    ''' to g, so g must also be assigned.
+    ''' to pg as well.
     ''' </summary>
     Public Function GKakudo(x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer, x3 As Integer, y3 As Integer, sen As Integer, siti As Integer, hyouji As Integer, st As String, hiti As Integer, ka As Boolean, kei As Boolean) As Single()
         Dim kk(4) As Single
@@ -254,8 +254,8 @@ Partial Public Class Form86
                         ty = CInt(y2 + siti * 1.42 * Math.Sin((k + 45) / 180 * Math.PI))
                         tx2 = CInt(x2 + siti * Math.Cos(k2 / 180 * Math.PI))
                         ty2 = CInt(y2 + siti * Math.Sin(k2 / 180 * Math.PI))
-                        g.DrawLine(pen2b, tx1, ty1, tx, ty)
-                        g.DrawLine(pen2b, tx2, ty2, tx, ty)
+                        pg.DrawLine(pen2b, tx1, ty1, tx, ty)
+                        pg.DrawLine(pen2b, tx2, ty2, tx, ty)
                     Else
                         hx = CInt(x2 + hiti * Math.Cos(((k + k2) / 2) / 180 * Math.PI))
                         hy = CInt(y2 + hiti * Math.Sin(((k + k2) / 2) / 180 * Math.PI))
@@ -328,7 +328,7 @@ Partial Public Class Form86
     End Function
     ''' <summary>
     ''' Same as Kakudo, drawn mostly on g4. With ka the first ray goes to pg and the second to g4.
-    ''' The hyouji 1 right-angle box goes to g, so all three surfaces must be assigned.
+    ''' The hyouji 1 right-angle box goes to g4, so pg and g4 must both be assigned.
     ''' </summary>
     Public Function G4Kakudo(x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer, x3 As Integer, y3 As Integer, sen As Integer, siti As Integer, hyouji As Integer, st As String, hiti As Integer, ka As Boolean, kei As Boolean) As Single()
         Dim kk(4) As Single
@@ -401,8 +401,8 @@ Partial Public Class Form86
                         ty = CInt(y2 + siti * 1.42 * Math.Sin((k + 45) / 180 * Math.PI))
                         tx2 = CInt(x2 + siti * Math.Cos(k2 / 180 * Math.PI))
                         ty2 = CInt(y2 + siti * Math.Sin(k2 / 180 * Math.PI))
-                        g.DrawLine(pen2b, tx1, ty1, tx, ty)
-                        g.DrawLine(pen2b, tx2, ty2, tx, ty)
+                        g4.DrawLine(pen2b, tx1, ty1, tx, ty)
+                        g4.DrawLine(pen2b, tx2, ty2, tx, ty)
                     Else
                         hx = CInt(x2 + hiti * Math.Cos(((k + k2) / 2) / 180 * Math.PI))
                         hy = CInt(y2 + hiti * Math.Sin(((k + k2) / 2) / 180 * Math.PI))
