@@ -23,6 +23,9 @@ Public Class Form87
                 pd.Print()
             End If
         End If
+        setup.Dispose()
+        dialog.Dispose()
+        pd.Dispose()
 
     End Sub
 
