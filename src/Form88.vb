@@ -611,7 +611,6 @@ Public Class Form88
                                                             Else
                                                                 g2.DrawString(syo.ToString, fnt, Brushes.Black, xx + number + 5 + shite, yy - 12)
                                                             End If
-                                                            g2.DrawString(syo.ToString, fnt, Brushes.Black, xx + number + 5 + shite, yy - 12)
                                                             g2.DrawString(bu.ToString, fnt, Brushes.Black, xx + number + 5, 23 + yy - 12)
                                                             cn = bu.ToString.Length * 13 + 5
                                                             g2.DrawLine(pen1b, xx + number + 5, 25 + yy - 12, xx + number + cn + 7, 25 + yy - 12)
