@@ -138,9 +138,9 @@ Partial Public Class Form91
         g2.DrawString("x", fntge, Brushes.Black, 553 + ax, 556 + ay)
         g2.DrawString("y", fntge, Brushes.Black, 40 + ax, 45 + ay)
 
-        ' Dotted guides to the point (2, 5), drawn at the same spot whatever myu is.
-        g2.DrawLine(pen2b, 50 + ax + 0, 320 + ay, 50 + ax + 100, 320 + ay)
-        g2.DrawLine(pen2b, 50 + ax + 100, 320 + ay, 50 + ax + 100, 570 + ay)
+        ' Dotted guides to the point (lr(2), yu(2)) quoted in the question.
+        g2.DrawLine(pen2b, 50 + ax + 0, 570 + ay - 50 * yu(2), 50 + ax + 50 * lr(2), 570 + ay - 50 * yu(2))
+        g2.DrawLine(pen2b, 50 + ax + 50 * lr(2), 570 + ay - 50 * yu(2), 50 + ax + 50 * lr(2), 570 + ay)
 
         For pa1 As Integer = 0 To 20 Step 2
             g4.DrawLine(pen2b, 50 + ax, 70 + pa1 * 25 + ay, 550 + ax, 70 + pa1 * 25 + ay)
@@ -158,8 +158,8 @@ Partial Public Class Form91
         g4.DrawString("x", fntge, Brushes.Black, 553 + ax, 556 + ay)
         g4.DrawString("y", fntge, Brushes.Black, 40 + ax, 45 + ay)
 
-        g4.DrawLine(pen2b, 50 + ax + 0, 320 + ay, 50 + ax + 100, 320 + ay)
-        g4.DrawLine(pen2b, 50 + ax + 100, 320 + ay, 50 + ax + 100, 570 + ay)
+        g4.DrawLine(pen2b, 50 + ax + 0, 570 + ay - 50 * yu(2), 50 + ax + 50 * lr(2), 570 + ay - 50 * yu(2))
+        g4.DrawLine(pen2b, 50 + ax + 50 * lr(2), 570 + ay - 50 * yu(2), 50 + ax + 50 * lr(2), 570 + ay)
 
 
         ' sqrt(myu/mlr) is where A meets the hyperbola. Integer assignment rounds, so pk1 is the
