@@ -159,7 +159,7 @@ Partial Public Class Form91
                                                 fu2 = st.IndexOf("/")
                                                 bunsu1 = Microsoft.VisualBasic.Left(st, fu2)
                                                 ' A fraction uses numerator + denominator + 3
-                                                ' characters in one pass and adds 1 + 6 + 6 = 13
+                                                ' characters in one pass and adds at least 1 + 6 + 6 = 13
                                                 ' padding characters, some of them ideographic
                                                 ' spaces.
                                                 st = st.Remove(0, fu2 + 1) + "   　  "
@@ -167,7 +167,7 @@ Partial Public Class Form91
                                                 bunsu2 = Microsoft.VisualBasic.Left(st, fu2)
                                                 ' The closing "#" stays at the front for the
                                                 ' end-of-pass Remove.
-                                                st = st.Remove(0, fu2) + "    　 "
+                                                st = st.Remove(0, fu2) + "    　 " + Space(Math.Max(0, bunsu1.Length + bunsu2.Length - 11))
                                                 ' A numerator of exactly "0" draws a single 0 and
                                                 ' drops the denominator.
                                                 If bunsu1 = "0" Then '分子が0の場合
@@ -195,7 +195,6 @@ Partial Public Class Form91
                                                                 gc.DrawString(bunsu1.ToString, fnt, Brushes.Black, xx + xxx + 5 + j, yy - 12)
 
                                                             End If
-                                                            gc.DrawString(bunsu1.ToString, fnt, Brushes.Black, xx + xxx + 5 + j, yy - 12)
                                                             ' The denominator sits 23 px below the numerator,
                                                             ' with the bar 2 px under its top.
                                                             gc.DrawString(bunsu2.ToString, fnt, Brushes.Black, xx + xxx + 5, 23 + yy - 12)
@@ -455,7 +454,7 @@ Partial Public Class Form91
                                                 st = st.Remove(0, fu2 + 1) + "   　  "
                                                 fu2 = st.IndexOf("#")
                                                 bunsu2 = Microsoft.VisualBasic.Left(st, fu2)
-                                                st = st.Remove(0, fu2) + "    　 "
+                                                st = st.Remove(0, fu2) + "    　 " + Space(Math.Max(0, bunsu1.Length + bunsu2.Length - 11))
                                                 If bunsu1 = "0" Then '分子が0の場合
                                                     g44.DrawString("0", fnt, Brushes.Black, xx + xxx, yy)
                                                     xxx = xxx + 15
@@ -475,7 +474,6 @@ Partial Public Class Form91
                                                                 g44.DrawString(bunsu1.ToString, fnt, Brushes.Black, xx + xxx + 5 + j, yy - 12)
 
                                                             End If
-                                                            g44.DrawString(bunsu1.ToString, fnt, Brushes.Black, xx + xxx + 5 + j, yy - 12)
                                                             g44.DrawString(bunsu2.ToString, fnt, Brushes.Black, xx + xxx + 5, 23 + yy - 12)
                                                             fu2 = bunsu2.ToString.Length * 13 + 5
                                                             g44.DrawLine(pen1b, xx + xxx + 5, 25 + yy - 12, xx + xxx + fu2 + 7, 25 + yy - 12)
