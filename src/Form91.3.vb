@@ -97,7 +97,7 @@ Partial Public Class Form91
                 st = st.Remove(0, ichiA + 1) & "   　  "
                 ichiA = st.IndexOf("#")
                 na_buA = Strings.Left(st, ichiA)
-                st = st.Remove(0, ichiA) & "    　 "
+                st = st.Remove(0, ichiA) & "    　 " & Space(Math.Max(0, na_bu_na.Length + na_buA.Length - 11))
 
                 ' A zero numerator is drawn as a plain 0 and a denominator of 1 as the bare
                 ' numerator, both inline instead of stacked.
@@ -296,7 +296,7 @@ Partial Public Class Form91
                 st = st.Remove(0, ichiA + 1) & "   　  "
                 ichiA = st.IndexOf("#")
                 na_buA = Strings.Left(st, ichiA)
-                st = st.Remove(0, ichiA) & "    　 "
+                st = st.Remove(0, ichiA) & "    　 " & Space(Math.Max(0, na_bu_na.Length + na_buA.Length - 11))
 
                 If na_bu_na = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + x1y1, yy)
