@@ -365,7 +365,7 @@ Partial Public Class Form91
                 g3.DrawString(jj, fnt, Brushes.Black, xx + x + 3, yy)
                 x = x + (jj.Length * 16)
                 moji = moji + jj.Length
-                g3.DrawArc(pen1b, x - jj.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + x - jj.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + x + 3, yy - 2)
