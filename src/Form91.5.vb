@@ -225,9 +225,9 @@ Partial Public Class Form91
                         If lx2 Then
                             g.DrawLine(pen2b, lx2, cy4 - 12 + 2, kBC, cy4 - 12 + 1)
                         End If
+                        g.DrawString(tx, fnt1, Brushes.Black, lx1 + 5, cy4 - 12)
                     End If
                 End If
-                g.DrawString(tx, fnt1, Brushes.Black, lx1 + 5, cy4 - 12)
                 Senatai = Math.Round(L1 / bai)
             Case 1   '補助として表記(bai以上　）
                 aBC = Math.Round(L1 / bai).ToString
@@ -292,11 +292,10 @@ Partial Public Class Form91
                                     g.DrawString(bbb1.ToString, fnt1, Brushes.Black, lx1 + lx2 + 5 + sa1, L11 - 13)
                                     g.DrawString(bb1.ToString, fnt1, Brushes.Black, lx1 + lx2 + 5, 23 + L11 - 12)
                                     ' The bar is 13 px per denominator digit plus 7, so "1/12"
-                                    ' gives 33 px. lx2 then moves 12 px past lx3 for whatever
-                                    ' follows.
+                                    ' gives 33 px. The unit text then follows 5 px past the end
+                                    ' of the bar.
                                     lx3 = bb1.ToString.Length * 13 + 5
                                     g.DrawLine(pen2b, lx1 + lx2 + 5, 25 + L11 - 12, lx1 + lx2 + lx3 + 7, 25 + L11 - 12)
-                                    lx2 = lx2 + lx3 + 7 + 5
                                     kBC = kBC + bb1.ToString.Length + 1
                                 Else                                                     '(分子≧分母)
                                     Dim sa1 As Integer = (bbb1.ToString.Length - bb1.ToString.Length) * 7
