@@ -137,9 +137,9 @@ Partial Public Class Form91
                         If ssx <> 0 Then
                             pg.DrawLine(pen2b, ssx, geta - 12 + 2, sb, geta - 12 + 1)
                         End If
+                        pg.DrawString(syakuden, fnt1, Brushes.Black, sa + 5, geta - 12)
                     End If
                 End If
-                pg.DrawString(syakuden, fnt1, Brushes.Black, sa + 5, geta - 12)
                 ' bai must be nonzero. shix / bai is Double division, so a zero gives Infinity or
                 ' NaN, and the Integer conversion throws OverflowException. The conversion rounds
                 ' half to even, e.g. 25 / 10 gives 2.
@@ -221,7 +221,6 @@ Partial Public Class Form91
                                 pg.DrawString(bunbo.ToString, fnt1, Brushes.Black, yx + shix0 + 5, 23 + syape3 - 12)
                                 moji3 = bunbo.ToString.Length * 13 + 5
                                 pg.DrawLine(pen2b, yx + shix0 + 5, 25 + syape3 - 12, yx + shix0 + moji3 + 7, 25 + syape3 - 12)
-                                shix0 = shix0 + moji3 + 7 + 5
                                 shi3 = shi3 + bunbo.ToString.Length + 1
                             Else
                                 moji2 = (bunsi.ToString.Length - bunbo.ToString.Length) * 7
