@@ -151,9 +151,9 @@ Partial Public Class Form91
                         ' to x+40.
                         mari = x2 + 7
                         If ruiseki <> 0 Then g.DrawLine(pen2b, ruiseki, hyoujiy - 12 + 2, mari, hyoujiy - 12 + 1)
+                        g.DrawString(strsen, fnt1, Brushes.Black, x2 + 5, hyoujiy - 12)
                     End If
                 End If
-                g.DrawString(strsen, fnt1, Brushes.Black, x2 + 5, hyoujiy - 12)
 
 
                 ' With bai = 0 the quotient is Infinity or NaN and the Integer conversion throws
@@ -241,7 +241,6 @@ Partial Public Class Form91
 
                             len4 = str3.ToString.Length * 13 + 5 '7-9変更13と5を追加
                             g.DrawLine(pen2b, xk2 + ruiseki + 5, 25 + zzz - 12, xk2 + ruiseki + len4 + 7, 25 + zzz - 12)
-                            ruiseki = ruiseki + len4 + 7 + 5
                             zenkazu = zenkazu + str3.ToString.Length + 1
                         Else '##2-27変更
                             Dim len3 As Integer = (str2.ToString.Length - str3.ToString.Length) * 7
@@ -277,7 +276,6 @@ Partial Public Class Form91
                             len4 = str2.ToString.Length * 13 + 5
                             g.DrawLine(pen2b, xk2 + ruiseki + 5, 25 + zzz - 12, xk2 + ruiseki + len4 + 7 + mari, 25 + zzz - 12)
                         End If
-                        '2-2追加　　なぜか上まわりしました??????????????
                         If sen = True Then g.DrawString(strsen, fnt1, Brushes.Black, xk2 + ruiseki + len4 + 7 + mari + 5, hyoujiy - 12)
                     Else
                         If sh >= "a" And str < "{" Then
