@@ -153,8 +153,8 @@ Partial Public Class Form91
         Dim ny As Integer
 
         If x1 = x2 Then
-            nx = cx
-            ny = cy + 100
+            nx = cx + 100
+            ny = cy
         Else
             If x1 = cx Then
                 nx = x2
@@ -210,6 +210,7 @@ Partial Public Class Form91
         ' it to the plot area, so they must come after the curve. They also erase anything drawn
         ' outside that area before this call.
         g2.DrawCurve(gapen4, ppp, 0.9)
+        gapen4.Dispose()
         g2.FillRectangle(Brushes.White, 550 + xx + 3, 0, 600, 600)
         g2.FillRectangle(Brushes.White, 0, 0, 600, 70 + yy)
         g2.FillRectangle(Brushes.White, 0, 570 + yy + 3, 600, 600)
@@ -272,6 +273,7 @@ Partial Public Class Form91
 
         g2.DrawLine(gpendash, 50 + startx + 0, 320 + starty, 50 + startx + 100, 320 + starty)
         g2.DrawLine(gpendash, 50 + startx + 100, 320 + starty, 50 + startx + 100, 570 + starty) '点A
+        gpendash.Dispose()
 
         g2.DrawString("A", fnt, Brushes.Black, 50 + startx + 100 + 10, 320 + starty - 15)
         g2.DrawString("B", fnt, Brushes.Black, 50 + startx + 0 + 10, 445 + starty - 15)
@@ -452,6 +454,7 @@ Partial Public Class Form91
             g2.DrawString("5", fntg, Brushes.Black, 30 + startx + 100 + 10, 575 + starty)
             g2.DrawString("分", fntg, Brushes.Black, 30 + startx + 500 + 10, 575 + starty)
         End If
+        gpendash.Dispose()
 
         g2.DrawString("O", fntg, Brushes.Black, 30 + startx, 575 + starty)
         g2.DrawString("x", fntge, Brushes.Black, 553 + startx, 556 + starty)
