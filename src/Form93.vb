@@ -97,21 +97,25 @@ Public Class Form93
         'フォームのイメージを取得する
         memoryImage = CaptureControl(frm)
 
-        '印刷を行うPrintDocumentオブジェクトを作成
-        Dim pd As New Printing.PrintDocument()
-        '印刷時のイベントハンドラを指定
-        AddHandler pd.PrintPage, AddressOf PrintDocument1_PrintPage
+        Try
+            '印刷を行うPrintDocumentオブジェクトを作成
+            Using pd As New Printing.PrintDocument()
+                '印刷時のイベントハンドラを指定
+                AddHandler pd.PrintPage, AddressOf PrintDocument1_PrintPage
 
-        '印刷ダイアログを表示する
-        Dim dlg As New PrintDialog()
-        dlg.Document = pd
-        If dlg.ShowDialog() = DialogResult.OK Then
-            '印刷ボタンが押された時は印刷
-            pd.Print()
-        End If
-
-        'リソースを解放する
-        memoryImage.Dispose()
+                '印刷ダイアログを表示する
+                Using dlg As New PrintDialog()
+                    dlg.Document = pd
+                    If dlg.ShowDialog() = DialogResult.OK Then
+                        '印刷ボタンが押された時は印刷
+                        pd.Print()
+                    End If
+                End Using
+            End Using
+        Finally
+            'リソースを解放する
+            memoryImage.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -167,6 +171,7 @@ Public Class Form93
     Private Sub Button1_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Button1.Hide()
         Me.BackColor = Color.White
+        Me.Refresh()
         'フォームを印刷
         PrintForm(Me)
         Me.BackColor = System.Drawing.SystemColors.Control
@@ -604,7 +609,6 @@ Public Class Form93
                         Else
                             g2.DrawString(hi1.ToString, fnt, Brushes.Black, xx + x + 5 + s1, yy - 12)
                         End If
-                        g2.DrawString(hi1.ToString, fnt, Brushes.Black, xx + x + 5 + s1, yy - 12)
                         g2.DrawString(hi2.ToString, fnt, Brushes.Black, xx + x + 5, 23 + yy - 12)
                         j = hi2.ToString.Length * 13 + 5
                         g2.DrawLine(pen1b, xx + x + 5, 25 + yy - 12, xx + x + j + 7, 25 + yy - 12)
