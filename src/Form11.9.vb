@@ -133,10 +133,9 @@ Partial Public Class Form11
         bb = (y3 - y1) * (x2 - x1) * (y2 - y1) + x3 * (x2 - x1) * (x2 - x1) + x1 * (y2 - y1) * (y2 - y1)
         bb2 = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         ss1 = bb / bb2
-        ' y is read off the line at the rounded ss1 and divides by x2 - x1, so this needs x1 <>
-        ' x2.
-        bb = (y2 - y1) * (ss1 - x1) + y1 * (x2 - x1)
-        bb2 = x2 - x1
+        ' y is the y part of the same projection, so a vertical line needs no special case.
+        bb = (x3 - x1) * (y2 - y1) * (x2 - x1) + y3 * (y2 - y1) * (y2 - y1) + y1 * (x2 - x1) * (x2 - x1)
+        bb2 = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         ss2 = bb / bb2
         Keta(1) = ss1
         Keta(2) = ss2

@@ -140,10 +140,10 @@ Partial Public Class Form21
         Dim kb As Integer
         kb = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         kx = kc / kb
-        kc = (y2 - y1) * (kx - x1) + y1 * (x2 - x1)
-        ' ky is read back off the line's slope, so x1 must differ from x2. A zero kb makes the
-        ' division infinite or NaN, and converting that to Integer raises OverflowException.
-        kb = (x2 - x1)
+        kc = (x3 - x1) * (y2 - y1) * (x2 - x1) + y3 * (y2 - y1) * (y2 - y1) + y1 * (x2 - x1) * (x2 - x1)
+        ' ky is the y part of the same projection. Two equal points make kb zero, the division
+        ' NaN, and converting that to Integer raises OverflowException.
+        kb = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         ky = kc / kb
         k(1) = kx
         k(2) = ky

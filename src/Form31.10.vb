@@ -145,8 +145,7 @@ Partial Public Class Form31
 
     ''' <summary>
     ''' Returns the foot of the perpendicular from (x3, y3) to the line through (x1, y1) and (x2,
-    ''' y2), in elements 1 and 2. x1 must differ from x2 because cy divides by x2 - x1. Example: the
-    ''' line (0,0)-(10,0) and the point (3,5) give (3,0).
+    ''' y2), in elements 1 and 2. Example: the line (0,0)-(10,0) and the point (3,5) give (3,0).
     ''' </summary>
     Function Tkten(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, ByVal x3 As Integer, ByVal y3 As Integer) As Integer()
         Dim cx As Integer
@@ -157,8 +156,8 @@ Partial Public Class Form31
         Dim bun As Integer
         bun = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         cx = suu / bun
-        suu = (y2 - y1) * (cx - x1) + y1 * (x2 - x1)
-        bun = (x2 - x1)
+        suu = (x3 - x1) * (y2 - y1) * (x2 - x1) + y3 * (y2 - y1) * (y2 - y1) + y1 * (x2 - x1) * (x2 - x1)
+        bun = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         cy = suu / bun
         a(1) = cx
         a(2) = cy

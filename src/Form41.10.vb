@@ -132,14 +132,12 @@ Partial Public Class Form41
         Dim tkten1(2) As Integer
         Dim x0, y0 As Integer
         pu = (y3 - y1) * (x2 - x1) * (y2 - y1) + x3 * (x2 - x1) * (x2 - x1) + x1 * (y2 - y1) * (y2 - y1)
-        ' The two line points must differ. x0 is rounded to Integer here, before y0 is computed
-        ' from it.
+        ' The two line points must differ.
         pu = pu / ((y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1))
         x0 = pu
-        pu = (y2 - y1) * (x0 - x1) + y1 * (x2 - x1)
-        ' Needs x1 <> x2: for a vertical line this divides by zero, and converting the result to
-        ' Integer throws.
-        pu = pu / (x2 - x1)
+        pu = (x3 - x1) * (y2 - y1) * (x2 - x1) + y3 * (y2 - y1) * (y2 - y1) + y1 * (x2 - x1) * (x2 - x1)
+        ' y0 is the y part of the same projection, so a vertical line needs no special case.
+        pu = pu / ((y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1))
         y0 = pu
         tkten1(1) = x0
         tkten1(2) = y0

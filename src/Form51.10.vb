@@ -152,11 +152,10 @@ Partial Public Class Form51
         bun = ((y3 - y1) * (x2 - x1) * (y2 - y1) + x3 * (x2 - x1) * (x2 - x1) + x1 * (y2 - y1) * (y2 - y1))
         bo = ((y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1))
         x4 = CInt(bun / bo)
-        bun = ((y2 - y1) * (x4 - x1) + y1 * (x2 - x1))
-        ' y4 comes from the line equation and divides by x2-x1. A vertical line, or two equal
-        ' points (bo=0), gives an infinite or NaN quotient, and CInt then throws
-        ' OverflowException.
-        bo = ((x2 - x1))
+        bun = ((x3 - x1) * (y2 - y1) * (x2 - x1) + y3 * (y2 - y1) * (y2 - y1) + y1 * (x2 - x1) * (x2 - x1))
+        ' y4 is the y part of the same projection. Two equal points (bo=0) give a NaN quotient,
+        ' and CInt then throws OverflowException.
+        bo = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         y4 = CInt(bun / bo)
         ccc(1) = x4
         ccc(2) = y4

@@ -149,8 +149,8 @@ Partial Public Class Form71
 
     ''' <summary>
     ''' Returns the foot of the perpendicular from (x3, y3) to the line through (x1, y1) and (x2,
-    ''' y2). Needs x1 &lt;&gt; x2, because y is found from the line's slope. Example: line
-    ''' (0,0)-(10,0) and point (4,7) give a = 400 and b = 100, so the result is (4, 0).
+    ''' y2). Example: line (0,0)-(10,0) and point (4,7) give a = 400 and b = 100, so the result is
+    ''' (4, 0).
     ''' </summary>
     Public Function Tkten(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, ByVal x3 As Integer, ByVal y3 As Integer) As Integer()
         Dim x, y As Integer
@@ -161,8 +161,8 @@ Partial Public Class Form71
         b = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         x = a / b
 
-        a = (y2 - y1) * (x - x1) + y1 * (x2 - x1)
-        b = (x2 - x1)
+        a = (x3 - x1) * (y2 - y1) * (x2 - x1) + y3 * (y2 - y1) * (y2 - y1) + y1 * (x2 - x1) * (x2 - x1)
+        b = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         y = a / b
         outnb(1) = x
         outnb(2) = y

@@ -131,9 +131,8 @@ Partial Public Class Form81
     End Function
     ''' <summary>
     ''' Returns the foot of the perpendicular from (x3, y3) to the line through (x1, y1) and (x2,
-    ''' y2). x is the projection over the squared length; y is then read off the line at the rounded
-    ''' x. The two points must differ and x1 must differ from x2, since the steps divide by these.
-    ''' E.g. line (0,0)-(2,2), point (0,2): a1 = 8/8 = 1, a2 = 2/2 = 1.
+    ''' y2). x and y are the projection over the squared length, so the two points must differ.
+    ''' E.g. line (0,0)-(2,2), point (0,2): a1 = 8/8 = 1, a2 = 8/8 = 1.
     ''' </summary>
     Function Tkten(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, ByVal x3 As Integer, ByVal y3 As Integer) As Integer()
         Dim a1, a2, a3, a4 As Integer
@@ -141,8 +140,8 @@ Partial Public Class Form81
         a3 = (y3 - y1) * (x2 - x1) * (y2 - y1) + x3 * (x2 - x1) * (x2 - x1) + x1 * (y2 - y1) * (y2 - y1)
         a4 = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         a1 = a3 / a4
-        a3 = (y2 - y1) * (a1 - x1) + y1 * (x2 - x1)
-        a4 = x2 - x1
+        a3 = (x3 - x1) * (y2 - y1) * (x2 - x1) + y3 * (y2 - y1) * (y2 - y1) + y1 * (x2 - x1) * (x2 - x1)
+        a4 = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         a2 = a3 / a4
         tn(1) = a1
         tn(2) = a2

@@ -125,8 +125,7 @@ Partial Public Class Form86
     End Function
     ''' <summary>
     ''' Finds the foot of the perpendicular from (x3, y3) to the line through (x1, y1) and (x2, y2).
-    ''' It needs x1 &lt;&gt; x2, because y comes from the line's slope. The line (0,0)-(4,0) and the
-    ''' point (2,3) give (2,0).
+    ''' The line (0,0)-(4,0) and the point (2,3) give (2,0).
     ''' </summary>
     Function Tkten(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, ByVal x3 As Integer, ByVal y3 As Integer) As Integer()
         Dim tgx, tgy As Integer
@@ -136,8 +135,8 @@ Partial Public Class Form86
         bunsi = (y3 - y1) * (x2 - x1) * (y2 - y1) + x3 * (x2 - x1) * (x2 - x1) + x1 * (y2 - y1) * (y2 - y1)
         bunbo = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         tgx = bunsi / bunbo
-        bunsi = (y2 - y1) * (tgx - x1) + y1 * (x2 - x1)
-        bunbo = x2 - x1
+        bunsi = (x3 - x1) * (y2 - y1) * (x2 - x1) + y3 * (y2 - y1) * (y2 - y1) + y1 * (x2 - x1) * (x2 - x1)
+        bunbo = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         tgy = bunsi / bunbo
 
         hantei(1) = tgx

@@ -125,8 +125,8 @@ Partial Public Class Form91
 
     ''' <summary>
     ''' Returns the foot of the perpendicular from (x3, y3) to the line through (x1, y1) and (x2,
-    ''' y2), in indexes 1 and 2. y is read off the line's slope, so x1 must differ from x2. Example:
-    ''' line (0, 0)–(4, 4) and point (4, 0) give 64 / 32 = 2 and 8 / 4 = 2, so the foot is (2, 2).
+    ''' y2), in indexes 1 and 2. Example: line (0, 0)–(4, 4) and point (4, 0) give 64 / 32 = 2 for
+    ''' both, so the foot is (2, 2).
     ''' </summary>
     Public Function Tkten(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, ByVal x3 As Integer, ByVal y3 As Integer) As Integer()
         Dim re(2) As Integer
@@ -135,8 +135,8 @@ Partial Public Class Form91
         Dim ss As Integer = (y3 - y1) * (x2 - x1) * (y2 - y1) + x3 * (x2 - x1) * (x2 - x1) + x1 * (y2 - y1) * (y2 - y1)
         Dim ss2 As Integer = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         nx = ss / ss2
-        ss = (y2 - y1) * (nx - x1) + y1 * (x2 - x1)
-        ss2 = x2 - x1
+        ss = (x3 - x1) * (y2 - y1) * (x2 - x1) + y3 * (y2 - y1) * (y2 - y1) + y1 * (x2 - x1) * (x2 - x1)
+        ss2 = (y2 - y1) * (y2 - y1) + (x2 - x1) * (x2 - x1)
         ny = ss / ss2
         re(1) = nx
         re(2) = ny
