@@ -152,10 +152,13 @@ Partial Public Class Form11
         If x1 = x2 Then
             x3 = cx + 100
             y3 = cy
+        ElseIf y1 = y2 Then
+            x3 = cx
+            y3 = cy + 100
 
         Else
-            ' Uses x2 when x1 equals cx, so the point returned is not (cx, cy) itself. This branch
-            ' divides by y2 - y1 and needs y1 <> y2.
+            ' Uses x2 when x1 equals cx, so the point returned is not (cx, cy) itself. y1 = y2 is
+            ' handled above, so y2 - y1 is not zero here.
             If x1 = cx Then
                 x3 = x2
                 y3 = ((x1 - x2) * (x2 - cx) / (y2 - y1)) + cy

@@ -160,10 +160,12 @@ Partial Public Class Form21
         If x1 = x2 Then
             dx = cx + 100
             dy = cy
+        ElseIf y1 = y2 Then
+            dx = cx
+            dy = cy + 100
         Else
             ' The point is placed at whichever of x1, x2 is not cx, so it never coincides with
-            ' (cx, cy). This branch needs y1 <> y2, or the division overflows on conversion to
-            ' Integer.
+            ' (cx, cy).
             If x1 = cx Then
                 dx = x2
                 dy = (x1 - x2) * (x2 - cx) / (y2 - y1) + cy

@@ -168,11 +168,14 @@ Partial Public Class Form31
         Dim px As Integer
         Dim py As Integer
         If x1 = x2 Then
+            px = cx + 100
+            py = cy
+        ElseIf y1 = y2 Then
             px = cx
             py = cy + 100
         Else
-            ' (x1 - x2)/(y2 - y1) is the perpendicular slope, so y1 must differ from y2. px is
-            ' taken at x2 or x1, whichever differs from cx, so the two points are distinct.
+            ' (x1 - x2)/(y2 - y1) is the perpendicular slope. px is taken at x2 or x1, whichever
+            ' differs from cx, so the two points are distinct.
             ' Example: the line (0,0)-(2,2) and the centre (1,1) give (0,2).
             If x1 = cx Then
                 px = x2

@@ -153,10 +153,12 @@ Partial Public Class Form41
         If x1 = x2 Then
             sx = cx + 100
             sy = cy
+        ElseIf y1 = y2 Then
+            sx = cx
+            sy = cy + 100
         Else
-            ' With x1 <> x2 the perpendicular's slope is (x1 - x2) / (y2 - y1), so y1 = y2 divides
-            ' by zero and the Integer conversion throws. Example: (0,0)-(4,2) with centre (0,0)
-            ' gives sx = 4, sy = -4*4/2 = -8.
+            ' Here the perpendicular's slope is (x1 - x2) / (y2 - y1). Example: (0,0)-(4,2) with
+            ' centre (0,0) gives sx = 4, sy = -4*4/2 = -8.
             If x1 = cx Then
                 sx = x2
                 sy = (x1 - x2) * (x2 - cx) / (y2 - y1) + cy

@@ -167,6 +167,9 @@ Partial Public Class Form51
         Dim x3 As Integer
         Dim y3 As Integer
         If x1 = x2 Then
+            x3 = cx + 100
+            y3 = cy
+        ElseIf y1 = y2 Then
             x3 = cx
             y3 = cy + 100
         Else
@@ -174,8 +177,7 @@ Partial Public Class Form51
             ' here, its x always differs from cx, so the two points define a line.
             If x1 = cx Then
                 x3 = x2
-                ' The perpendicular slope is (x1-x2)/(y2-y1). A horizontal segment (y1=y2) divides
-                ' by zero, and CInt throws OverflowException.
+                ' The perpendicular slope is (x1-x2)/(y2-y1).
                 y3 = CInt(((x1 - x2) * (x2 - cx)) / (y2 - y1) + cy)
             Else
                 x3 = x1

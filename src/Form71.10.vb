@@ -181,8 +181,8 @@ Partial Public Class Form71
             y = cy + 100
         Else
             ' Returns a second point on the line through (cx, cy) perpendicular to the segment. It
-            ' uses an endpoint's x that differs from cx so the two points are distinct, and needs
-            ' y1 <> y2. Example: (0,0)-(10,5) with c = (2,1) gives (0,5).
+            ' uses an endpoint's x that differs from cx so the two points are distinct. Example:
+            ' (0,0)-(10,5) with c = (2,1) gives (0,5).
             If (x1 = cx) Then
                 x = x2
                 y = (x1 - x2) * (x2 - cx) / (y2 - y1) + cy

@@ -159,10 +159,12 @@ Partial Public Class Form81
         If x1 = x2 Then
             tx1 = cx + 100
             ty1 = cy
+        ElseIf y1 = y2 Then
+            tx1 = cx
+            ty1 = cy + 100
         Else
             If x1 = cx Then
                 tx1 = x2
-                ' y1 must differ from y2 here, as the slope divides by y2 - y1.
                 ty1 = (x1 - x2) * (x2 - cx) / (y2 - y1) + cy
             Else
                 tx1 = x1

@@ -145,7 +145,7 @@ Partial Public Class Form91
     ''' <summary>
     ''' Returns a second point on the line through (cx, cy) at right angles to the segment, with
     ''' slope (x1 - x2)/(y2 - y1). Its x is x1, or x2 when x1 equals cx, so its x never equals cx.
-    ''' y1 must differ from y2 here. Example: segment (0, 0)–(2, 2) and c = (1, 1) give (0, 2).
+    ''' Example: segment (0, 0)–(2, 2) and c = (1, 1) give (0, 2).
     ''' </summary>
     Public Function Suisen(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, ByVal cx As Integer, ByVal cy As Integer) As Integer()
         Dim re(2) As Integer
@@ -155,6 +155,9 @@ Partial Public Class Form91
         If x1 = x2 Then
             nx = cx + 100
             ny = cy
+        ElseIf y1 = y2 Then
+            nx = cx
+            ny = cy + 100
         Else
             If x1 = cx Then
                 nx = x2
