@@ -549,9 +549,8 @@ Partial Public Class Form31
 
     ''' <summary>
     ''' Returns in pt(1), pt(2) the foot of the perpendicular from C to line AB; pt(0) is unused. A
-    ''' and B must differ, and ax must differ from bx, since pt(2) divides by ax - bx. kaku 0 only
-    ''' computes, 1 draws CP, and 2 and 3 also draw a right-angle mark on one side of CP or the
-    ''' other.
+    ''' and B must differ. kaku 0 only computes, 1 draws CP, and 2 and 3 also draw a right-angle
+    ''' mark on one side of CP or the other.
     ''' </summary>
     Function twoone(ax As Integer, ay As Integer,
                            bx As Integer, by As Integer,
@@ -569,7 +568,7 @@ Partial Public Class Form31
 
         ' The Double quotient is rounded to Integer with banker's rounding when stored.
         pt(1) = a2 / a1
-        pt(2) = (ay - by) * (pt(1) - bx) / (ax - bx) + by
+        pt(2) = ((cx - bx) * (ax - bx) * (ay - by) + (ax - bx) ^ 2 * by + (ay - by) ^ 2 * cy) / a1
         Select Case kaku
 
             Case 0

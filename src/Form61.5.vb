@@ -19,9 +19,8 @@ Partial Public Class Form61
         ' x with cx near 1300 already passes that.
         b = (cy - by) * (ay - by) * (ax - bx) + (ay - by) ^ 2 * bx + (ax - bx) ^ 2 * cx
         ans(1) = b / a
-        ' y is read off the slope of AB, so ax must differ from bx. ans(1) is already whole
-        ' pixels, so y is computed from the rounded x.
-        ans(2) = (ay - by) * (ans(1) - bx) / (ax - bx) + by
+        ' y is the y part of the same projection, so AB may be vertical.
+        ans(2) = ((cx - bx) * (ax - bx) * (ay - by) + (ax - bx) ^ 2 * by + (ay - by) ^ 2 * cy) / a
 
         Select Case kaku
             Case 0

@@ -3,9 +3,9 @@ Partial Public Class Form71
 
     ''' <summary>
     ''' Finds the foot of the perpendicular from C onto line AB and returns it in z(1), z(2); z(0)
-    ''' stays 0. A and B must differ and ax must differ from bx, because yD and (ax - bx) are
-    ''' divisors and a non-finite result cannot be stored in an Integer. Example: A(0,0), B(10,0),
-    ''' C(4,5) gives yD = 100, yE = 400 and the foot (4,0).
+    ''' stays 0. A and B must differ, because yD is the divisor and a non-finite result cannot be
+    ''' stored in an Integer. Example: A(0,0), B(10,0), C(4,5) gives yD = 100, yE = 400 and the foot
+    ''' (4,0).
     ''' </summary>
     Function twoone(ax%, ay%, bx%, by%, cx%, cy%, kaku%) As Integer()
         Dim yD As Integer
@@ -14,7 +14,7 @@ Partial Public Class Form71
         yD = (ay - by) ^ 2 + (ax - bx) ^ 2
         yE = (cy - by) * (ay - by) * (ax - bx) + (ay - by) ^ 2 * bx + (ax - bx) ^ 2 * cx
         z(1) = yE / yD
-        z(2) = (ay - by) * (z(1) - bx) / (ax - bx) + by
+        z(2) = ((cx - bx) * (ax - bx) * (ay - by) + (ax - bx) ^ 2 * by + (ay - by) ^ 2 * cy) / yD
 
         ' kaku 1 draws only the perpendicular, 2 and 3 add the square corner mark on opposite
         ' sides, and any other value draws nothing but still returns the foot.

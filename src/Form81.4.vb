@@ -567,10 +567,9 @@ Partial Public Class Form81
         bc = (cy - by) * (ay - by) * (ax - bx) + Math.Pow(ay - by, 2) * bx + Math.Pow(ax - bx, 2) * cx
         '求める単に整数の計算
         return1(1) = bc / ab2
-        ' The y of H is read off line AB through B with slope dy/dx. So AB must not be vertical
-        ' (ax <> bx), and A must differ from B because ab2 is the divisor above. Both coordinates
-        ' are rounded to whole pixels.
-        return1(2) = (ay - by) * (return1(1) - bx) / (ax - bx) + by
+        ' The y of H is the y part of the same projection, so AB may be vertical. A must differ
+        ' from B because ab2 is the divisor. Both coordinates are rounded to whole pixels.
+        return1(2) = ((cx - bx) * (ax - bx) * (ay - by) + Math.Pow(ax - bx, 2) * by + Math.Pow(ay - by, 2) * cy) / ab2
         ' kaku 0 draws nothing and 1 draws the segment CH. 2 and 3 also draw a right-angle mark at
         ' H, on opposite sides of CH. The coordinates are returned in every case.
         Select Case kaku

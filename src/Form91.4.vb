@@ -537,10 +537,9 @@ Partial Public Class Form91
         a = (ay - by) ^ 2 + (ax - bx) ^ 2
         b = (cy - by) * (ay - by) * (ax - bx) + (ay - by) ^ 2 * bx + (ax - bx) ^ 2 * cx
         c(1) = b / a
-        ' y comes from the line through B with slope (ay-by)/(ax-bx), so ax must differ from bx. A
-        ' vertical AB, or A equal to B, gives a non-finite value that throws when stored in the
-        ' Integer array.
-        c(2) = (ay - by) * (c(1) - bx) / (ax - bx) + by
+        ' y is the y part of the same projection, so AB may be vertical. A equal to B gives a
+        ' non-finite value that throws when stored in the Integer array.
+        c(2) = ((cx - bx) * (ax - bx) * (ay - by) + (ax - bx) ^ 2 * by + (ay - by) ^ 2 * cy) / a
 
         Select Case kaku
             Case 0
