@@ -93,12 +93,12 @@ Partial Public Class Form11
                                             x1 = st.IndexOf("/")
                                             st1 = Strings.Left(st, x1)
                                             ' A fraction removes "#", both parts and "/", then
-                                            ' adds 13 padding characters. Its net change in length
-                                            ' is 11 minus the lengths of the two parts.
+                                            ' adds 13 padding characters plus one per character of
+                                            ' the two parts, so its net change in length is 11.
                                             st = st.Remove(0, x1 + 1) + "   　  "
                                             x1 = st.IndexOf("#")
                                             st2 = Strings.Left(st, x1)
-                                            st = st.Remove(0, x1) + "    　 "
+                                            st = st.Remove(0, x1) + "    　 " + Space(st1.Length + st2.Length)
                                             ' A numerator of "0" draws only 0, and a denominator
                                             ' of "1" draws only the numerator.
                                             If st1 = "0" Then

@@ -262,7 +262,7 @@ Public Class Form13
                                     st = st.Remove(0, sym + 1) & "   　  "
                                     sym = st.IndexOf("#")
                                     Dim sita As String = Microsoft.VisualBasic.Left(st, sym)
-                                    st = st.Remove(0, sym) & "    　 "
+                                    st = st.Remove(0, sym) & "    　 " & Space(ue.Length + sita.Length)
 
                                     ' A zero numerator is drawn as a plain "0" and a denominator
                                     ' of "1" as the bare numerator, so no bar is drawn for these.
@@ -395,7 +395,7 @@ Public Class Form13
                                     st = st.Remove(0, sym + 1) & "   　  "
                                     sym = st.IndexOf("#")
                                     Dim sita As String = Microsoft.VisualBasic.Left(st, sym)
-                                    st = st.Remove(0, sym) & "    　 "
+                                    st = st.Remove(0, sym) & "    　 " & Space(ue.Length + sita.Length)
 
                                     If ue = "0" Then
                                         g3.DrawString("0", fnt, Brushes.Black, xx + xxx, yy)

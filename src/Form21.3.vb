@@ -99,7 +99,7 @@ Partial Public Class Form21
                                             st = st.Remove(0, jk + 1) & "   　  "
                                             jk = st.IndexOf("#")
                                             h2 = Strings.Left(st, jk)
-                                            st = st.Remove(0, jk) & "    　 "
+                                            st = st.Remove(0, jk) & "    　 " & Space(h1.Length + h2.Length)
                                             If h1 = "0" Then
                                                 g3.DrawString("0", fnt, Brushes.Black, xx + aaa, yy)
                                                 aaa = aaa + 15

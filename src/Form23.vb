@@ -214,7 +214,7 @@ Public Class Form23
                 sa = st.IndexOf("#") '#の位置
                 Dim bunbo As String
                 bunbo = Strings.Left(st, sa)  '分母
-                st = st.Remove(0, sa) + "    　 "
+                st = st.Remove(0, sa) + "    　 " + Space(seisuu.Length + bunbo.Length)
                 If seisuu = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + xxt, yy)
                     xxt = xxt + 15
@@ -338,7 +338,7 @@ Public Class Form23
                 sa = st.IndexOf("#") '#の位置
                 Dim bunbo As String
                 bunbo = Strings.Left(st, sa)  '分母
-                st = st.Remove(0, sa) + "    　 "
+                st = st.Remove(0, sa) + "    　 " + Space(seisuu.Length + bunbo.Length)
                 ' A zero numerator prints a plain 0 and a denominator of 1 prints the numerator
                 ' alone, so whole-number answers can use the same fraction markup.
                 If seisuu = "0" Then

@@ -127,15 +127,14 @@ Partial Public Class Form31
                 'ここから通分のコード
                 st = st.Remove(0, 1) + " "
                 ' "#num/den#" draws a fraction, and both "/" and the closing "#" must be present.
-                ' The three paddings add 13 characters, which covers the num.Length + den.Length +
-                ' 2 saved passes while numerator and denominator together stay within 11
-                ' characters.
+                ' The three paddings add 13 characters plus one per character of the two parts,
+                ' which covers the num.Length + den.Length + 2 saved passes.
                 kk1 = st.IndexOf("/")
                 sc1 = Strings.Left(st, kk1)
                 st = st.Remove(0, kk1 + 1) & "   　  "
                 kk2 = st.IndexOf("#")
                 sc2 = Strings.Left(st, kk2)
-                st = st.Remove(0, kk2) & "    　 "
+                st = st.Remove(0, kk2) & "    　 " & Space(sc1.Length + sc2.Length)
                 ' A numerator of "0" draws a lone 0, and a denominator of "1" draws the numerator
                 ' as a whole number. Neither case gets a bar.
                 If sc1 = "0" Then
@@ -372,7 +371,7 @@ Partial Public Class Form31
                 st = st.Remove(0, kk1 + 1) & "   　  "
                 kk2 = st.IndexOf("#")
                 sc2 = Strings.Left(st, kk2)
-                st = st.Remove(0, kk2) & "    　 "
+                st = st.Remove(0, kk2) & "    　 " & Space(sc1.Length + sc2.Length)
                 If sc1 = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, xx + i1, yy)
                     i1 = i1 + 15

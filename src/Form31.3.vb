@@ -158,15 +158,13 @@ Partial Public Class Form31
                                                 ss1 = st.IndexOf("/")
                                                 ss4 = Strings.Left(st, ss1)
                                                 ' Each cut pads with six characters, one of them a
-                                                ' full-width space. With numerator length n and
-                                                ' denominator length m, this pass ends with the
-                                                ' string n + m - 10 characters shorter, against one
-                                                ' for a plain character. On its own, the padding
-                                                ' keeps pace only while n + m is at most 11.
+                                                ' full-width space, and the last also adds one per
+                                                ' character of the numerator and denominator, so the
+                                                ' padding keeps pace with the passes it saves.
                                                 st = st.Remove(0, ss1 + 1) + "   　  "
                                                 ss1 = st.IndexOf("#")
                                                 ss5 = Strings.Left(st, ss1)
-                                                st = st.Remove(0, ss1) + "    　 "
+                                                st = st.Remove(0, ss1) + "    　 " + Space(ss4.Length + ss5.Length)
 
                                                 ' A numerator of "0" draws only "0", whatever the
                                                 ' denominator. A denominator of "1" draws the
@@ -474,13 +472,11 @@ Partial Public Class Form31
                                                 st = st.Remove(0, 1) + " "
                                                 ss1 = st.IndexOf("/")
                                                 ss4 = Strings.Left(st, ss1)
-                                                ' Same fraction padding as in gyou4: it keeps pace
-                                                ' only while the numerator and denominator together
-                                                ' are at most 11 characters.
+                                                ' Same fraction padding as in gyou4.
                                                 st = st.Remove(0, ss1 + 1) + "   　  "
                                                 ss1 = st.IndexOf("#")
                                                 ss5 = Strings.Left(st, ss1)
-                                                st = st.Remove(0, ss1) + "    　 "
+                                                st = st.Remove(0, ss1) + "    　 " + Space(ss4.Length + ss5.Length)
 
                                                 If ss4 = "0" Then '約分しなくてもよいとき
                                                     g.DrawString("0", fnt, Brushes.Black, xx + a2, yy)

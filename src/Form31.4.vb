@@ -412,7 +412,7 @@ Partial Public Class Form31
                 st = st.Remove(0, sx + 1) + "   　  "
                 sx = st.IndexOf("#") '記号をさがしてる
                 s2 = Strings.Left(st, sx)
-                st = st.Remove(0, sx) + "    　 "
+                st = st.Remove(0, sx) + "    　 " + Space(s1.Length + s2.Length)
 
                 If s1 = "0" Then
                     g3.DrawString("0", fnt, Brushes.Black, xx + mx, yy)

@@ -269,7 +269,7 @@ Public Class Form33
                 st = Strings.Right(st, st.Length - (msbn + 1)) + "   　  "
                 msbn = st.IndexOf("#")
                 str2 = Strings.Left(st, msbn)
-                st = Strings.Right(st, st.Length - msbn) + "    　 "
+                st = Strings.Right(st, st.Length - msbn) + "    　 " + Space(str1.Length + str2.Length)
 
                 ' A zero numerator prints just "0", and a denominator of "1" prints the numerator
                 ' inline, so neither case draws a bar.
@@ -383,7 +383,7 @@ Public Class Form33
                 st = Strings.Right(st, st.Length - (msbn + 1)) + "   　  "
                 msbn = st.IndexOf("#")
                 str2 = Strings.Left(st, msbn)
-                st = Strings.Right(st, st.Length - msbn) + "    　 "
+                st = Strings.Right(st, st.Length - msbn) + "    　 " + Space(str1.Length + str2.Length)
 
                 If str1 = "0" Then
                     g3.DrawString("0", fnt, Brushes.Black, xx + sumL, yy)

@@ -129,10 +129,11 @@ Partial Public Class Form41
                 n = st.IndexOf("/") : moji4 = Strings.Left(st, n)
                 ' In #num/den#, the numerator ends at the first "/" and the denominator at the
                 ' next "#". Both must exist, or Left gets -1 and throws. The padding added here
-                ' and below is 13 characters, one of them an ideographic space.
+                ' and below is 13 characters, one of them an ideographic space, plus one per
+                ' character of the two parts.
                 st = st.Remove(0, n + 1) & "   　  "
                 n1 = st.IndexOf("#") : st4 = Strings.Left(st, n1)
-                st = st.Remove(0, n1) & "    　 "
+                st = st.Remove(0, n1) & "    　 " & Space(moji4.Length + st4.Length)
                 ' A 0 numerator is drawn as a plain 0 and a denominator of 1 as the bare
                 ' numerator, with no bar. The 0 test wins when both hold.
                 If moji4 = "0" Then
@@ -371,7 +372,7 @@ Partial Public Class Form41
                 n = st.IndexOf("/") : moji4 = Strings.Left(st, n)
                 st = st.Remove(0, n + 1) & "   　  "
                 n1 = st.IndexOf("#") : st4 = Strings.Left(st, n1)
-                st = st.Remove(0, n1) & "    　 "
+                st = st.Remove(0, n1) & "    　 " & Space(moji4.Length + st4.Length)
                 If moji4 = "0" Then
                     g44.DrawString("0", fnt, Brushes.Black, xx + Leftm, yy)
                     Leftm = Leftm + 15

@@ -151,15 +151,15 @@ Partial Public Class Form41
                                                 ' This expects #numerator/denominator#, with the
                                                 ' slash before the closing #. If either is missing,
                                                 ' IndexOf returns -1 and Left throws. The padding
-                                                ' adds 1 + 6 + 6 = 13 spare characters, whatever the
-                                                ' fraction's length.
+                                                ' adds 1 + 6 + 6 = 13 spare characters, plus one per
+                                                ' character of the two parts.
                                                 st = st.Remove(0, 1) + " "
                                                 k1 = st.IndexOf("/")
                                                 st1 = Strings.Left(st, k1)
                                                 st = st.Remove(0, k1 + 1) + "   　  "
                                                 k1 = st.IndexOf("#")
                                                 st2 = Strings.Left(st, k1)
-                                                st = st.Remove(0, k1) + "    　 "
+                                                st = st.Remove(0, k1) + "    　 " + Space(st1.Length + st2.Length)
                                                 ' A zero numerator is drawn as a single 0, and the
                                                 ' denominator is not drawn.
                                                 If st1 = "0" Then
@@ -441,7 +441,7 @@ Partial Public Class Form41
                                                 st = st.Remove(0, k1 + 1) + "   　  "
                                                 k1 = st.IndexOf("#")
                                                 st2 = Strings.Left(st, k1)
-                                                st = st.Remove(0, k1) + "    　 "
+                                                st = st.Remove(0, k1) + "    　 " + Space(st1.Length + st2.Length)
                                                 If st1 = "0" Then
                                                     g.DrawString("0", fnt, Brushes.Black, xx + lsl, yy)
                                                     lsl = lsl + 15

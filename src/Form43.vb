@@ -354,7 +354,7 @@ Public Class Form43
                                     st = st.Remove(0, st2 + 1) + "   　  "
                                     st2 = st.IndexOf("#")
                                     st4 = Strings.Left(st, st2)
-                                    st = st.Remove(0, st2) + "    　 "
+                                    st = st.Remove(0, st2) + "    　 " + Space(st3.Length + st4.Length)
 
                                     ' A numerator of 0 prints a plain 0 whatever the denominator.
                                     ' A denominator of 1 prints the numerator alone on the line.
@@ -520,7 +520,7 @@ Public Class Form43
                                     st = st.Remove(0, st2 + 1) + "   　  "
                                     st2 = st.IndexOf("#")
                                     st4 = Strings.Left(st, st2)
-                                    st = st.Remove(0, st2) + "    　 "
+                                    st = st.Remove(0, st2) + "    　 " + Space(st3.Length + st4.Length)
 
                                     If st3 = "0" Then   '中身の処理                               
                                         g3.DrawString("0", fnt, Brushes.Black, xx + bb, yy)

@@ -141,16 +141,15 @@ Partial Public Class Form51
                                                 hasuu = st.IndexOf("/")
                                                 bunsuu1 = Microsoft.VisualBasic.Left(st, hasuu)
                                                 ' This padding, the one after the denominator and
-                                                ' the single space above add 13 characters in all.
-                                                ' The token consumes numerator + denominator + 3
-                                                ' characters. With no slack from earlier tokens,
-                                                ' numerator and denominator may therefore total at
-                                                ' most 11 characters; beyond that, a later pass
-                                                ' calls Remove on an empty string.
+                                                ' the single space above add 13 characters, and the
+                                                ' one after the denominator one more per character
+                                                ' of the two parts. The token consumes numerator +
+                                                ' denominator + 3 characters, so no later pass calls
+                                                ' Remove on an empty string.
                                                 st = st.Remove(0, hasuu + 1) & "   　  "
                                                 hasuu = st.IndexOf("#")
                                                 bunsuu2 = Microsoft.VisualBasic.Left(st, hasuu)
-                                                st = st.Remove(0, hasuu) & "    　 "
+                                                st = st.Remove(0, hasuu) & "    　 " & Space(bunsuu1.Length + bunsuu2.Length)
                                                 ' A numerator of "0" is drawn as a single 0 whatever
                                                 ' the denominator.
                                                 If bunsuu1 = "0" Then
@@ -394,14 +393,11 @@ Partial Public Class Form51
                                                 st = st.Remove(0, 1) & " "
                                                 hasuu = st.IndexOf("/")
                                                 bunsuu1 = Microsoft.VisualBasic.Left(st, hasuu)
-                                                ' The same 13-character padding applies here, so a
-                                                ' fraction's numerator and denominator are again
-                                                ' limited to 11 characters in total without earlier
-                                                ' slack.
+                                                ' The same padding applies here.
                                                 st = st.Remove(0, hasuu + 1) & "   　  "
                                                 hasuu = st.IndexOf("#")
                                                 bunsuu2 = Microsoft.VisualBasic.Left(st, hasuu)
-                                                st = st.Remove(0, hasuu) & "    　 "
+                                                st = st.Remove(0, hasuu) & "    　 " & Space(bunsuu1.Length + bunsuu2.Length)
                                                 If bunsuu1 = "0" Then
                                                     g.DrawString("0", fnt, Brushes.Black, xx + cnt, yy)
                                                     cnt = cnt + 15

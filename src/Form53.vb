@@ -244,7 +244,7 @@ Public Class Form53
                                     yy2 = st.IndexOf("#")
                                     Dim bunbo As String
                                     bunbo = Microsoft.VisualBasic.Left(st, yy2)
-                                    st = st.Remove(0, yy2) & "    　 "
+                                    st = st.Remove(0, yy2) & "    　 " & Space(bunsi.Length + bunbo.Length)
 
                                     If bunsi = "0" Then
                                         g.DrawString("0", fnt, Brushes.Black, xx + xx1, yy)
@@ -422,7 +422,7 @@ Public Class Form53
                                             yy2 = st.IndexOf("#")
                                             Dim bunbo As String
                                             bunbo = Microsoft.VisualBasic.Left(st, yy2)
-                                            st = st.Remove(0, yy2) & "    　 "
+                                            st = st.Remove(0, yy2) & "    　 " & Space(bunsi.Length + bunbo.Length)
 
 
                                             ' A numerator of "0" prints only "0", whatever the

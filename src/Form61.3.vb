@@ -155,7 +155,7 @@ Partial Class Form61
                     st = st.Remove(0, x + 1) + "   　  "
                     x = st.IndexOf("#")
                     r = Microsoft.VisualBasic.Left(st, x)
-                    st = st.Remove(0, x) + "    　 "
+                    st = st.Remove(0, x) + "    　 " + Space(q.Length + r.Length)
                     ' A zero numerator is drawn as a plain 0, and a denominator of "1" shows the
                     ' numerator alone, both on the text line rather than stacked.
                     If q = "0" Then
@@ -428,7 +428,7 @@ t10:
                     st = st.Remove(0, x + 1) + "   　  "
                     x = st.IndexOf("#")
                     r = Microsoft.VisualBasic.Left(st, x)
-                    st = st.Remove(0, x) + "    　 "
+                    st = st.Remove(0, x) + "    　 " + Space(q.Length + r.Length)
                     If q = "0" Then
                         g.DrawString("0", fnt, Brushes.Black, xx + db, yy)
                         db = db + 15

@@ -238,7 +238,7 @@ Public Class Form63
                                     st = st.Remove(0, ck + 1) + "   　  "
                                     ck = st.IndexOf("#")
                                     dr = Strings.Left(st, ck)
-                                    st = st.Remove(0, ck) + "    　 "
+                                    st = st.Remove(0, ck) + "    　 " + Space(nr.Length + dr.Length)
                                     ' A zero numerator prints plain "0" and a denominator of "1"
                                     ' prints only the numerator, so no bar is drawn for whole
                                     ' values.
@@ -367,7 +367,7 @@ Public Class Form63
                                     st = st.Remove(0, ck + 1) + "   　  "
                                     ck = st.IndexOf("#")
                                     dr = Strings.Left(st, ck)
-                                    st = st.Remove(0, ck) + "    　 "
+                                    st = st.Remove(0, ck) + "    　 " + Space(nr.Length + dr.Length)
                                     If nr = "0" Then
                                         g3.DrawString("0", fnt, Brushes.Black, CSng(xx + a), CSng(yy))
                                         a += 15

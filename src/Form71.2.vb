@@ -148,18 +148,16 @@ Partial Public Class Form71
                                                 ' A fraction is written "#numerator/denominator#",
                                                 ' and both the "/" and the closing "#" must be
                                                 ' present. The padding added over these three steps
-                                                ' totals 13 characters. It covers the 2 + numerator
-                                                ' + denominator extra passes only while numerator
-                                                ' and denominator together stay within 11
-                                                ' characters, plus any padding left over from
-                                                ' earlier markers.
+                                                ' totals 13 characters plus one per character of
+                                                ' the two parts, which covers the 2 + numerator +
+                                                ' denominator extra passes.
                                                 st = st.Remove(0, 1) + " "
                                                 d3 = st.IndexOf("/")
                                                 s41 = Strings.Left(st, d3)
                                                 st = st.Remove(0, d3 + 1) + "   　  "
                                                 d3 = st.IndexOf("#")
                                                 s42 = Strings.Left(st, d3)
-                                                st = st.Remove(0, d3) + "    　 "
+                                                st = st.Remove(0, d3) + "    　 " + Space(s41.Length + s42.Length)
                                                 ' A numerator of "0" is drawn as a plain 0, and the
                                                 ' denominator is not drawn.
                                                 If s41 = "0" Then
@@ -439,7 +437,7 @@ Partial Public Class Form71
                                                 st = st.Remove(0, d3 + 1) + "   　  "
                                                 d3 = st.IndexOf("#")
                                                 s42 = Strings.Left(st, d3)
-                                                st = st.Remove(0, d3) + "    　 "
+                                                st = st.Remove(0, d3) + "    　 " + Space(s41.Length + s42.Length)
                                                 If s41 = "0" Then
                                                     g44.DrawString("0", fnt, Brushes.Black, xx + d1, yy)
                                                     d1 = d1 + 15

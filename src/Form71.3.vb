@@ -133,7 +133,7 @@ Partial Public Class Form71
                 st = st.Remove(0, k + 1) + "   　  "
                 k = st.IndexOf("#")
                 Dim bb As String = Strings.Left(st, k)
-                st = st.Remove(0, k) + "    　 "
+                st = st.Remove(0, k) + "    　 " + Space(hh.Length + bb.Length)
                 ' A zero numerator is drawn as a single 0, and a denominator of 1 as the bare
                 ' numerator; neither gets a bar.
                 If hh = "0" Then
@@ -362,7 +362,7 @@ Partial Public Class Form71
                 st = st.Remove(0, k + 1) + "   　  "
                 k = st.IndexOf("#")
                 Dim bb As String = Strings.Left(st, k)
-                st = st.Remove(0, k) + "    　 "
+                st = st.Remove(0, k) + "    　 " + Space(hh.Length + bb.Length)
                 If hh = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + xcnt, yy)
                     xcnt = xcnt + 15

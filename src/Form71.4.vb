@@ -132,7 +132,7 @@ Partial Public Class Form71
                 st = st.Remove(0, ix + 1) + "   　  "
                 ix = st.IndexOf("#")
                 m2 = Strings.Left(st, ix)
-                st = st.Remove(0, ix) + "    　 "
+                st = st.Remove(0, ix) + "    　 " + Space(m1.Length + m2.Length)
                 ' This test comes first, so "#0/5#" prints a bare 0 even though the denominator is
                 ' not 1.
                 If m1 = "0" Then   '0
@@ -346,7 +346,7 @@ Partial Public Class Form71
                 st = st.Remove(0, ix + 1) + "   　  "
                 ix = st.IndexOf("#")
                 m2 = Strings.Left(st, ix)
-                st = st.Remove(0, ix) + "    　 "
+                st = st.Remove(0, ix) + "    　 " + Space(m1.Length + m2.Length)
                 If m1 = "0" Then   '0
                     g3.DrawString("0", fnt, Brushes.Black, xx + tx, yy)
                     tx += 15 '見た目変数

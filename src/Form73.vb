@@ -238,7 +238,7 @@ Public Class Form73
                 st = st.Remove(0, su3 + 1) & "   　  "
                 su3 = st.IndexOf("#")
                 Dim st3 As String = Strings.Left(st, su3)
-                st = st.Remove(0, su3) & "    　 "
+                st = st.Remove(0, su3) & "    　 " & Space(st2.Length + st3.Length)
 
                 ' A numerator of 0 draws a plain 0, and a denominator of 1 draws the numerator
                 ' alone with no bar.
@@ -355,7 +355,7 @@ Public Class Form73
                 st = st.Remove(0, su3 + 1) & "   　  "
                 su3 = st.IndexOf("#")
                 Dim st3 As String = Strings.Left(st, su3)
-                st = st.Remove(0, su3) & "    　 "
+                st = st.Remove(0, su3) & "    　 " & Space(st2.Length + st3.Length)
 
                 If st2 = "0" Then
                     g3.DrawString("0", fnt, Brushes.Black, xx + x, yy)

@@ -145,7 +145,7 @@ Partial Public Class Form81
                                                 st = st.Remove(0, n + 1) & "   　  "
                                                 n = st.IndexOf("#")
                                                 Dim st0 As String = Strings.Left(st, n)
-                                                st = st.Remove(0, n) + "    　 "
+                                                st = st.Remove(0, n) + "    　 " + Space(st1.Length + st0.Length)
                                                 ' A numerator of "0" draws just 0 and ignores the
                                                 ' denominator. A denominator of "1" draws the
                                                 ' numerator alone at 15 px per character.
@@ -416,7 +416,7 @@ Partial Public Class Form81
                                                 st = st.Remove(0, n + 1) & "   　  "
                                                 n = st.IndexOf("#")
                                                 Dim st0 As String = Strings.Left(st, n)
-                                                st = st.Remove(0, n) + "    　 "
+                                                st = st.Remove(0, n) + "    　 " + Space(st1.Length + st0.Length)
                                                 If st1 = "0" Then
                                                     g44.DrawString("0", fnt, Brushes.Black, xx + cc, yy)
                                                     cc += 15

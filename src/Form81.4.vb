@@ -153,7 +153,7 @@ Partial Public Class Form81
                                                 t = st.IndexOf("#")
                                                 name1 = Strings.Left(st, t)
                                                 'テキストボックスに入力した文書の最初の#までの文字を消去
-                                                st = st.Remove(0, t) + "    　 "
+                                                st = st.Remove(0, t) + "    　 " + Space(staa.Length + name1.Length)
 
                                                 ' A numerator of 0 is drawn as a lone 0. A
                                                 ' denominator of 1 draws the numerator alone, with
@@ -423,7 +423,7 @@ Partial Public Class Form81
                                             t = st.IndexOf("#")
                                             name1 = Strings.Left(st, t)
                                             'テキストボックスに入力した文書の最初の#までの文字を消去
-                                            st = st.Remove(0, t) + "    　 "
+                                            st = st.Remove(0, t) + "    　 " + Space(staa.Length + name1.Length)
                                             If staa = "0" Then
                                                 g3.DrawString("0", fnt, Brushes.Black, xx + width, yy)
                                                 width = width + 15

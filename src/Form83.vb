@@ -226,7 +226,7 @@ Public Class Form83
                 st = st.Remove(0, knum + 1) + "   　  "
                 knum = st.IndexOf("#")
                 moji2 = Microsoft.VisualBasic.Left(st, knum)
-                st = st.Remove(0, knum) + "    　 "
+                st = st.Remove(0, knum) + "    　 " + Space(moji1.Length + moji2.Length)
                 If moji1 = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + xx0, yy0)
                     xx0 = xx0 + 15
@@ -329,7 +329,7 @@ Public Class Form83
                 st = st.Remove(0, knum + 1) + "   　  "
                 knum = st.IndexOf("#")
                 moji2 = Microsoft.VisualBasic.Left(st, knum)
-                st = st.Remove(0, knum) + "    　 "
+                st = st.Remove(0, knum) + "    　 " + Space(moji1.Length + moji2.Length)
                 If moji1 = "0" Then
                     g3.DrawString("0", fnt, Brushes.Black, xx + xx0, yy0)
                     xx0 = xx0 + 15
@@ -498,7 +498,7 @@ Public Class Form83
                 st = st.Remove(0, knum + 1) + "   　  "
                 knum = st.IndexOf("#")
                 moji2 = Microsoft.VisualBasic.Left(st, knum)
-                st = st.Remove(0, knum) + "    　 "
+                st = st.Remove(0, knum) + "    　 " + Space(moji1.Length + moji2.Length)
                 If moji1 = "0" Then
                     g2.DrawString("0", fnt, Brushes.Black, xx + xx0, yy0)
                     xx0 = xx0 + 15

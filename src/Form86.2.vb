@@ -155,7 +155,7 @@ Partial Public Class Form86
                                                 st = st.Remove(0, l1 + 1) + "   　  "
                                                 l1 = st.IndexOf("#")
                                                 s2 = Strings.Left(st, l1)
-                                                st = st.Remove(0, l1) + "    　 "
+                                                st = st.Remove(0, l1) + "    　 " + Space(s1.Length + s2.Length)
                                                 ' A zero numerator is drawn as a plain 0, and the
                                                 ' denominator is not drawn.
                                                 If s1 = "0" Then
@@ -429,7 +429,7 @@ Partial Public Class Form86
                                                 st = st.Remove(0, l1 + 1) + "   　  "
                                                 l1 = st.IndexOf("#")
                                                 s2 = Strings.Left(st, l1)
-                                                st = st.Remove(0, l1) + "    　 "
+                                                st = st.Remove(0, l1) + "    　 " + Space(s1.Length + s2.Length)
                                                 If s1 = "0" Then
                                                     g44.DrawString("0", fnt, Brushes.Black, xx + x1, yy)
                                                     x1 = x1 + 15

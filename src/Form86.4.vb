@@ -121,7 +121,7 @@ Partial Public Class Form86
                 st = st.Remove(0, mozi + 1) & "   　  "
                 mozi = st.IndexOf("#")
                 ny = Strings.Left(st, mozi)
-                st = st.Remove(0, mozi) & "    　 "
+                st = st.Remove(0, mozi) & "    　 " & Space(nx.Length + ny.Length)
                 ' A "0" numerator prints a bare 0. A "1" denominator prints the numerator alone,
                 ' with no bar.
                 If nx = "0" Then
@@ -317,7 +317,7 @@ Partial Public Class Form86
                 st = st.Remove(0, mozi + 1) & "   　  "
                 mozi = st.IndexOf("#")
                 ny = Strings.Left(st, mozi)
-                st = st.Remove(0, mozi) & "    　 "
+                st = st.Remove(0, mozi) & "    　 " & Space(nx.Length + ny.Length)
                 If nx = "0" Then
                     Call g3.DrawString("0", fnt, Brushes.Black, xx + retu, yy)
                     retu = retu + 15

@@ -276,7 +276,7 @@ Public Class Form88
                                     st = st.Remove(0, hon + 1) + "   　  "
                                     hon = st.IndexOf("#")
                                     bu = Strings.Left(st, hon)
-                                    st = st.Remove(0, hon) + "    　 "
+                                    st = st.Remove(0, hon) + "    　 " + Space(syo.Length + bu.Length)
                                     ' A numerator of "0" prints a single 0 with no bar, whatever
                                     ' the denominator. A denominator of exactly "1" prints the
                                     ' numerator alone.
@@ -406,7 +406,7 @@ Public Class Form88
                                     st = st.Remove(0, hon + 1) + "   　  "
                                     hon = st.IndexOf("#")
                                     bu = Strings.Left(st, hon)
-                                    st = st.Remove(0, hon) + "    　 "
+                                    st = st.Remove(0, hon) + "    　 " + Space(syo.Length + bu.Length)
                                     If syo = "0" Then
                                         g3.DrawString("0", fnt, Brushes.Black, xx + number, yy)
                                         number = number + 15
@@ -593,7 +593,7 @@ Public Class Form88
                                                 st = st.Remove(0, hon + 1) + "   　  "
                                                 hon = st.IndexOf("#")
                                                 bu = Strings.Left(st, hon)
-                                                st = st.Remove(0, hon) + "    　 "
+                                                st = st.Remove(0, hon) + "    　 " + Space(syo.Length + bu.Length)
                                                 If syo = "0" Then
                                                     g2.DrawString("0", fnt, Brushes.Black, xx + number, yy)
                                                     number = number + 15

@@ -142,7 +142,7 @@ Partial Public Class Form91
                 hensu = st.IndexOf("#")
                 bunbo = Strings.Left(st, hensu)
                 ' st now starts with the closing #, which is dropped at the end of the pass.
-                st = st.Remove(0, hensu) & "    　 "
+                st = st.Remove(0, hensu) & "    　 " & Space(bunsi.Length + bunbo.Length)
 
                 ' A zero numerator prints a lone 0, and a denominator of 1 prints the numerator
                 ' inline; neither gets a bar.
@@ -387,7 +387,7 @@ Partial Public Class Form91
                 Dim bunbo As String
                 hensu = st.IndexOf("#")
                 bunbo = Strings.Left(st, hensu)
-                st = st.Remove(0, hensu) & "    　 "
+                st = st.Remove(0, hensu) & "    　 " & Space(bunsi.Length + bunbo.Length)
 
                 If bunsi = "0" Then
                     g3.DrawString("0", fnt, Brushes.Black, xx + x, yy)

@@ -271,7 +271,7 @@ Public Class Form93
                 st = st.Remove(0, co + 1) & "   　  "
                 co = st.IndexOf("#")
                 hi2 = Strings.Left(st, co)
-                st = st.Remove(0, co) & "    　 "
+                st = st.Remove(0, co) & "    　 " & Space(hi1.Length + hi2.Length)
                 If hi1 = "0" Then
                     g.DrawString("0", fnt, Brushes.Black, xx + x, yy)
                     x = x + 15
@@ -385,7 +385,7 @@ Public Class Form93
                 st = st.Remove(0, co + 1) & "   　  "
                 co = st.IndexOf("#")
                 hi2 = Strings.Left(st, co)
-                st = st.Remove(0, co) & "    　 "
+                st = st.Remove(0, co) & "    　 " & Space(hi1.Length + hi2.Length)
                 ' A zero numerator prints just "0", and a denominator of 1 prints just the
                 ' numerator. So "#0/5#" shows 0 and "#7/1#" shows 7.
                 If hi1 = "0" Then
@@ -592,7 +592,7 @@ Public Class Form93
                 st = st.Remove(0, co + 1) & "   　  "
                 co = st.IndexOf("#")
                 hi2 = Strings.Left(st, co)
-                st = st.Remove(0, co) & "    　 "
+                st = st.Remove(0, co) & "    　 " & Space(hi1.Length + hi2.Length)
                 If hi1 = "0" Then
                     g2.DrawString("0", fnt, Brushes.Black, xx + x, yy)
                     x = x + 15
