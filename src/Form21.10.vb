@@ -47,6 +47,7 @@ Partial Public Class Form21
             pg.FillEllipse(Brushes.Black, 295 + xx + tx(i) * 25, 315 + yy - ty(i) * 25, 10, 10)
             pg.DrawString(Chr(64 + i), fntg, Brushes.Black, 302 + xx + tx(i) * 25, 292 + yy - ty(i) * 25)
         Next
+        spn.Dispose()
     End Sub
 
     ''' <summary>

@@ -367,6 +367,7 @@ Partial Public Class Form31
         ' The problem number goes at the left, and the statement follows 20 px to the right.
         gyou2(0, 0, "２．", 5)
         gyou2(20, 0, str, 20)
+        pen20g.Dispose()
     End Sub
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         mon3()
@@ -705,6 +706,7 @@ Partial Public Class Form31
         str = "　yはxに比例している表の空欄を埋め，yをxの式で表しグラフを書きなさい。"
         gyou2(0, 0, "３．", 5)
         gyou2(20, 0, str, 20)
+        pen20g.Dispose()
     End Sub
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         mon4()

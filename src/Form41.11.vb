@@ -163,6 +163,7 @@ Partial Public Class Form41
         gyou2(0, 0, "４．", 5)
         gyou2(20, 0, kotaps, 20)
 
+        pen.Dispose()
     End Sub
 
 
@@ -293,6 +294,7 @@ Partial Public Class Form41
         gyou2(0, 0, "５．", 5)
         gyou2(20, 0, kotaps, 20)
 
+        pen.Dispose()
     End Sub
 
 
@@ -423,6 +425,7 @@ Partial Public Class Form41
         gyou2(0, 0, "６．", 5)
         gyou2(20, 0, kotaps, 20)
 
+        pen.Dispose()
     End Sub
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click

@@ -490,6 +490,7 @@ Partial Public Class Form81
         aa = ("　関数" + monkotas(7) + "のグラフを書き，yの変域を求めなさい。")
         gyou2(0, 0, "４．", 5)
         gyou2(20, 0, aa, 20)
+        pn.Dispose()
     End Sub
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
         mon5()

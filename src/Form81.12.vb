@@ -287,6 +287,7 @@ Partial Public Class Form81
         gyou2(0, 0, "５．", 5)
         gyou2(20, 0, zs2, 20)
 
+        myPen.Dispose()
     End Sub
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         mon6()
@@ -533,6 +534,7 @@ Partial Public Class Form81
         gyou2(20, 0, zs2, 20)
 
 
+        myPen.Dispose()
     End Sub
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
 

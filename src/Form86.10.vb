@@ -238,6 +238,7 @@ Partial Public Class Form86
         pg.FillRectangle(Brushes.White, 0, 570 + yy + 3, 600, 600)
 
 
+        MyPen.Dispose()
     End Sub
 
 
@@ -538,6 +539,7 @@ Partial Public Class Form86
         gyou2(20, 0, mon, 20)
 
 
+        pen2.Dispose()
     End Sub
 
 

@@ -323,6 +323,7 @@ Partial Public Class Form86
         Dim s As String = "　関数" & monkotas(11) & "のグラフを書き，yの変域を求めなさい。"
         gyou2(0, 0, "６．", 5)
         gyou2(20, 0, s, 20)
+        pen.Dispose()
     End Sub
 
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
