@@ -28,6 +28,9 @@ Public Class Form12
             End If
 
         End If
+        pgdlg.Dispose()
+        prtdlg.Dispose()
+        prtdoc.Dispose()
 
     End Sub
     Private Sub pd_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)

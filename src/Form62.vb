@@ -18,6 +18,9 @@ Public Class Form62
                 pd.Print()
             End If
         End If
+        pdlp.Dispose()
+        pdl.Dispose()
+        pd.Dispose()
 
 
     End Sub

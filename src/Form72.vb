@@ -20,6 +20,9 @@ Public Class Form72
                 pd.Print()
             End If
         End If
+        sdlg.Dispose()
+        pdlg.Dispose()
+        pd.Dispose()
     End Sub
 
     Private Sub pd_PrintPage(ByVal sender As Object, _

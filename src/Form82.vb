@@ -24,6 +24,9 @@ Public Class Form82
                 pd.Print()
             End If
         End If
+        setup.Dispose()
+        pdialog.Dispose()
+        pd.Dispose()
     End Sub
 
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)

@@ -35,6 +35,9 @@ Public Class Form92
                 DocPrnt.Print()
             End If
         End If
+        dlgSetup.Dispose()
+        dlgPrnt.Dispose()
+        DocPrnt.Dispose()
     End Sub
 
     'イベントハンドラ：PrintPageイベント
