@@ -67,13 +67,18 @@ Public Class Form13
         '印刷ダイアログの作成
         Dim dlg As New PrintDialog()
         dlg.Document = pd
-        'ダイアログを表示する
-        If dlg.ShowDialog() = DialogResult.OK Then
-            '印刷開始
-            pd.Print()
-        End If
-        'Bitmapリソースの解放
-        memoryImage.Dispose()
+        Try
+            'ダイアログを表示する
+            If dlg.ShowDialog() = DialogResult.OK Then
+                '印刷開始
+                pd.Print()
+            End If
+        Finally
+            'Bitmapリソースの解放
+            dlg.Dispose()
+            pd.Dispose()
+            memoryImage.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -128,13 +133,17 @@ Public Class Form13
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' The button is hidden and the background set white so that neither shows in the capture.
-        ' The button is shown again afterwards.
+        ' The button and the background are put back afterwards, even when printing fails.
+        Dim prevBackColor As Color = Me.BackColor
         Button1.Hide()
         Me.BackColor = Color.White
         Me.Refresh()
-        PrintForm(Me)
-        Me.BackColor = SystemColors.Control
-        Button1.Show()
+        Try
+            PrintForm(Me)
+        Finally
+            Me.BackColor = prevBackColor
+            Button1.Show()
+        End Try
     End Sub
     ''' <summary>
     ''' Draws st onto img at the origin with the same wrapping as gyou2, but handles only letters,

@@ -60,12 +60,17 @@ Public Class Form23
         Dim pdd As PrintDialog = New PrintDialog()
         pdd.Document = pd
 
-        If pdd.ShowDialog() = DialogResult.OK Then
-            pd.Print()
-        End If
-        ' Print runs synchronously and PrintPage reads memoryImage, so the bitmap may only be
-        ' disposed after it returns.
-        memoryImage.Dispose()
+        Try
+            If pdd.ShowDialog() = DialogResult.OK Then
+                pd.Print()
+            End If
+        Finally
+            ' Print runs synchronously and PrintPage reads memoryImage, so the bitmap may only be
+            ' disposed after it returns.
+            pdd.Dispose()
+            pd.Dispose()
+            memoryImage.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -102,12 +107,16 @@ Public Class Form23
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' The button is hidden so it does not appear in the captured image.
+        Dim prevBackColor As Color = Me.BackColor
         Button1.Hide()
         Me.BackColor = Color.White
         Me.Refresh()
-        PrintForm(Me)
-        Me.BackColor = SystemColors.Control
-        Button1.Show()
+        Try
+            PrintForm(Me)
+        Finally
+            Me.BackColor = prevBackColor
+            Button1.Show()
+        End Try
     End Sub
 
 

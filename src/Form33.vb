@@ -92,14 +92,19 @@ Public Class Form33
         Dim ppd As New PrintDialog()
         'PrintDocumentの指定
         ppd.Document = pd
-        '印刷ダイアログを表示し、OKを押されたときは印刷する
-        If ppd.ShowDialog() = DialogResult.OK Then
-            ' Print runs the PrintPage handler before it returns, so the image can be disposed
-            ' just after. It is disposed also when the dialog is cancelled.
-            pd.Print()
-        End If
-        'リソースを解放する
-        memoryImage.Dispose()
+        Try
+            '印刷ダイアログを表示し、OKを押されたときは印刷する
+            If ppd.ShowDialog() = DialogResult.OK Then
+                ' Print runs the PrintPage handler before it returns, so the image can be disposed
+                ' just after. It is disposed also when the dialog is cancelled.
+                pd.Print()
+            End If
+        Finally
+            'リソースを解放する
+            ppd.Dispose()
+            pd.Dispose()
+            memoryImage.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -142,15 +147,19 @@ Public Class Form33
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         ' The button is hidden and the background set white so that neither shows in the capture.
+        Dim prevBackColor As Color = Me.BackColor
         Button1.Hide()
         Me.BackColor = Color.White
         Me.Refresh()
-        '印刷のメソッドを呼び出し
-        PrintForm(Me)
-        ' After printing, the form background stays SystemColors.Control.
-        Me.BackColor = SystemColors.Control
+        Try
+            '印刷のメソッドを呼び出し
+            PrintForm(Me)
+        Finally
+            ' After printing, the form background returns to what it was.
+            Me.BackColor = prevBackColor
 
-        Button1.Show()
+            Button1.Show()
+        End Try
 
     End Sub
 

@@ -95,17 +95,19 @@ Public Class Form43
         'Bitmapを作成する
         memoryImage = CaptureControl(frm)
 
+        '印刷する
+        Dim pd As New System.Drawing.Printing.PrintDocument()
+        AddHandler pd.PrintPage, AddressOf PrintDocument1_PrintPage
+        Dim pdi As New PrintDialog()
+        pdi.Document = pd
         Try
-            '印刷する
-            Dim pd As New System.Drawing.Printing.PrintDocument()
-            AddHandler pd.PrintPage, AddressOf PrintDocument1_PrintPage
-            Dim pdi As New PrintDialog()
-            pdi.Document = pd
             If pdi.ShowDialog() = DialogResult.OK Then
                 pd.Print()
             End If
         Finally
             'Bitmapを解放する
+            pdi.Dispose()
+            pd.Dispose()
             memoryImage.Dispose()
         End Try
     End Sub
@@ -171,13 +173,14 @@ Public Class Form43
     ''' to SystemColors.Control, whatever it was before.
     ''' </summary>
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Dim prevBackColor As Color = Me.BackColor
         Me.Button1.Hide()
         Me.BackColor = Color.White
         Me.Refresh()
         Try
             PrintForm(Me)
         Finally
-            Me.BackColor = SystemColors.Control
+            Me.BackColor = prevBackColor
             Me.Button1.Show()
         End Try
     End Sub

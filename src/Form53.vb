@@ -70,13 +70,17 @@ Public Class Form53
         AddHandler pd.PrintPage, AddressOf PrintDocument1_PrintPage
         Dim pdi As New PrintDialog
         pdi.Document = pd
-        If pdi.ShowDialog() = DialogResult.OK Then
-            pd.Print()
-        End If
-
-        ' Print runs PrintPage before it returns, so the capture can be disposed here. It is also
-        ' disposed when the dialog is cancelled.
-        memoryImage.Dispose()
+        Try
+            If pdi.ShowDialog() = DialogResult.OK Then
+                pd.Print()
+            End If
+        Finally
+            ' Print runs PrintPage before it returns, so the capture can be disposed here. It is
+            ' also disposed when the dialog is cancelled.
+            pdi.Dispose()
+            pd.Dispose()
+            memoryImage.Dispose()
+        End Try
     End Sub
     Public Function CaptureControl(ByVal ctrl As Control) As Bitmap
         ' BitBlt copies the pixels the window currently shows, and only from the client area, with
@@ -132,11 +136,14 @@ Public Class Form53
         Button1.Hide()
         Me.BackColor = Color.White
         Me.Refresh()
-        'フォーム全体を印刷する
-        PrintForm(Me)
-        ' After printing, the background returns to the color it had before the click.
-        Me.BackColor = prevBackColor
-        Button1.Show()
+        Try
+            'フォーム全体を印刷する
+            PrintForm(Me)
+        Finally
+            ' After printing, the background returns to the color it had before the click.
+            Me.BackColor = prevBackColor
+            Button1.Show()
+        End Try
     End Sub
     ''' <summary>
     ''' Draws st into img starting at (0,0), with "^" as the only markup. Unlike gyou2 and gyou23,

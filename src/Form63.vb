@@ -79,12 +79,17 @@ Public Class Form63
         '印刷ダイアログを表示する
         Dim dlg As New PrintDialog()
         dlg.Document = pd
-        If dlg.ShowDialog() = DialogResult.OK Then
-            '印刷
-            pd.Print()
-        End If
-        '後始末
-        memoryImage.Dispose()
+        Try
+            If dlg.ShowDialog() = DialogResult.OK Then
+                '印刷
+                pd.Print()
+            End If
+        Finally
+            '後始末
+            dlg.Dispose()
+            pd.Dispose()
+            memoryImage.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' BitBlt copies what is on screen in the client area, so anything covering the form at that
@@ -117,12 +122,16 @@ Public Class Form63
 
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
         ' The button is hidden so it is left out of the captured image.
+        Dim prevBackColor As Color = BackColor
         Button1.Hide()
         BackColor = Color.White
         Refresh()
-        PrintForm(Me)
-        BackColor = SystemColors.Control
-        Button1.Show()
+        Try
+            PrintForm(Me)
+        Finally
+            BackColor = prevBackColor
+            Button1.Show()
+        End Try
     End Sub
     ''' <summary>
     ''' A simpler form of gyou2 that always starts at (0, 0) on img and knows only "^". It wraps

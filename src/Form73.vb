@@ -100,12 +100,16 @@ Public Class Form73
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         '印刷
+        Dim prevBackColor As Color = BackColor
         Button1.Hide()
         BackColor = Color.White
         Refresh()
-        PrintForm(Me)
-        BackColor = SystemColors.Control
-        Button1.Show()
+        Try
+            PrintForm(Me)
+        Finally
+            BackColor = prevBackColor
+            Button1.Show()
+        End Try
     End Sub
     Dim img As New Bitmap(800, 1600)      'キャンバス作成
     ''' <summary>

@@ -117,12 +117,16 @@ Public Class Form83
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' Hidden so the print button does not appear in the captured image.
+        Dim prevBackColor As Color = Me.BackColor
         Button1.Hide()
         Me.BackColor = Color.White
         Me.Refresh()
-        PrintForm(Me)
-        Me.BackColor = System.Drawing.SystemColors.Control
-        Button1.Show()
+        Try
+            PrintForm(Me)
+        Finally
+            Me.BackColor = prevBackColor
+            Button1.Show()
+        End Try
     End Sub
     ''' <summary>
     ''' Wraps plain text on g starting at (0, 0) and handles only lowercase letters and "^". It

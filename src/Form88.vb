@@ -66,14 +66,18 @@ Public Class Form88
         Dim dlg As New PrintDialog
         dlg.Document = doc
 
-        ' [OK] ボタンが選択された時の処理
-        If dlg.ShowDialog() = DialogResult.OK Then
-            doc.Print()
-        End If
-
-        ' Print raises PrintPage before it returns, so the bitmap can be released here. It is also
-        ' released when the dialog is cancelled.
-        memoryImage.Dispose()
+        Try
+            ' [OK] ボタンが選択された時の処理
+            If dlg.ShowDialog() = DialogResult.OK Then
+                doc.Print()
+            End If
+        Finally
+            ' Print raises PrintPage before it returns, so the bitmap can be released here. It is
+            ' also released when the dialog is cancelled.
+            dlg.Dispose()
+            doc.Dispose()
+            memoryImage.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -120,11 +124,16 @@ Public Class Form88
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' The button is hidden and the background set to white so that neither shows in the
         ' capture.
+        Dim prevBackColor As Color = Me.BackColor
         Button1.Hide()
         Me.BackColor = Color.White
-        PrintForm(Me)
-        Me.BackColor = SystemColors.Control
-        Button1.Show()
+        Me.Refresh()
+        Try
+            PrintForm(Me)
+        Finally
+            Me.BackColor = prevBackColor
+            Button1.Show()
+        End Try
     End Sub
 #End Region
 

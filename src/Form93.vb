@@ -169,13 +169,17 @@ Public Class Form93
     ''' control colour.
     ''' </summary>
     Private Sub Button1_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Dim prevBackColor As Color = Me.BackColor
         Button1.Hide()
         Me.BackColor = Color.White
         Me.Refresh()
-        'フォームを印刷
-        PrintForm(Me)
-        Me.BackColor = System.Drawing.SystemColors.Control
-        Button1.Show()
+        Try
+            'フォームを印刷
+            PrintForm(Me)
+        Finally
+            Me.BackColor = prevBackColor
+            Button1.Show()
+        End Try
     End Sub
     Sub gyou(st As String, su As Integer)
         Dim x, yy, i, w As Integer
