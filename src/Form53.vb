@@ -695,6 +695,21 @@ Public Class Form53
         g.DrawImage(img3, 0, 0, 600, 1200)
         PictureBox1.Image = img
     End Sub
+    Private Sub Form53_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        g.Dispose()
+        g2.Dispose()
+        g3.Dispose()
+        img.Dispose()
+        img2.Dispose()
+        img3.Dispose()
+        fntc.Dispose()
+        fntcc.Dispose()
+        fnt.Dispose()
+        fntt.Dispose()
+        pen1b.Dispose()
+        pen2b.Dispose()
+    End Sub
+
     Private Sub PictureBox1_MouseClick(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseClick
         '共有メモリにコピーするかどうか確認する
         Dim result As DialogResult = MessageBox.Show( _

@@ -492,6 +492,21 @@ Public Class Form63
 
     End Sub
 
+    Private Sub Form63_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        g.Dispose()
+        g2.Dispose()
+        g3.Dispose()
+        img.Dispose()
+        img2.Dispose()
+        img3.Dispose()
+        fntc.Dispose()
+        fntcc.Dispose()
+        fnt.Dispose()
+        fntt.Dispose()
+        pen1b.Dispose()
+        pen2b.Dispose()
+    End Sub
+
     Private Sub PictureBox1_MouseClick(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseClick
         Dim ret As DialogResult = MessageBox.Show("クリックボードにコピーしますか？", "",
                                            MessageBoxButtons.YesNo,

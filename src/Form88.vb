@@ -806,6 +806,22 @@ Public Class Form88
 
     End Sub
 
+    Private Sub Form88_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        g.Dispose()
+        g2.Dispose()
+        g3.Dispose()
+        img.Dispose()
+        img2.Dispose()
+        img3.Dispose()
+        fntc.Dispose()
+        fntcc.Dispose()
+        fnt.Dispose()
+        fntt.Dispose()
+        fnti.Dispose()
+        pen1b.Dispose()
+        pen2b.Dispose()
+    End Sub
+
     Private Sub PictureBox1_MouseClick(ByVal sender As Object, _
            ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseClick
         Dim ret As DialogResult = MessageBox.Show("クリックボードにコピーしますか？", "", MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk)

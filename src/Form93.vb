@@ -757,6 +757,22 @@ Public Class Form93
         PictureBox1.Image = img
     End Sub
 
+    Private Sub Form93_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        g.Dispose()
+        g2.Dispose()
+        g3.Dispose()
+        img.Dispose()
+        img2.Dispose()
+        img3.Dispose()
+        fntc.Dispose()
+        fntcc.Dispose()
+        fnt.Dispose()
+        fntt.Dispose()
+        fnti.Dispose()
+        pen1b.Dispose()
+        pen2b.Dispose()
+    End Sub
+
     Private Sub PictureBox1_MouseClick(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseClick
         Dim r As DialogResult =
             MessageBox.Show("クリックボードにコピーしますか？", "",
