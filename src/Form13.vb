@@ -157,7 +157,7 @@ Public Class Form13
         xx = 0
         mx = 0
         For i = 1 To st.Length
-            If (Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, i) <= "z") Then
+            If (Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z") Then
                 ' Lowercase letters are variables. They are drawn in italic Times, raised 6 px.
                 g.DrawString(Microsoft.VisualBasic.Left(st, 1), fntcc, Brushes.Black, xx, yy - 6)
                 xx = xx + 15
@@ -182,9 +182,8 @@ Public Class Form13
 
                 End If
             End If
-            ' This breaks only after su*2 units are exceeded, one unit later than gyou2 and
-            ' gyou23.
-            If mx > su * 2 Then
+            ' This breaks once su*2 units are reached, as gyou2 and gyou23 do.
+            If mx >= su * 2 Then
                 ' A closing punctuation mark that would start the next line is drawn at the end of
                 ' this one and skipped.
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then

@@ -151,7 +151,7 @@ Public Class Form23
             End If
 
 
-            If rabel > su * 2 Then
+            If rabel >= su * 2 Then
 
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
                     g.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx, yy)

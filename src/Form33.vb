@@ -199,7 +199,7 @@ Public Class Form33
                     sumLL += 2
                 End If
             End If
-            If sumLL > su * 2 Then
+            If sumLL >= su * 2 Then
                 ' A 。，,｡ that follows a full line is drawn at the end of that line instead of
                 ' starting the next one. One space is appended before it is dropped, so the length
                 ' still matches the loop.

@@ -237,8 +237,8 @@ Public Class Form43
 
             End If
 
-            ' This breaks only once k exceeds su*2, one unit later than gyou2 and gyou23.
-            If k > su * 2 Then
+            ' This breaks once k reaches su*2, as gyou2 and gyou23 do.
+            If k >= su * 2 Then
 
                 ' Punctuation that would start the next line is drawn at the end of this one
                 ' instead. The appended blank keeps the string long enough for the loop.

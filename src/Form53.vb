@@ -178,7 +178,7 @@ Public Class Form53
                     End If
                 End If
             End If
-            If retuint > su * 2 Then
+            If retuint >= su * 2 Then
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
                     g.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx, yy)
                     st = st & " "

@@ -166,7 +166,7 @@ Public Class Form63
                 End If
             End If
 
-            If al2 > su * 2 Then
+            If al2 >= su * 2 Then
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
                     g.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, CSng(a), CSng(al1))
                     st &= " " : st = st.Remove(0, 1)

@@ -130,7 +130,7 @@ Public Class Form83
     End Sub
     ''' <summary>
     ''' Wraps plain text on g starting at (0, 0) and handles only lowercase letters and "^". It
-    ''' breaks only when su1 exceeds su * 2, one unit later than the other variants.
+    ''' breaks when su1 reaches su * 2, as the other variants do.
     ''' </summary>
     Sub gyou(ByVal st As String, ByVal su As Integer)
         Dim xxn As Integer
@@ -164,7 +164,7 @@ Public Class Form83
                     su1 = su1 + 2
                 End If
             End If
-            If su1 > su * 2 Then
+            If su1 >= su * 2 Then
                 If Microsoft.VisualBasic.Mid(st, 2, 1) = "。" Or Microsoft.VisualBasic.Mid(st, 2, 1) = "，" Or Microsoft.VisualBasic.Mid(st, 2, 1) = "," Or Microsoft.VisualBasic.Mid(st, 2, 1) = "｡" Then
                     g.DrawString(Microsoft.VisualBasic.Mid(st, 2, 1), fnt, Brushes.Black, xx, yy0)
                     st = st + " "

@@ -204,9 +204,8 @@ Public Class Form88
                 End If
             End If
 
-            ' Breaks only once moji exceeds su * 2, which is one unit later than in the other
-            ' routines, and there is no pixel limit.
-            If moji > su * 2 Then
+            ' Breaks once moji reaches su * 2, as in the other routines, but with no pixel limit.
+            If moji >= su * 2 Then
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
                     g.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, x, number)
                     st = st & " "

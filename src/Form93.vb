@@ -189,7 +189,7 @@ Public Class Form93
         yy = 0
         For j = 1 To st.Length
             ' In this routine i is the vertical offset and yy the width counter. A line breaks
-            ' once yy exceeds su*2, one unit later than the >= test in the other routines.
+            ' once yy reaches su*2, as in the other routines.
             If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, x, i - 6)
                 x = x + 15
@@ -208,7 +208,7 @@ Public Class Form93
                     yy = yy + 2
                 End If
             End If
-            If yy > su * 2 Then
+            If yy >= su * 2 Then
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
                     g.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, x, i)
                     st = st & " "
