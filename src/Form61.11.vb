@@ -113,12 +113,8 @@ Partial Public Class Form61
                 bub = 32
         End Select
 
-        ' This draw only reaches monkotas(25); wari is drawn again below before any calculation
-        ' uses it.
+        ' wari is drawn again below before any calculation uses it.
         wari = rnd.Next(1, 4)
-
-        ' Recorded before the sign of bub is chosen and before wari is drawn again.
-        monkotas(25) = bub.ToString + "," + wari.ToString
 
         ' wari is 1 in nine draws out of eleven, and 2 or 3 in one each.
         Select Case rnd.Next(0, 11)
@@ -148,6 +144,8 @@ Partial Public Class Form61
         ' n divides both exactly, so converting the Double quotient back to Integer loses nothing.
         bub = bub / n
         wari = wari / n
+        ' Later problems compare their own reduced "numerator,denominator" key with this one.
+        monkotas(25) = bub.ToString + "," + wari.ToString
 
         Dim midasi3 As String
 
