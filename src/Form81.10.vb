@@ -630,7 +630,7 @@ Partial Public Class Form81
             txx(3) = pa1 * txx(1) / pa2
             txx(4) = pa1 * txx(2) / pa2
             npb = npb + 1
-        Loop Until txx(2) < 9 And txx(3) > -9 And txx(3) < 9 And txx(4) > -9 And txx(4) < 9 And InStr(monkotas(1), monkotas(3) + "(") <> 1
+        Loop Until txx(2) < 9 And txx(3) > -9 And txx(3) < 9 And txx(4) > -9 And txx(4) < 9 And monkotas(3) <> Split(monkotas(1), "(")(0)
 
         txx(5) = 50 + mar1 + (txx(1) + 10) * 25
         txx(6) = 50 + mar1 + (txx(2) + 10) * 25

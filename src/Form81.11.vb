@@ -156,7 +156,7 @@ Partial Public Class Form81
             kazu(4) = boz * kazu(2) / bomo
             i3 = i3 + 1
 
-        Loop Until kazu(2) < 9 And kazu(3) > -9 And kazu(3) < 9 And kazu(4) > -9 And kazu(4) < 9 And monkotas(5) <> monkotas(3) And monkotas(5) <> monkotas(1)
+        Loop Until kazu(2) < 9 And kazu(3) > -9 And kazu(3) < 9 And kazu(4) > -9 And kazu(4) < 9 And monkotas(5) <> Split(monkotas(3), "(")(0) And monkotas(5) <> Split(monkotas(1), "(")(0)
         ' The endpoint pixels use the exact slope before it is stored as Integer. For example, x=2
         ' with slope 3/2 gives y pixel 285 - 75 = 210.
         kazu(5) = 50 + t11 + (kazu(1) + 10) * 25
@@ -400,7 +400,7 @@ Partial Public Class Form81
             kazu(4) = boz * kazu(2) / bomo
             i3 = i3 + 1
 
-        Loop Until kazu(2) < 9 And kazu(3) > -9 And kazu(3) < 9 And kazu(4) > -9 And kazu(4) < 9 And monkotas(7) <> Split(monkotas(5), "(")(0) And monkotas(7) <> monkotas(3) And monkotas(7) <> monkotas(1)
+        Loop Until kazu(2) < 9 And kazu(3) > -9 And kazu(3) < 9 And kazu(4) > -9 And kazu(4) < 9 And monkotas(7) <> Split(monkotas(5), "(")(0) And monkotas(7) <> Split(monkotas(3), "(")(0) And monkotas(7) <> Split(monkotas(1), "(")(0)
         kazu(5) = 50 + t11 + (kazu(1) + 10) * 25
         kazu(6) = 50 + t11 + (kazu(2) + 10) * 25
         kazu(7) = 320 + t12 - kazu(1) * boz / bomo * 25

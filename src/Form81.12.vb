@@ -173,7 +173,7 @@ Partial Public Class Form81
             xx(3) = gbx * xx(1) / gby
             xx(4) = gbx * xx(2) / gby
             kyo = kyo + 1
-        Loop Until xx(2) < 9 And xx(3) > -9 And xx(3) < 9 And xx(4) > -9 And xx(4) < 9 And monkotas(9) <> monkotas(7) And monkotas(9) <> monkotas(5) And monkotas(9) <> monkotas(3) And monkotas(9) <> monkotas(1)
+        Loop Until xx(2) < 9 And xx(3) > -9 And xx(3) < 9 And xx(4) > -9 And xx(4) < 9 And monkotas(9) <> Split(monkotas(7), "(")(0) And monkotas(9) <> Split(monkotas(5), "(")(0) And monkotas(9) <> Split(monkotas(3), "(")(0) And monkotas(9) <> Split(monkotas(1), "(")(0)
         ' Converts units to pixels. Example: x = -2 gives 50 - 45 + 8*25 = 205, and y = 3 gives
         ' 285 - 75 = 210.
         xx(5) = 50 + zz1 + (xx(1) + 10) * 25
@@ -437,7 +437,7 @@ Partial Public Class Form81
             xx(3) = gbx * xx(1) / gby
             xx(4) = gbx * xx(2) / gby
             kyo = kyo + 1
-        Loop Until xx(2) < 9 And xx(3) > -9 And xx(3) < 9 And xx(4) > -9 And xx(4) < 9 And monkotas(11) <> monkotas(9) And InStr(monkotas(9), monkotas(11) & "(") <> 1 And monkotas(11) <> monkotas(7) And monkotas(11) <> monkotas(5) And monkotas(11) <> monkotas(3) And monkotas(11) <> monkotas(1)
+        Loop Until xx(2) < 9 And xx(3) > -9 And xx(3) < 9 And xx(4) > -9 And xx(4) < 9 And monkotas(11) <> Split(monkotas(9), "(")(0) And monkotas(11) <> Split(monkotas(7), "(")(0) And monkotas(11) <> Split(monkotas(5), "(")(0) And monkotas(11) <> Split(monkotas(3), "(")(0) And monkotas(11) <> Split(monkotas(1), "(")(0)
         xx(5) = 50 + zz1 + (xx(1) + 10) * 25
         xx(6) = 50 + zz1 + (xx(2) + 10) * 25
         xx(7) = 320 + zz2 - xx(1) * gbx / gby * 25
