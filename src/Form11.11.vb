@@ -86,6 +86,8 @@ Partial Public Class Form11
                     If shou < 0 Then
                         m = bun.ToString.Length + 1
                         l = bun.ToString.Length + 1
+                    Else
+                        m = bun.ToString.Length
                     End If
                     If shou.ToString.Length > m Then
                         l = shou.ToString.Length
@@ -128,6 +130,8 @@ Partial Public Class Form11
                     If shou < 0 Then
                         m = bun.ToString.Length + 1
                         l = bun.ToString.Length + 1
+                    Else
+                        m = bun.ToString.Length
                     End If
                     If shou.ToString.Length > m Then
                         l = shou.ToString.Length

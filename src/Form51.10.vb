@@ -304,6 +304,8 @@ Partial Public Class Form51
                         If ss < 0 Then
                             bbb = ss1.ToString.Length + 1
                             aaa = ss1.ToString.Length + 1
+                        Else
+                            bbb = ss1.ToString.Length
                         End If
                         If ss.ToString.Length > bbb Then
                             aaa = ss.ToString.Length
@@ -346,6 +348,8 @@ Partial Public Class Form51
                         If ss < 0 Then
                             bbb = ss1.ToString.Length + 1
                             aaa = ss1.ToString.Length + 1
+                        Else
+                            bbb = ss1.ToString.Length
                         End If
                         If ss.ToString.Length > bbb Then
                             aaa = ss.ToString.Length

@@ -183,6 +183,8 @@ Partial Public Class Form61
                         If keisuu1 < 0 Then
                             mnum2 = keisuu2.ToString.Length + 1
                             mnum3 = keisuu2.ToString.Length + 1
+                        Else
+                            mnum2 = keisuu2.ToString.Length
                         End If
                         If keisuu1.ToString.Length > mnum2 Then
                             mnum3 = keisuu1.ToString.Length
@@ -223,6 +225,8 @@ Partial Public Class Form61
                         If keisuu1 < 0 Then
                             mnum2 = keisuu2.ToString.Length + 1
                             mnum3 = keisuu2.ToString.Length + 1
+                        Else
+                            mnum2 = keisuu2.ToString.Length
                         End If
                         If keisuu1.ToString.Length > mnum2 Then
                             mnum3 = keisuu1.ToString.Length

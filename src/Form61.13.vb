@@ -175,6 +175,8 @@ Partial Public Class Form61
                     Else
                         If x < 0 Then
                             xx = y.ToString.Length + 1 : mkn = y.ToString.Length + 1
+                        Else
+                            xx = y.ToString.Length
                         End If
                         If x.ToString.Length > xx Then
                             mkn = x.ToString.Length
@@ -218,6 +220,8 @@ Partial Public Class Form61
                     Else
                         If x < 0 Then
                             xx = y.ToString.Length + 1 : mkn = y.ToString.Length + 1
+                        Else
+                            xx = y.ToString.Length
                         End If
                         If x.ToString.Length > xx Then
                             mkn = x.ToString.Length

@@ -178,6 +178,8 @@ Dai6onetuban:
                         If moni < 0 Then
                             monn = moj.ToString.Length + 1
                             monn2 = moj.ToString.Length + 1
+                        Else
+                            monn = moj.ToString.Length
                         End If
                         If moni.ToString.Length > monn Then
                             monn2 = moni.ToString.Length
@@ -223,6 +225,8 @@ Dai6onetuban:
                         If moni < 0 Then
                             monn = moj.ToString.Length + 1
                             monn2 = moj.ToString.Length + 1
+                        Else
+                            monn = moj.ToString.Length
                         End If
                         If moni.ToString.Length > monn Then
                             monn2 = moni.ToString.Length
