@@ -195,6 +195,7 @@ Partial Public Class Form11
                                                                     i6 = i6 + 15 + 2
                                                                     i7 = 6
                                                                     i10 = 2
+                                                                    i9 = 0
                                                                 Else
                                                                     If bubun1.Substring(K, 1) = "Æ" Then
                                                                         g.DrawString("+", fnt, Brushes.Black, i6, yy - 14)
@@ -438,6 +439,7 @@ Partial Public Class Form11
                                                                     i6 = i6 + 15 + 2
                                                                     i7 = 6
                                                                     i10 = 2
+                                                                    i9 = 0
                                                                 Else
                                                                     If bubun1.Substring(K, 1) = "Æ" Then
                                                                         pg.DrawString("+", fnt, Brushes.Black, i6, yy - 14)

@@ -139,6 +139,7 @@ Partial Public Class Form11
                                                             y1 = y1 + 15 + 2
                                                             x6 = 6
                                                             x9 = 2
+                                                            y2 = 0
                                                         ElseIf st1.Substring(i, 1) = "Æ" Then
                                                             g3.DrawString("+", fnt, Brushes.Black, y1, yy - 14)
                                                             g3.DrawString("-", fnt, Brushes.Black, y1, yy - 4)

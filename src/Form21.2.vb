@@ -236,6 +236,7 @@ Partial Public Class Form21
                                                                     ib = ib + 15 + 2
                                                                     sq = 6
                                                                     kp = 2
+                                                                    hb = 0
                                                                 Else
                                                                     If m1.Substring(ic, 1) = "Æ" Then
                                                                         g.DrawString("+", fnt, Brushes.Black, ib, yy - 14)
@@ -516,6 +517,7 @@ Partial Public Class Form21
                                                                     ib = ib + 15 + 2
                                                                     sq = 6
                                                                     kp = 2
+                                                                    hb = 0
                                                                 Else
                                                                     If m1.Substring(ic, 1) = "Æ" Then
                                                                         pg.DrawString("+", fnt, Brushes.Black, ib, yy - 14)

@@ -149,6 +149,7 @@ Partial Public Class Form21
                                                                 ki = ki + 15 + 2
                                                                 haic = 6
                                                                 kei = 2
+                                                                ca = 0
                                                             Else
                                                                 If h1.Substring(mjj, 1) = "Æ" Then
                                                                     g3.DrawString("+", fnt, Brushes.Black, ki, yy - 14)

@@ -182,6 +182,7 @@ Partial Public Class Form31
                                 kk = kk + 15 + 2
                                 ir1 = 6
                                 hiraku = 2
+                                hizue = 0
                             ElseIf sc1.Substring(ipp1, 1) = "Æ" Then
                                 gc.DrawString("+", fnt, Brushes.Black, kk, yy - 14)
                                 gc.DrawString("-", fnt, Brushes.Black, kk, yy - 4)
@@ -408,6 +409,7 @@ Partial Public Class Form31
                                 kk = kk + 15 + 2
                                 ir1 = 6
                                 hiraku = 2
+                                hizue = 0
                             ElseIf sc1.Substring(ipp1, 1) = "Æ" Then
                                 g44.DrawString("+", fnt, Brushes.Black, kk, yy - 14)
                                 g44.DrawString("-", fnt, Brushes.Black, kk, yy - 4)

@@ -229,6 +229,7 @@ Partial Public Class Form31
                                                                     x4 = x4 + 15 + 2
                                                                     ss3 = 6
                                                                     ss11 = 2
+                                                                    ss6 = 0
                                                                 Else
                                                                     If ss4.Substring(s4, 1) = "Æ" Then '分子に'∓'が含まれる時
                                                                         g4.DrawString("+", fnt, Brushes.Black, x4, yy - 14)
@@ -524,6 +525,7 @@ Partial Public Class Form31
                                                                     x2 = x2 + 15 + 2
                                                                     ss3 = 6
                                                                     ss11 = 2
+                                                                    ss6 = 0
                                                                 Else
                                                                     If ss4.Substring(s2, 1) = "Æ" Then '分子に'∓'が含まれる時
                                                                         g.DrawString("+", fnt, Brushes.Black, x2, yy - 14)

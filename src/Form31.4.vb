@@ -226,6 +226,7 @@ Partial Public Class Form31
                                 rt = rt + 15 + 2  'その次のb5文字を書き始める x座標
                                 roop = 6  '± -もろもろ５（一つ前の分で足してるから）　　分子が長いことを示す
                                 hou = 2  '分母もろもろ２
+                                maekame = 0
                             ElseIf s1.Substring(i, 1) = "Æ" Then
                                 pg.DrawString("+", fnt, Brushes.Black, rt, yy - 14)
                                 pg.DrawString("-", fnt, Brushes.Black, rt, yy - 4)
@@ -471,6 +472,7 @@ Partial Public Class Form31
                                 rt = rt + 15 + 2  'その次のb5文字を書き始める x座標
                                 roop = 6  '± -もろもろ５（一つ前の分で足してるから）　　分子が長いことを示す
                                 hou = 2  '分母もろもろ２
+                                maekame = 0
                             ElseIf s1.Substring(i, 1) = "Æ" Then
                                 g3.DrawString("+", fnt, Brushes.Black, rt, yy - 14)
                                 g3.DrawString("-", fnt, Brushes.Black, rt, yy - 4)

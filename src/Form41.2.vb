@@ -186,6 +186,7 @@ Partial Public Class Form41
                                 n2 = n2 + 15 + 2
                                 n3 = 6
                                 n6 = 2
+                                n7 = 0
                             Else
                                 If moji4.Substring(k, 1) = "Æ" Then
                                     gc.DrawString("+", fnt, Brushes.Black, n2, yy - 14)
@@ -413,6 +414,7 @@ Partial Public Class Form41
                                 n2 = n2 + 15 + 2
                                 n3 = 6
                                 n6 = 2
+                                n7 = 0
                             Else
                                 If moji4.Substring(k, 1) = "Æ" Then
                                     g44.DrawString("+", fnt, Brushes.Black, n2, yy - 14)

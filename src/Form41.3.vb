@@ -213,6 +213,7 @@ Partial Public Class Form41
                                                                     ' px right (lrr0). l1 is where its overline starts.
                                                                     l00 = 6
                                                                     lrr0 = 2
+                                                                    ko = 0
                                                                 Else
                                                                     If st1.Substring(sp1, 1) = "Æ" Then
                                                                         g4.DrawString("+", fnt, Brushes.Black, k, yy - 14)
@@ -479,6 +480,7 @@ Partial Public Class Form41
                                                                     k = k + 15 + 2
                                                                     l00 = 6
                                                                     lrr0 = 2
+                                                                    ko = 0
                                                                 Else
                                                                     If st1.Substring(sp1, 1) = "Æ" Then
                                                                         g.DrawString("+", fnt, Brushes.Black, k, yy - 14)

@@ -224,6 +224,7 @@ Partial Class Form41
                                                                     mx3 = mx3 + 15 + 2
                                                                     mx4 = 6
                                                                     mx10 = 2
+                                                                    mx8 = 0
                                                                 Else
                                                                     If (st1.Substring(j, 1) = "Æ") Then
                                                                         pg.DrawString("+", fnt, Brushes.Black, mx3, yy - 14)
@@ -480,6 +481,7 @@ Partial Class Form41
                                                                 mx3 = mx3 + 15 + 2
                                                                 mx4 = 6
                                                                 mx10 = 2
+                                                                mx8 = 0
                                                             Else
                                                                 If (st1.Substring(j, 1) = "Æ") Then
                                                                     g3.DrawString("+", fnt, Brushes.Black, mx3, yy - 14)

@@ -213,6 +213,7 @@ Partial Public Class Form51
                                 atnum = atnum + 15 + 2
                                 kakko = 6
                                 ofs = 2
+                                jk2 = 0
                             Else
                                 If oh.Substring(j, 1) = "Æ" Then
                                     gc.DrawString("+", fnt, Brushes.Black, atnum, yy - 14)
@@ -490,6 +491,7 @@ Partial Public Class Form51
                                 atnum = atnum + 15 + 2
                                 kakko = 6
                                 ofs = 2
+                                jk2 = 0
                             Else
                                 If oh.Substring(j, 1) = "Æ" Then
                                     g44.DrawString("+", fnt, Brushes.Black, atnum, yy - 14)

@@ -202,6 +202,7 @@ Partial Public Class Form51
                                                                 If bunsuu1.Substring(i, 1) = "√" Then
                                                                     g4.DrawString("√", fnt, Brushes.Black, k2, yy - 12)
                                                                     k4 = k2 + 15 + 5 : k2 = k2 + 15 + 2 : kk = 6 : ii = 2
+                                                                    k3 = 0
                                                                 Else
                                                                     If bunsuu1.Substring(i, 1) = "Æ" Then
                                                                         g4.DrawString("+", fnt, Brushes.Black, k2, yy - 14)
@@ -432,6 +433,7 @@ Partial Public Class Form51
                                                                 If bunsuu1.Substring(i, 1) = "√" Then
                                                                     g.DrawString("√", fnt, Brushes.Black, k2, yy - 12)
                                                                     k4 = k2 + 15 + 5 : k2 = k2 + 15 + 2 : kk = 6 : ii = 2
+                                                                    k3 = 0
                                                                 Else
                                                                     If bunsuu1.Substring(i, 1) = "Æ" Then
                                                                         g.DrawString("+", fnt, Brushes.Black, k2, yy - 14)

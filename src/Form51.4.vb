@@ -218,6 +218,7 @@ Partial Public Class Form51
                                                                 ' px, and kotsu2 moves the denominator 2 px right.
                                                                 hi3 = 6
                                                                 kotsu2 = 2
+                                                                So = 0
                                                             Else
                                                                 If kengo.Substring(i7, 1) = "Æ" Then
                                                                     pg.DrawString("+", fnt, Brushes.Black, i3, yy - 14)
@@ -458,6 +459,7 @@ Partial Public Class Form51
                                                             i3 = i3 + 15 + 2
                                                             hi3 = 6
                                                             kotsu2 = 2
+                                                            So = 0
                                                         Else
                                                             If kengo.Substring(i7, 1) = "Æ" Then
                                                                 g3.DrawString("+", fnt, Brushes.Black, i3, yy - 14)

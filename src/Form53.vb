@@ -515,6 +515,7 @@ Public Class Form53
                                                                 xx2 = xx2 + 15 + 2
                                                                 gap_kei = 6 'gap_soeに対する
                                                                 gap_pm = 2
+                                                                xx3_gap = 0
                                                             Else
                                                                 If bunsi.Substring(p, 1) = "Æ" Then
                                                                     g3.DrawString("+", fnt, Brushes.Black, xx2, yy - 14)

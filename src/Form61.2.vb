@@ -176,6 +176,7 @@ Partial Public Class Form61
                                 lx5 = 6
                                 ff = 2
 
+                                g = 0
                             Else
                                 If s1.Substring(n, 1) = "Æ" Then
                                     gc.DrawString("+", fnt, Brushes.Black, lx4, yy - 14)
@@ -421,6 +422,7 @@ Partial Public Class Form61
                                 lx5 = 6
                                 ff = 2
 
+                                g = 0
                             Else
                                 If s1.Substring(n, 1) = "Æ" Then
                                     g44.DrawString("+", fnt, Brushes.Black, lx4, yy - 14)

@@ -172,6 +172,7 @@ Partial Public Class Form61
                             n5 = n5 + 15 + 2
                             n6 = 6
                             n10 = 2
+                            n4b = 0
                         ElseIf moji1.Substring(j, 1) = "Æ" Then
                             pg.DrawString("+", fnt, Brushes.Black, n5, yy - 14)
                             pg.DrawString("-", fnt, Brushes.Black, n5, yy - 4)
@@ -388,6 +389,7 @@ Partial Public Class Form61
                             n5 = n5 + 15 + 2
                             n6 = 6
                             n10 = 2
+                            n4b = 0
                         ElseIf moji1.Substring(j, 1) = "Æ" Then
                             g3.DrawString("+", fnt, Brushes.Black, n5, yy - 14)
                             g3.DrawString("-", fnt, Brushes.Black, n5, yy - 4)

@@ -216,6 +216,7 @@ Partial Public Class Form71
                                                                     ' 2 px right.
                                                                     d7 = 6  'ルートの場合+6
                                                                     d10 = 2
+                                                                    d20 = 0
                                                                 Else
                                                                     If s41.Substring(k, 1) = "Æ" Then
                                                                         gc.DrawString("+", fnt, Brushes.Black, d5, yy - 14)
@@ -476,6 +477,7 @@ Partial Public Class Form71
                                                                     d5 = d5 + 15 + 2
                                                                     d7 = 6  'ルートの場合+6
                                                                     d10 = 2
+                                                                    d20 = 0
                                                                 Else
                                                                     If s41.Substring(k, 1) = "Æ" Then
                                                                         g44.DrawString("+", fnt, Brushes.Black, d5, yy - 14)

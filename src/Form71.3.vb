@@ -177,6 +177,7 @@ Partial Public Class Form71
                             xx2 = xx2 + 15 + 2
                             yy2 = 6
                             ofs = 2
+                            t = 0
                         ElseIf hh.Substring(pos, 1) = "Æ" Then
                             g4.DrawString("+", fnt, Brushes.Black, xx2, yy - 14)
                             g4.DrawString("-", fnt, Brushes.Black, xx2, yy - 4)
@@ -398,6 +399,7 @@ Partial Public Class Form71
                             xx2 = xx2 + 15 + 2
                             yy2 = 6
                             ofs = 2
+                            t = 0
                         ElseIf hh.Substring(pos, 1) = "Æ" Then
                             g.DrawString("+", fnt, Brushes.Black, xx2, yy - 14)
                             g.DrawString("-", fnt, Brushes.Black, xx2, yy - 4)

@@ -176,6 +176,7 @@ Partial Public Class Form71
                             ' denominator right by k10 = 2 px.
                             k5 = 6
                             k10 = 2
+                            n10 = 0
                         ElseIf m1.Substring(k, 1) = "Æ" Then
                             pg.DrawString("+", fnt, Brushes.Black, k3, yy - 14)
                             pg.DrawString("-", fnt, Brushes.Black, k3, yy - 4)
@@ -386,6 +387,7 @@ Partial Public Class Form71
                             k3 = k3 + 15 + 2
                             k5 = 6
                             k10 = 2
+                            n10 = 0
                         ElseIf m1.Substring(k, 1) = "Æ" Then
                             g3.DrawString("+", fnt, Brushes.Black, k3, yy - 14)
                             g3.DrawString("-", fnt, Brushes.Black, k3, yy - 4)

@@ -209,6 +209,7 @@ Partial Public Class Form81
                                                                     sx = sx + 15 + 2
                                                                     v = 6
                                                                     pp = 2
+                                                                    sq = 0
                                                                 Else
                                                                     If st1.Substring(k, 1) = "Æ" Then
                                                                         gc.DrawString("+", fnt, Brushes.Black, sx, yy - 14)
@@ -462,6 +463,7 @@ Partial Public Class Form81
                                                                     sx = sx + 15 + 2
                                                                     v = 6
                                                                     pp = 2
+                                                                    sq = 0
                                                                 Else
                                                                     If st1.Substring(k, 1) = "Æ" Then
                                                                         g44.DrawString("+", fnt, Brushes.Black, sx, yy - 14)

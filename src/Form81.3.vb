@@ -219,6 +219,7 @@ Partial Public Class Form81
                                                                     ' 2 px to the right.
                                                                     ruto = 6
                                                                     sspace = 2
+                                                                    idou = 0
                                                                 Else
                                                                     If fraction.Substring(j, 1) = "Æ" Then '±
                                                                         g4.DrawString("+", fnt, Brushes.Black, iii, yy - 14)
@@ -476,6 +477,7 @@ Partial Public Class Form81
                                                                     iii = iii + 15 + 2
                                                                     ruto = 6
                                                                     sspace = 2
+                                                                    idou = 0
                                                                 Else
                                                                     If fraction.Substring(j, 1) = "Æ" Then '±
                                                                         g.DrawString("+", fnt, Brushes.Black, iii, yy - 14)

@@ -222,6 +222,7 @@ Partial Public Class Form81
                                                                     x1 = x1 + 15 + 2
                                                                     y0 = 6
                                                                     w4 = 2
+                                                                    x3 = 0
                                                                 Else
                                                                     If staa.Substring(tt, 1) = "Æ" Then
                                                                         pg.DrawString("+", fnt, Brushes.Black, x1, yy - 14)
@@ -469,6 +470,7 @@ Partial Public Class Form81
                                                                 x1 = x1 + 15 + 2
                                                                 y0 = 6
                                                                 w4 = 2
+                                                                x3 = 0
                                                             Else
                                                                 If staa.Substring(tt, 1) = "Æ" Then
                                                                     g3.DrawString("+", fnt, Brushes.Black, x1, yy - 14)

@@ -545,6 +545,7 @@ Public Class Form83
                             kxx = kxx + 15 + 2
                             ktx = 6
                             knumk = 2
+                            ktxx = 0
                         ElseIf moji1.Substring(j, 1) = "Æ" Then
                             g2.DrawString("+", fnt, Brushes.Black, kxx, yy0 - 12 - 2)
                             g2.DrawString("-", fnt, Brushes.Black, kxx, yy0 - 12 + 8)

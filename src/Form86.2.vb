@@ -210,6 +210,7 @@ Partial Public Class Form86
                                                                     l4 = l4 + 15 + 2 '近ω手前
                                                                     l5 = 6
                                                                     l8 = 2
+                                                                    l9 = 0
                                                                 Else
                                                                     ' A ± inside the numerator is a + and a - stacked 10
                                                                     ' px apart, 14 px wide.
@@ -467,6 +468,7 @@ Partial Public Class Form86
                                                                     l4 = l4 + 15 + 2 '近ω手前
                                                                     l5 = 6
                                                                     l8 = 2
+                                                                    l9 = 0
                                                                 Else
                                                                     If s1.Substring(x2, 1) = "Æ" Then
                                                                         g44.DrawString("+", fnt, Brushes.Black, l4, yy - 14)

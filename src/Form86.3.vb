@@ -284,6 +284,7 @@ Partial Public Class Form86
                                                                 i8 = 6
                                                                 i6 = 2
 
+                                                                i7 = 0
                                                             ElseIf sn1.Substring(ij, 1) = "Æ" Then
                                                                 g4.DrawString("+", fnt, Brushes.Black, i5, yy - 14)
                                                                 g4.DrawString("-", fnt, Brushes.Black, i5, yy - 4)
@@ -634,6 +635,7 @@ Partial Public Class Form86
                                                                 i8 = 6
                                                                 i6 = 2
 
+                                                                i7 = 0
                                                             ElseIf sn1.Substring(ij, 1) = "Æ" Then
                                                                 g.DrawString("+", fnt, Brushes.Black, i5, yy - 14)
                                                                 g.DrawString("-", fnt, Brushes.Black, i5, yy - 4)

@@ -165,6 +165,7 @@ Partial Public Class Form86
                             d = d + 15 + 2
                             aaa = 6
                             gg = 2
+                            ef = 0
                         Else
                             If nx.Substring(i, 1) = "Æ" Then
                                 Call pg.DrawString("+", fnt, Brushes.Black, d, yy - 14)
@@ -355,6 +356,7 @@ Partial Public Class Form86
                             d = d + 15 + 2
                             aaa = 6
                             gg = 2
+                            ef = 0
                         Else
                             If nx.Substring(i, 1) = "Æ" Then
                                 Call g3.DrawString("+", fnt, Brushes.Black, d, yy - 14)

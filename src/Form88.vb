@@ -648,6 +648,7 @@ Public Class Form88
                                                                     wx = wx + 15 + 2
                                                                     ben = 6
                                                                     ben5 = 2
+                                                                    ben4 = 0
                                                                 Else
                                                                     If syo.Substring(i111, 1) = "Æ" Then
                                                                         g2.DrawString("+", fnt, Brushes.Black, wx, yy - 14)

@@ -225,6 +225,7 @@ Partial Public Class Form91
                                                                     fu2 = fu2 + 15 + 2
                                                                     ln = 6
                                                                     zz3 = 2
+                                                                    zzz = 0
                                                                 Else
                                                                     'ルート以外の文字の変換
                                                                     If bunsu1.Substring(k, 1) = "Æ" Then
@@ -495,6 +496,7 @@ Partial Public Class Form91
                                                                     fu2 = fu2 + 15 + 2
                                                                     ln = 6
                                                                     zz3 = 2
+                                                                    zzz = 0
                                                                 Else
                                                                     'ルート以外の文字の変換
                                                                     If bunsu1.Substring(k, 1) = "Æ" Then

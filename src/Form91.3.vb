@@ -142,6 +142,7 @@ Partial Public Class Form91
                                     ' ruui widens the bar and the advance by 6 px, and aso moves
                                     ' the denominator 2 px right to allow for the root sign.
                                     hugou_x = iox + 15 + 5 : iox += 15 + 2 : ruui = 6 : aso = 2
+                                    hugou_n = 0
                                 Else
                                     If na_bu_na.Substring(a4, 1) = "Æ" Then
                                         g4.DrawString("+", fnt, Brushes.Black, iox, yy - 14)
@@ -331,6 +332,7 @@ Partial Public Class Form91
                                 If na_bu_na.Substring(a4, 1) = "√" Then
                                     g.DrawString("√", fnt, Brushes.Black, iox, yy - 12)
                                     hugou_x = iox + 15 + 5 : iox += 15 + 2 : ruui = 6 : aso = 2
+                                    hugou_n = 0
                                 Else
                                     If na_bu_na.Substring(a4, 1) = "Æ" Then
                                         g.DrawString("+", fnt, Brushes.Black, iox, yy - 14)

@@ -208,6 +208,7 @@ Partial Public Class Form91
                                 xbunsi = xbunsi + 15 + 2
                                 fflg = 6
                                 fflg4 = 2
+                                ko = 0
                             ElseIf bunsi.Substring(i, 1) = "Æ" Then
                                 pg.DrawString("+", fnt, Brushes.Black, xbunsi, yy - 14)
                                 pg.DrawString("-", fnt, Brushes.Black, xbunsi, yy - 4)
@@ -446,6 +447,7 @@ Partial Public Class Form91
                                 xbunsi = xbunsi + 15 + 2
                                 fflg = 6
                                 fflg4 = 2
+                                ko = 0
                             ElseIf bunsi.Substring(i, 1) = "Æ" Then
                                 g3.DrawString("+", fnt, Brushes.Black, xbunsi, yy - 14)
                                 g3.DrawString("-", fnt, Brushes.Black, xbunsi, yy - 4)

@@ -642,6 +642,7 @@ Public Class Form93
                                 sq = sq + 15 + 2
                                 sukima = 6
                                 sq2 = 2
+                                zz = 0
                             ElseIf hi1.Substring(xb, 1) = "Æ" Then
                                 g2.DrawString("+", fnt, Brushes.Black, sq, yy - 14)
                                 g2.DrawString("-", fnt, Brushes.Black, sq, yy - 4)
