@@ -39,6 +39,52 @@ Public Class RuleTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Section 2, problems 3 and 4: time over a fixed speed is proportional and carries ○, and a
+    ''' drop of 0.6 ℃ per 100 m is 0.006 per metre of x.
+    ''' </summary>
+    <Fact>
+    Sub AppliedProblemsMarkProportionAndUseTheRateOfTheirText()
+        Dim f As New Form21()
+        For k = 1 To 60
+            f.mon3()
+            If f.monkotas(11).StartsWith("y=#x/") Then Assert.EndsWith("○", f.monkotas(11))
+            f.mon4()
+            If f.monkotas(13).StartsWith("y=-0.") Then Assert.StartsWith("y=-0.006x+", f.monkotas(13))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Sections 6 and 7, problem 1: the key that the later problems compare with, to draw again on a
+    ''' repeat, is the signed and reduced constant of problem 1's equation.
+    ''' </summary>
+    <Theory>
+    <InlineData(GetType(Form61), 4)>
+    <InlineData(GetType(Form71), 1)>
+    Sub RepeatKeyIsTheEquationOfProblem1(section As Type, slot As Integer)
+        Dim f As Object = Activator.CreateInstance(section)
+        For k = 1 To 20
+            f.mon1()
+            Dim m = Regex.Match(f.monkotas(slot), "^y=(-?)#(\d+)/(?:(\d+)x|x)#$")
+            Assert.True(m.Success, f.monkotas(slot))
+            Assert.Equal(m.Groups(1).Value & m.Groups(2).Value & "," & If(m.Groups(3).Success, m.Groups(3).Value, "1"), f.monkotas(25))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Section 8: the six problems of a sheet are six different functions, although each earlier
+    ''' problem already carries its domain after its equation.
+    ''' </summary>
+    <Fact>
+    Sub SheetProblemsAreDifferentFunctions()
+        Dim f As New Form81()
+        For k = 1 To 15
+            f.mon1() : f.mon2() : f.mon3() : f.mon4() : f.mon5() : f.mon6()
+            Dim equations = {1, 3, 5, 7, 9, 11}.Select(Function(i) f.monkotas(i).Split("("c)(0))
+            Assert.Equal(6, equations.Distinct().Count())
+        Next
+    End Sub
+
     <Fact>
     Sub CrossingAndTurningReturnTheirPoint()
         Dim f As New Form51()
