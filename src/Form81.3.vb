@@ -75,7 +75,7 @@ Partial Public Class Form81
                         su2 = su2 + sisiki.Length + 1
                         g4.DrawLine(pen1b, xx + yy2 - sisiki.Length * 16, yy + 1, xx + yy2, yy + 1)
                     Else
-                        If Strings.Left(st, 1) = "@" Then 'オーバーライン
+                        If Strings.Left(st, 1) = "@" Then
                             st = st.Remove(0, 1) + "   "
                             kuisaki = st.IndexOf("@")
                             sisiki = Strings.Left(st, kuisaki)
@@ -369,7 +369,7 @@ Partial Public Class Form81
                         su2 = su2 + sisiki.Length + 1
                         g.DrawLine(pen1b, xx + yy2 - sisiki.Length * 16, yy + 1, xx + yy2, yy + 1)
                     Else
-                        If Strings.Left(st, 1) = "@" Then 'オーバーライン
+                        If Strings.Left(st, 1) = "@" Then
                             st = st.Remove(0, 1) + "   "
                             kuisaki = st.IndexOf("@")
                             sisiki = Strings.Left(st, kuisaki)
