@@ -169,8 +169,8 @@ Public Class Form43
     End Sub
 
     ''' <summary>
-    ''' The button is hidden so it does not appear in the capture. Afterwards the background is set
-    ''' to SystemColors.Control, whatever it was before.
+    ''' The button is hidden so it does not appear in the capture. Afterwards the button and the
+    ''' background it had before come back, even when printing fails.
     ''' </summary>
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim prevBackColor As Color = Me.BackColor

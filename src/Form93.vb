@@ -97,23 +97,23 @@ Public Class Form93
         'フォームのイメージを取得する
         memoryImage = CaptureControl(frm)
 
-        Try
-            '印刷を行うPrintDocumentオブジェクトを作成
-            Using pd As New Printing.PrintDocument()
-                '印刷時のイベントハンドラを指定
-                AddHandler pd.PrintPage, AddressOf PrintDocument1_PrintPage
+        '印刷を行うPrintDocumentオブジェクトを作成
+        Dim pd As New Printing.PrintDocument()
+        '印刷時のイベントハンドラを指定
+        AddHandler pd.PrintPage, AddressOf PrintDocument1_PrintPage
 
-                '印刷ダイアログを表示する
-                Using dlg As New PrintDialog()
-                    dlg.Document = pd
-                    If dlg.ShowDialog() = DialogResult.OK Then
-                        '印刷ボタンが押された時は印刷
-                        pd.Print()
-                    End If
-                End Using
-            End Using
+        '印刷ダイアログを表示する
+        Dim dlg As New PrintDialog()
+        dlg.Document = pd
+        Try
+            If dlg.ShowDialog() = DialogResult.OK Then
+                '印刷ボタンが押された時は印刷
+                pd.Print()
+            End If
         Finally
             'リソースを解放する
+            dlg.Dispose()
+            pd.Dispose()
             memoryImage.Dispose()
         End Try
     End Sub
@@ -165,8 +165,7 @@ Public Class Form93
 
     ''' <summary>
     ''' The button is hidden and the background made white before the capture, so the printed image
-    ''' shows only the sheet. Afterwards the button returns and the background becomes the system
-    ''' control colour.
+    ''' shows only the sheet. Afterwards the button and the background it had before come back.
     ''' </summary>
     Private Sub Button1_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim prevBackColor As Color = Me.BackColor
