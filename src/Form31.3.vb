@@ -195,8 +195,6 @@ Partial Public Class Form31
                                                                 g4.DrawString(ss4.ToString, fnt, Brushes.Black,
                                                                  xx + a4 + 5 + ss7, yy - 12) '分数の分子
                                                             End If
-                                                            g4.DrawString(ss4.ToString, fnt, Brushes.Black,
-                                                                 xx + a4 + 5 + ss7, yy - 12) '分数の分子
 
                                                             g4.DrawString(ss5.ToString, fnt, Brushes.Black,
                                                                  xx + a4 + 5, 23 + yy - 12) '分数の分母
@@ -499,8 +497,6 @@ Partial Public Class Form31
                                                                 g.DrawString(ss4.ToString, fnt, Brushes.Black,
                                                                  xx + a2 + 5 + ss7, yy - 12) '分数の分子
                                                             End If
-                                                            g.DrawString(ss4.ToString, fnt, Brushes.Black,
-                                                                 xx + a2 + 5 + ss7, yy - 12) '分数の分子
 
                                                             g.DrawString(ss5.ToString, fnt, Brushes.Black,
                                                                  xx + a2 + 5, 23 + yy - 12) '分数の分母

@@ -96,4 +96,23 @@ Public Class RuleTests
         Assert.True(p(2) > 0)
         Assert.True(f.Senhyouji(0, 0, 100, 0, 2)(2) < 0)
     End Sub
+
+    ''' <summary>
+    ''' Section 3's text routines draw a fraction's numerator once: an x over a longer denominator
+    ''' takes as many rows above the bar as one x.
+    ''' </summary>
+    <Theory>
+    <InlineData("gyou4", "img4")>
+    <InlineData("gyou2", "img")>
+    Sub FractionNumeratorIsDrawnOnce(routine As String, image As String)
+        Dim f As New Form31()
+        CallByName(f, routine, CallType.Method, 0, 40, "#x/12#", 5)
+        Dim field = Function(n As String) GetType(Form31).GetField(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+        Dim one As New Bitmap(60, 60)
+        Graphics.FromImage(one).DrawString("x", field("fnt"), Brushes.Black, 0, 0)
+        Dim ink = Function(b As Bitmap) Enumerable.Range(0, b.Height).Select(Function(y) Enumerable.Range(0, 60).Count(Function(x) Dark(b, x, y))).ToList()
+        Dim rows = ink(field(image))
+        Dim bar = rows.FindIndex(Function(n) n >= 20)
+        Assert.Equal(ink(one).Where(Function(n) n > 0).Count(), rows.Take(bar).Count(Function(n) n > 0))
+    End Sub
 End Class
